@@ -1,0 +1,15 @@
+namespace CyvoLio.GeneralPlugin
+{
+    using Microsoft.VisualBasic.CompilerServices;
+
+    [DesignerGenerated()]
+    public partial class Obtenir_Societe_Projet_Designer : System.Activities.Presentation.ActivityDesigner, System.Windows.Markup.IComponentConnector
+    {
+
+        public Obtenir_Societe_Projet_Designer() : base()
+        {
+            Loaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Loaded);
+            this.InitializeComponent();
+        }
+    }
+}
