@@ -34,13 +34,13 @@ Public Class Arreter_Vocale_Form
 
             .Param1 = .ControlsComboBox1.GetSelectedControl
 
-            .DialogResult = Windows.Forms.DialogResult.OK
+            .DialogResult = System.Windows.Forms.DialogResult.OK
             .Close()
         End With
     End Sub
 
     Private Sub FonctionForm_OnCancelButtonClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.OnCancelButtonClicked
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

@@ -35,7 +35,7 @@ Public Class Demarrer_Vocale
 
         Using FRM As New Demarrer_Vocale_Form
             FRM.Tools = Me.Tools
-            If FRM.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If FRM.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 Me.UseCustomVBCode = FRM.CodeEditor_Used
                 ' The editor text is always stored. GetVBCode returns it only while
                 ' UseCustomVBCode is True.
@@ -71,7 +71,7 @@ Public Class Demarrer_Vocale
 
             FRM.CodeEditor_Text = s.ToString
 
-            If FRM.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If FRM.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 Me.UseCustomVBCode = FRM.CodeEditor_Used
                 Me.CustomVBCode = New CodeSnippetStatement(FRM.CodeEditor_Text)
                 Me.Param1 = FRM.Param1
