@@ -7,8 +7,9 @@ Imports CyvoLio.SZVB.Projet
 ''' program is generated and ResolveError for each compiler error mapped back to it.
 ''' </summary>
 Public Class Action
+    Public Delegate Sub OnActionChangedEventHandler(ByVal sender As Object, ByVal propertyName As String, ByVal e As EventArgs)
     ''' <summary>Raised when a ParamN changes, with the property's name ("Param1").</summary>
-    Public Event ActionChanged(ByVal sender As Object, ByVal propertyName As String, ByVal e As EventArgs)
+    Public Event ActionChanged As OnActionChangedEventHandler
 
     ''' <summary>Where the generated code of the action can run.</summary>
     Public Enum Compatibility
