@@ -60,7 +60,7 @@ Public Class Creer_Donnee_Excel
         Using FonctionForm As New Creer_Donnee_Excel_Form
             FonctionForm.Tools = Me.Tools
             'Affiche le formulaire qui est modal
-            If FonctionForm.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If FonctionForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 'Récupère les valeurs saisies par l'utilisatuer
                 UseCustomVBCode = FonctionForm.CodeEditor_Used
                 ' CustomVBCode is replaced even when the code editor was not used. GetVBCode only
@@ -110,7 +110,7 @@ Public Class Creer_Donnee_Excel
             FonctionForm.CodeEditor_Text = strWriter.ToString
 
 
-            If FonctionForm.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If FonctionForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 
                 'Récupère les valeurs saisies par l'utilisatuer
                 UseCustomVBCode = FonctionForm.CodeEditor_Used
@@ -161,7 +161,7 @@ Public Class Creer_Donnee_Excel
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New System.Resources.ResourceManager("CyvoLio.ExcelPlugin.Creer_Donnee_Excel", GetType(Creer_Donnee_Excel).Assembly)
 
-        If errorToResole.Type = Projet.Erreur.ErrorType.VisualBasicError Then
+        If errorToResole.Type = Projet.Erreur.ErrorType.Compilation Then
 
             ' BC30311 (a value cannot be converted to the target type) is only explained, not
             ' repaired, so False is returned.

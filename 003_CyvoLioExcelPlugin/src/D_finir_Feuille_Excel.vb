@@ -59,7 +59,7 @@ Public Class Définir_Feuille_Excel
         Using FonctionForm As New Définir_Feuille_Excel_Form
             FonctionForm.Tools = Me.Tools
             'Affiche le formulaire qui est modal
-            If FonctionForm.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If FonctionForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 'Récupère les valeurs saisies par l'utilisatuer
                 UseCustomVBCode = FonctionForm.CodeEditor_Used
                 ' CustomVBCode is replaced even when the code editor was not used. GetVBCode only
@@ -108,7 +108,7 @@ Public Class Définir_Feuille_Excel
 
             FonctionForm.CodeEditor_Text = strWriter.ToString
 
-            If FonctionForm.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If FonctionForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 'Récupère les valeurs saisies par l'utilisatuer
                 UseCustomVBCode = FonctionForm.CodeEditor_Used
                 Me.CustomVBCode = New System.CodeDom.CodeSnippetStatement(FonctionForm.CodeEditor_Text)
@@ -160,7 +160,7 @@ Public Class Définir_Feuille_Excel
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New System.Resources.ResourceManager("CyvoLio.ExcelPlugin.Définir_Feuille_Excel", GetType(Définir_Feuille_Excel).Assembly)
 
-        If errorToResole.Type = Projet.Erreur.ErrorType.VisualBasicError Then
+        If errorToResole.Type = Projet.Erreur.ErrorType.Compilation Then
 
             ' BC30311 (a value cannot be converted to the target type) is only explained, not
             ' repaired, so False is returned.

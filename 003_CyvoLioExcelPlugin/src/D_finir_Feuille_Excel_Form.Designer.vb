@@ -54,7 +54,7 @@ Partial Class Définir_Feuille_Excel_Form
         Me.Boutons_ComboBox.FormattingEnabled = True
         Me.Boutons_ComboBox.Name = "Boutons_ComboBox"
         Me.Boutons_ComboBox.Tools = Nothing
-        Me.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.Simple
+        Me.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.Variables
         '
         'Label1
         '

@@ -46,14 +46,14 @@ Public Class Définir_Feuille_Excel_Form
             Else
                 .Param1 = .Boutons_ComboBox.GetSelectedVariableName()
                 .Param2 = .Hote_ActionTextBox1.Text
-                .DialogResult = Windows.Forms.DialogResult.OK
+                .DialogResult = System.Windows.Forms.DialogResult.OK
                 .Close()
             End If
         End With
     End Sub
 
     Private Sub FonctionForm_OnCancelButtonClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.OnCancelButtonClicked
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

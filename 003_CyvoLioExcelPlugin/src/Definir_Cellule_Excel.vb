@@ -72,7 +72,7 @@ Public Class Definir_Cellule_Excel
             ' Récupérer les variables
             FonctionForm.Tools = Me.Tools
 
-            If FonctionForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If FonctionForm.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 ' Sauvegarder les choix de l'utilisateur
                 Me.UseCustomVBCode = FonctionForm.CodeEditor_Used
                 ' The editor text is stored even when custom code is not in use. UseCustomVBCode
@@ -129,7 +129,7 @@ Public Class Definir_Cellule_Excel
             sw.Close()
             FonctionForm.CodeEditor_Text = sw.ToString()
             ' Afficher le formulaire
-            If FonctionForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If FonctionForm.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 ' Sauvegarder les choix de l'utilisateur
                 Me.UseCustomVBCode = FonctionForm.CodeEditor_Used
                 Me.CustomVBCode = New CodeSnippetStatement(FonctionForm.CodeEditor_Text)
@@ -187,7 +187,7 @@ Public Class Definir_Cellule_Excel
 
         ' Only Visual Basic compiler errors are handled. For any other type the function ends
         ' without a Return and so yields False.
-        If errorToResole.Type = Erreur.ErrorType.VB Then
+        If errorToResole.Type = Erreur.ErrorType.Compilation Then
             ' Erreur du compilateur Visual Basic, en plus de la description fonctionelle de l'erreur, 
             ' Il y a une erreur technique
             If errorToResole.ErrorNumber = "BC30311" Then

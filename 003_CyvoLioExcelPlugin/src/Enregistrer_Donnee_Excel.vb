@@ -34,7 +34,7 @@ Public Class Enregistrer_Donnee_Excel
         RM = New System.Resources.ResourceManager("CyvoLio.ExcelPlugin.Enregistrer_Donnee_Excel", GetType(Enregistrer_Donnee_Excel).Assembly)
         Using Form As New Enregistrer_Donnee_Excel_Form()
             Form.Tools = Tools
-            If Form.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If Form.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 ' CustomVBCode is stored even when the editor is unused. GetVBCode returns it only
                 ' while UseCustomVBCode is True.
                 UseCustomVBCode = Form.CodeEditor_Used
@@ -68,7 +68,7 @@ Public Class Enregistrer_Donnee_Excel
             End If
             writer.Close()
             Form.CodeEditor_Text = writer.ToString()
-            If Form.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If Form.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = Form.CodeEditor_Used
                 CustomVBCode = New CodeSnippetStatement(Form.CodeEditor_Text)
                 Param1 = Form.Param1
@@ -115,8 +115,8 @@ Public Class Enregistrer_Donnee_Excel
         Dim cpt As Integer = 0
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New System.Resources.ResourceManager("CyvoLio.ExcelPlugin.Enregistrer_Donnee_Excel", GetType(Enregistrer_Donnee_Excel).Assembly)
-        ' Errors that are not of type VBCode reach the end of the function and return False.
-        If errorToResole.Type = Erreur.ErrorType.VBCode Then
+        ' Errors that are not of type Compilation reach the end of the function and return False.
+        If errorToResole.Type = Erreur.ErrorType.Compilation Then
             ' BC30311 is explained only, so it stays unresolved.
             If errorToResole.ErrorNumber = "BC30311" Then
                 errorToResole.ErrorExplain = String.Format(System.Globalization.CultureInfo.InvariantCulture,

@@ -33,7 +33,7 @@ Public Class Fermer_Donnee_Excel
         RM = New Resources.ResourceManager("CyvoLio.ExcelPlugin.Fermer_Donnee_Excel", GetType(Fermer_Donnee_Excel).Assembly)
         Using A As New Fermer_Donnee_Excel_Form
             A.Tools = Tools
-            If A.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If A.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = A.CodeEditor_Used
                 CustomVBCode = New CodeSnippetStatement(A.CodeEditor_Text)
                 Param1 = A.Param1
@@ -62,7 +62,7 @@ Public Class Fermer_Donnee_Excel
             If CustomVBCode IsNot Nothing Then CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement(CustomVBCode, sr, New CodeDom.Compiler.CodeGeneratorOptions())
             sr.Close()
             A.CodeEditor_Text = sr.ToString
-            If A.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If A.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = A.CodeEditor_Used
                 ' The snippet is stored even when the editor is off; GetVBCode returns it only
                 ' while UseCustomVBCode is True.
@@ -99,7 +99,7 @@ Public Class Fermer_Donnee_Excel
         RM = New Resources.ResourceManager("CyvoLio.ExcelPlugin.Fermer_Donnee_Excel", GetType(Fermer_Donnee_Excel).Assembly)
 
         ' Non-error entries reach End Function and return False, the Boolean default.
-        If errorToResole.Type = Erreur.ErrorType.Erreur Then
+        If errorToResole.Type = Erreur.ErrorType.Compilation Then
             If errorToResole.ErrorNumber = "BC30311" Then
                 errorToResole.ErrorExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30311"), Param1)
                 errorToResole.ErrorSolutionExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Solution_Explain_BC30311"))

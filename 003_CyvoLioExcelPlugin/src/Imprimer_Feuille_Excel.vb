@@ -10,7 +10,7 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' Links this action to its designer card.
 ''' </summary>
-<ComponentModel.Designer(GetType(Imprimer_Feuille_Excel_Designer))> _
+<System.ComponentModel.Designer(GetType(Imprimer_Feuille_Excel_Designer))> _
 Public Class Imprimer_Feuille_Excel
     Inherits Action
 
@@ -123,7 +123,7 @@ Public Class Imprimer_Feuille_Excel
         System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture
         Variables.RM = New System.Resources.ResourceManager("CyvoLio.ExcelPlugin.Imprimer_Feuille_Excel", GetType(Imprimer_Feuille_Excel).Assembly)
 
-        If errorToResole.Type = Projet.Erreur.ErrorType.Erreur Then
+        If errorToResole.Type = Projet.Erreur.ErrorType.Compilation Then
             If errorToResole.ErrorNumber = "BC30311" Then
                 errorToResole.ErrorExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString(String.Format("Error_Explain_{0}", errorToResole.ErrorNumber)), Param1)
                 errorToResole.ErrorSolutionExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString(String.Format("Error_Solution_Explain_{0}", errorToResole.ErrorNumber)))

@@ -41,13 +41,13 @@ Public Class Imprimer_Feuille_Excel_Form
             .Param1 = .Boutons_ComboBox.GetSelectedVariableName
             ' Stored as the text True or False, which CBool in the Load handler reads back.
             .Param2 = CStr(.CheckBox1.Checked)
-            .DialogResult = Windows.Forms.DialogResult.OK
+            .DialogResult = System.Windows.Forms.DialogResult.OK
             .Close()
         End With
     End Sub
 
     Private Sub FonctionForm_OnCancelButtonClicked(sender As Object, e As System.EventArgs) Handles Me.OnCancelButtonClicked
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

@@ -142,7 +142,7 @@ Public Class Obtenir_Cellule_Excel
         RM = New Resources.ResourceManager("CyvoLio.ExcelPlugin.Obtenir_Cellule_Excel", GetType(Obtenir_Cellule_Excel).Assembly)
 
         Select Case errorToResole.Type
-            Case SZVB.Projet.Erreur.ErrorType.SyntaxError
+            Case SZVB.Projet.Erreur.ErrorType.Compilation
                 Select Case errorToResole.ErrorNumber
                     Case "BC30311"
                         ' BC30311 only gets an explanation. Returning False reports it as not
@@ -172,8 +172,8 @@ Public Class Obtenir_Cellule_Excel
                         Return True
                 End Select
 
-            ' Compilation errors are not handled and fall through to False.
-            Case SZVB.Projet.Erreur.ErrorType.CompilationError
+            ' Build errors are not handled and fall through to False.
+            Case SZVB.Projet.Erreur.ErrorType.Build
         End Select
         Return False
     End Function

@@ -34,14 +34,14 @@ Public Class Obtenir_Feuille_Excel_Form
                 .Param1 = .Boutons_ComboBox.GetSelectedVariableName()
                 .Param3 = .ComboBox1.GetSelectedVariableName()
 
-                .DialogResult = Windows.Forms.DialogResult.OK
+                .DialogResult = System.Windows.Forms.DialogResult.OK
                 .Close()
             End If
         End With
     End Sub
 
     Private Sub FonctionForm_OnCancelButtonClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.OnCancelButtonClicked
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

@@ -154,7 +154,7 @@ Public Class Obtenir_Liste_Feuille_Excel
         ' Traduit les erreurs provenant du traducteur vers Visual Basic :
         With errorToResole
 
-            If .Type = Erreur.ErrorType.Translation Then
+            If .Type = Erreur.ErrorType.Compilation Then
                 If .ErrorNumber = "BC30311" Then
                     .ErrorExplain =
                             String.Format(

@@ -53,7 +53,7 @@ Partial Class Obtenir_Nombre_Feuille_Excel_Form
         Me.Boutons_ComboBox.FormattingEnabled = True
         Me.Boutons_ComboBox.Name = "Boutons_ComboBox"
         Me.Boutons_ComboBox.Tools = Nothing
-        Me.Boutons_ComboBox.VariablesToShow = Plugins4.VariablesComboBox.VariableType.Objects
+        Me.Boutons_ComboBox.VariablesToShow = Plugins4.VariablesComboBox.VariableType.Variables
         '
         'Label1
         '
@@ -75,7 +75,7 @@ Partial Class Obtenir_Nombre_Feuille_Excel_Form
         Me.ComboBox1.FormattingEnabled = True
         Me.ComboBox1.Name = "ComboBox1"
         Me.ComboBox1.Tools = Nothing
-        Me.ComboBox1.VariablesToShow = Plugins4.VariablesComboBox.VariableType.Objects
+        Me.ComboBox1.VariablesToShow = Plugins4.VariablesComboBox.VariableType.Variables
         '
         'Obtenir_Nombre_Feuille_Excel_Form
         '

@@ -41,7 +41,7 @@ Public Class Ouvrir_Fichier_Excel
 
         Using frm As New Ouvrir_Fichier_Excel_Form
             frm.Tools = Tools
-            If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If frm.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Me.UseCustomVBCode = frm.CodeEditor_Used
                 ' The editor text is stored even when custom code is off, so Modify can show it
                 ' again later.
@@ -78,7 +78,7 @@ Public Class Ouvrir_Fichier_Excel
             sw.Close()
             frm.CodeEditor_Text = sw.ToString
 
-            If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If frm.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Me.UseCustomVBCode = frm.CodeEditor_Used
                 Me.CustomVBCode = New CodeSnippetStatement(frm.CodeEditor_Text)
                 Param1 = frm.Param1
@@ -110,8 +110,8 @@ Public Class Ouvrir_Fichier_Excel
 
         Variables.RM = New System.Resources.ResourceManager("CyvoLio.ExcelPlugin.Ouvrir_Fichier_Excel", GetType(Ouvrir_Fichier_Excel).Assembly)
 
-        ' Error types other than VB_Erreur fall through and return False, the function's default.
-        If errorToResole.Type = Erreur.ErrorType.VB_Erreur Then
+        ' Error types other than Compilation fall through and return False, the function's default.
+        If errorToResole.Type = Erreur.ErrorType.Compilation Then
             If errorToResole.ErrorNumber = "BC30311" Then
                 errorToResole.ErrorExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), Param1)
                 errorToResole.ErrorSolutionExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30311"))

@@ -41,7 +41,7 @@ Public Class Supprimer_Feuille_Excel
         Variables.RM = New Resources.ResourceManager("CyvoLio.ExcelPlugin.Supprimer_Feuille_Excel", GetType(Supprimer_Feuille_Excel).Assembly)
         Using form As New Supprimer_Feuille_Excel_Form
             form.Tools = Me.Tools
-            If form.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If form.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Me.UseCustomVBCode = form.CodeEditor_Used
                 Me.CustomVBCode = New CodeSnippetStatement(form.CodeEditor_Text)
                 Me.Param1 = form.Param1
@@ -70,7 +70,7 @@ Public Class Supprimer_Feuille_Excel
             End If
             VBClass.Close()
             form.CodeEditor_Text = VBClass.ToString()
-            If form.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If form.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Me.UseCustomVBCode = form.CodeEditor_Used
                 Me.CustomVBCode = New CodeSnippetStatement(form.CodeEditor_Text)
                 Me.Param1 = form.Param1
@@ -108,7 +108,7 @@ Public Class Supprimer_Feuille_Excel
         Dim ValueYCoord As Integer = 0
         CurrentThread.CurrentUICulture = Other.CurrentCulture
         Variables.RM = New Resources.ResourceManager("CyvoLio.ExcelPlugin.Supprimer_Feuille_Excel", GetType(Supprimer_Feuille_Excel).Assembly)
-        If errorToResole.Type = CyvoLio.SZVB.Projet.Erreur.ErrorType.ErrorVB Then
+        If errorToResole.Type = CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation Then
             ' This error is only explained, not corrected, so the result is False.
             If errorToResole.ErrorNumber = "BC30311" Then 'Value of type x cannot be converted to y
                 errorToResole.ErrorExplain = String.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), Me.Param1)

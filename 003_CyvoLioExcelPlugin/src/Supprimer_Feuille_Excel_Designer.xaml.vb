@@ -17,7 +17,7 @@ Partial Public Class Supprimer_Feuille_Excel_Designer
 
     Private Sub ActivityDesigner_Loaded(sender As Object, e As RoutedEventArgs) Handles MyBase.Loaded
         CurrentThread.CurrentUICulture = Other.CurrentCulture
-        Variables.RM = New Resources.ResourceManager("CyvoLio.ExcelPlugin.Supprimer_Feuille_Excel", GetType(Supprimer_Feuille_Excel).Assembly)
+        Variables.RM = New System.Resources.ResourceManager("CyvoLio.ExcelPlugin.Supprimer_Feuille_Excel", GetType(Supprimer_Feuille_Excel).Assembly)
         Me.Label2.Content = Variables.RM.GetString("Designer_Text")
         Me.TextBlock1.Text = Variables.RM.GetString("Designer_Collaspe")
         Me.ComboBox1.Items.Clear()
