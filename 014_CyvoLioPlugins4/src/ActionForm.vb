@@ -22,7 +22,7 @@ Public Class ActionForm
     Private ReadOnly _editor As New TextBox() With {.Name = "CodeEditor", .Multiline = True, .ScrollBars = ScrollBars.Both, .WordWrap = False, .AcceptsReturn = True, .AcceptsTab = True, .Dock = DockStyle.Fill, .Font = New Font(FontFamily.GenericMonospace, 9)}
     Private ReadOnly _editorBar As New FlowLayoutPanel() With {.Dock = DockStyle.Top, .Height = 32}
     Private ReadOnly _refreshButton As New Button() With {.Name = "RefreshCode_Button", .Text = "Actualiser le code", .AutoSize = True}
-    Private ReadOnly _parseButton As New Button() With {.Name = "ParseCode_Button", .Text = "Analyser le code", .AutoSize = True, .Visible = False}
+    Private ReadOnly _parseButton As New Button() With {.Name = "ParseCode_Button", .Text = "Analyser le code", .AutoSize = True}
     Private ReadOnly _usedCheckBox As New CheckBox() With {.Name = "CodeEditor_Used", .Text = "Utiliser ce code", .AutoSize = True, .Padding = New Padding(6, 5, 0, 0)}
     Private ReadOnly _codeButton As New CheckBox() With {.Name = "CodeEditor_Button", .Text = "Code VB", .Appearance = Appearance.Button, .Location = New Point(8, 8), .Size = New Size(90, 26), .TextAlign = ContentAlignment.MiddleCenter}
 
@@ -86,6 +86,7 @@ Public Class ActionForm
     ''' <summary>The help file that F1 opens.</summary>
     Public Property Help_File As String
 
+    ''' <summary>Shows the parse-code button; it stands unless a dialog hides it.</summary>
     Public Property ParseCode_Button_Visible As Boolean
         Get
             Return _parseButton.Visible

@@ -81,6 +81,8 @@ Public Module Program
         If params.Count = 0 Then
             accepted = action.Main()
             Console.WriteLine("Main: " & accepted)
+            ' A cancelled drop is undone: the action is not in the program.
+            If Not accepted Then Return 0
         Else
             For Each param As String In params
                 Dim parts As String() = param.Split(New Char() {"="c}, 2)
