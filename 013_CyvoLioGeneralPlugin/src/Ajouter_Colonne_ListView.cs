@@ -178,7 +178,7 @@ namespace CyvoLio.GeneralPlugin
             Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new ResourceManager(typeof(Ajouter_Colonne_ListView).FullName, typeof(Ajouter_Colonne_ListView).Assembly);
 
-            if(errorToResole.Type == Erreur.ErrorType.CodeError)
+            if(errorToResole.Type == Erreur.ErrorType.Compilation)
             {
                 if(errorToResole.ErrorNumber == "BC30456")
                 {

@@ -278,7 +278,7 @@ namespace CyvoLio.GeneralPlugin
 
                 // Only the call target differs between project types; the statement is emitted in
                 // Visual Basic syntax in both branches.
-                if (Tools.GetCurrentProjectType() == CyvoLio.SZVB.Projet.Projet.Types.CSharp)
+                if (Tools.GetCurrentProjectType() == CyvoLio.SZVB.Projet.Projet.Types.Class)
                 {
                     CodeMethodInvokeExpression miCode = new CodeMethodInvokeExpression();
                     miCode.Method.TargetObject = new CodeTypeReferenceExpression("_computer.FileSystem");

@@ -1,7 +1,6 @@
 using System.Windows;
 using System.Windows.Controls;
 using CyvoLio.SZVB.Projet;
-using CyvoLio.SZC.IntegratedScript.Basic;
 using CyvoLio.GeneralPlugin.My.Resources;
 
 namespace CyvoLio.GeneralPlugin

@@ -72,7 +72,7 @@ public class Demander_Ecrire_Console_Form : ActionForm
         this.Boutons_ComboBox.FormattingEnabled = true;
         this.Boutons_ComboBox.Name = "Boutons_ComboBox";
         this.Boutons_ComboBox.Tools = null;
-        this.Boutons_ComboBox.VariablesToShow = VariablesComboBox.VariableType.VARIABLE_STR;
+        this.Boutons_ComboBox.VariablesToShow = VariablesComboBox.VariableType.Variables;
         resources.ApplyResources(this.Label1, "Label1");
         this.Label1.Name = "Label1";
         // 

@@ -73,7 +73,7 @@ namespace CyvoLio.GeneralPlugin
             Boutons_ComboBox.FormattingEnabled = true;
             Boutons_ComboBox.Name = "Boutons_ComboBox";
             Boutons_ComboBox.Tools = null;
-            Boutons_ComboBox.VariablesToShow = global::CyvoLio.Plugins4.VariablesComboBox.VariableType.Basique;
+            Boutons_ComboBox.VariablesToShow = global::CyvoLio.Plugins4.VariablesComboBox.VariableType.Variables;
             // 
             // Label1
             // 

@@ -115,7 +115,7 @@ public class Determiner_Processus_Arriere_Plan : CyvoLio.Plugins4.Action
     {
         Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
         Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Determiner_Processus_Arriere_Plan", Assembly.GetExecutingAssembly());
-        if (errorToResole.Type == Erreur.ErrorType.ErreurCompilation)
+        if (errorToResole.Type == Erreur.ErrorType.Compilation)
         {
             // BC30456 is the VB "member not found" compiler error, raised here when the named
             // worker no longer exists; the message includes Param1 to show which name failed.

@@ -88,7 +88,7 @@ namespace CyvoLio.GeneralPlugin
 			this.ComboBox1.FormattingEnabled = true;
 			this.ComboBox1.Name = "ComboBox1";
 			this.ComboBox1.Tools = null;
-			this.ComboBox1.VariablesToShow = VariablesComboBox.VariableType.Boolean;
+			this.ComboBox1.VariablesToShow = VariablesComboBox.VariableType.Variables;
 			//
 			// ControlsComboBox1
 			//

@@ -87,7 +87,7 @@ namespace CyvoLio.GeneralPlugin
             _ComboBox1.FormattingEnabled = true;
             _ComboBox1.Name = "ComboBox1";
             _ComboBox1.Tools = null;
-            _ComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.Texts;
+            _ComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.Variables;
             // 
             // Label2
             // 

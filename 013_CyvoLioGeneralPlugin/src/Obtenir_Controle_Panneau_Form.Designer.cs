@@ -84,7 +84,7 @@ namespace CyvoLio.GeneralPlugin
 			ComboBox1.FormattingEnabled = true;
 			ComboBox1.Name = "ComboBox1";
 			ComboBox1.Tools = null;
-			ComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.Controls;
+			ComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.Variables;
 			// 
 			// Label2
 			// 

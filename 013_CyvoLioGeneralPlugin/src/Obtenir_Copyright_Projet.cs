@@ -91,8 +91,8 @@ namespace CyvoLio.GeneralPlugin {
             }
             else {
                 if (fromFunction) {
-                    // WinForm projects read from _manager instead of My.Application.
-                    if (Tools.GetCurrentProjectType() == CyvoLio.SZVB.Projet.Projet.Types.WinForm) {
+                    // Class projects read from _manager instead of My.Application.
+                    if (Tools.GetCurrentProjectType() == CyvoLio.SZVB.Projet.Projet.Types.Class) {
                         return new System.CodeDom.CodeAssignStatement(new System.CodeDom.CodeVariableReferenceExpression(Param1), new System.CodeDom.CodeSnippetExpression("_manager.Info.Copyright"));
                     }
                     return new System.CodeDom.CodeAssignStatement(new System.CodeDom.CodeVariableReferenceExpression(Param1), new System.CodeDom.CodeSnippetExpression("My.Application.Info.Copyright"));
@@ -108,7 +108,7 @@ namespace CyvoLio.GeneralPlugin {
             Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
             Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Obtenir_Copyright_Projet", typeof(Obtenir_Copyright_Projet).Assembly);
 
-            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.ERREUR) {
+            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation) {
                 // BC30311 is only explained and never repaired, so false is returned.
                 if (errorToResole.ErrorNumber == "BC30311") {
                     errorToResole.ErrorExplain = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), this.Param1);

@@ -49,7 +49,7 @@ namespace CyvoLio.GeneralPlugin {
             this.Boutons_ComboBox.FormattingEnabled = true;
             this.Boutons_ComboBox.Name = "Boutons_ComboBox";
             this.Boutons_ComboBox.Tools = null;
-            this.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.VariableAndList;
+            this.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.All;
             //
             //Label1
             //

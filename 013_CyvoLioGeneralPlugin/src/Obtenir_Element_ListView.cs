@@ -158,7 +158,7 @@ namespace CyvoLio.GeneralPlugin
             //Méthode à ne pas supprimer afin d'éviter les erreurs dans les traductions
             Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Obtenir_Element_ListView", typeof(Obtenir_Element_ListView).Assembly);
             //Regarde le type d'erreur
-            if (errorToResole.Type == SZVB.Projet.Erreur.ErrorType.VisualError)
+            if (errorToResole.Type == SZVB.Projet.Erreur.ErrorType.Compilation)
             {
                 // BC30456 is the VB compiler's "is not a member of" error, which here points at a
                 // wrong list view name in Param1.

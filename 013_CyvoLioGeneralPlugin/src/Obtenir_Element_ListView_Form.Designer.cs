@@ -70,7 +70,7 @@ namespace CyvoLio.GeneralPlugin {
             this.ComboBox1.FormattingEnabled = true;
             this.ComboBox1.Name = "ComboBox1";
             this.ComboBox1.Tools = null;
-            this.ComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.String;
+            this.ComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.Variables;
             //
             //Label2
             //

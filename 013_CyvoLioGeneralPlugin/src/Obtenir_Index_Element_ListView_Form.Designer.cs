@@ -157,7 +157,7 @@ namespace CyvoLio.GeneralPlugin
             this.ComboBox1.FormattingEnabled = true;
             this.ComboBox1.Name = "ComboBox1";
             this.ComboBox1.Tools = null;
-            this.ComboBox1.VariablesToShow = Plugins4.VariablesComboBox.VariableType.Variable;
+            this.ComboBox1.VariablesToShow = Plugins4.VariablesComboBox.VariableType.Variables;
             //
             //Label2
             //

@@ -147,7 +147,7 @@ namespace CyvoLio.GeneralPlugin
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Obtenir_Propriete_Donnee_Serialisable", typeof(Obtenir_Propriete_Donnee_Serialisable).Assembly);
             // Only Visual Basic compile errors get an explanation; anything else is left
             // unchanged.
-            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.VisualBasic)
+            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation)
             {
                 if (errorToResole.ErrorNumber == "BC30452")
                 {

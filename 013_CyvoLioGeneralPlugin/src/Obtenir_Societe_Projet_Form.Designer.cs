@@ -63,7 +63,7 @@ namespace CyvoLio.GeneralPlugin
             this.Boutons_ComboBox.DropSize = new System.Drawing.Size(121, 150);
             this.Boutons_ComboBox.Name = "Boutons_ComboBox";
             this.Boutons_ComboBox.Tools = null;
-            this.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.Variable;
+            this.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.Variables;
             // 
             // Label1
             // 

@@ -218,7 +218,7 @@ namespace CyvoLio.GeneralPlugin
 
             //Gestion des erreurs
             //======================================================================================
-            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Internal)
+            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation)
             {
 
                 if (errorToResole.ErrorNumber == "BC30456")

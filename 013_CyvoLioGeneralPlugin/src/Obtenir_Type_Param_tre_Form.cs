@@ -77,7 +77,7 @@ namespace CyvoLio.GeneralPlugin
             Var2_ComboBox.FormattingEnabled = true;
             Var2_ComboBox.Name = "Var2_ComboBox";
             Var2_ComboBox.Tools = (global::CyvoLio.Plugins4.Tools)null;
-            Var2_ComboBox.VariablesToShow = global::CyvoLio.Plugins4.VariablesComboBox.VariableType.NUMERIC;
+            Var2_ComboBox.VariablesToShow = global::CyvoLio.Plugins4.VariablesComboBox.VariableType.Variables;
             resources.ApplyResources(Label5, "Label5");
             Label5.Name = "Label5";
             resources.ApplyResources(Label1, "Label1");

@@ -117,7 +117,7 @@ namespace CyvoLio.GeneralPlugin
             ComboBox1.FormattingEnabled = true;
             ComboBox1.Name = "ComboBox1";
             ComboBox1.Tools = null;
-            ComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.Any_Type;
+            ComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.All;
             // 
             // Obtenir_Valeur_Parametre_Tableau_Form
             // 

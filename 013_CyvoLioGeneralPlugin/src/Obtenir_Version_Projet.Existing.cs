@@ -121,7 +121,7 @@ namespace CyvoLio.GeneralPlugin
             Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Obtenir_Version_Projet", typeof(Obtenir_Version_Projet).Assembly);
             // résoutions des erreurs
-            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Blocking)
+            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation)
             {
                 // BC30311 is explained but not fixed, so the method returns false for it.
                 if (Operators.CompareString(errorToResole.ErrorNumber, "BC30311", false) == 0)

@@ -76,7 +76,7 @@ namespace CyvoLio.GeneralPlugin
             this.ComboBox1.FormattingEnabled = true;
             this.ComboBox1.Name = "ComboBox1";
             this.ComboBox1.Tools = (global::CyvoLio.Plugins4.Tools)null;
-            this.ComboBox1.VariablesToShow = global::CyvoLio.Plugins4.VariablesComboBox.VariableType.StringVariables;
+            this.ComboBox1.VariablesToShow = global::CyvoLio.Plugins4.VariablesComboBox.VariableType.Variables;
             // 
             // ControlsComboBox1
             // 

@@ -161,7 +161,7 @@ namespace CyvoLio.GeneralPlugin
         {
             System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
 			Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Progression_Processus_Arriere_Plan", typeof(Progression_Processus_Arriere_Plan).Assembly);
-			if (errorToResole.Type == Erreur.ErrorType.ERROR)
+			if (errorToResole.Type == Erreur.ErrorType.Compilation)
 			{
 				if (errorToResole.ErrorNumber == "BC30456")
 				{

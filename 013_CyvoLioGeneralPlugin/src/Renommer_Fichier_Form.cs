@@ -88,7 +88,7 @@ namespace CyvoLio.GeneralPlugin
             StringWriter f_Writer = new StringWriter();
             // Class projects call through a "_computer" object, while other project types use
             // My.Computer, so the target object depends on the current project type.
-            if (Tools.GetCurrentProjectType() == Projet.Types.Classes)
+            if (Tools.GetCurrentProjectType() == Projet.Types.Class)
             {
                 // Arguments go in as snippets, not primitives, because TransformKeyVariables
                 // returns ready-made VB source (quoted text joined with variables), which must be

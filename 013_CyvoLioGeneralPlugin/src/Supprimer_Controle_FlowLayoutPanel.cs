@@ -189,7 +189,7 @@ namespace CyvoLio.GeneralPlugin
             // -------------------
 
 
-            if ((errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Standard))
+            if ((errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation))
             {
                 // BC30456 is the VB error raised when a member is not found, here most likely a
                 // panel name that no longer exists.

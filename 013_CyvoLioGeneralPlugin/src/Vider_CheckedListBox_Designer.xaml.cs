@@ -1,13 +1,11 @@
 using System;
 using System.Activities.Presentation.Model;
 using System.Text;
-using CyvoLio.Plugins4.Windows.Designer.ControlsDesigner;
 using System.Resources;
 using CyvoLio.Plugins4.Windows.Core;
 using Microsoft.VisualBasic;
 using System.CodeDom;
 using System.Xaml;
-using CyvoLio.Plugins4.Windows.Designer.ArgumentDesigner;
 
 namespace CyvoLio.GeneralPlugin
 {

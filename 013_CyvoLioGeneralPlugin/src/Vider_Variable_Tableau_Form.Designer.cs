@@ -70,7 +70,7 @@ namespace CyvoLio.GeneralPlugin
             Boutons_ComboBox.FormattingEnabled = true;
             Boutons_ComboBox.Name = "Boutons_ComboBox";
             Boutons_ComboBox.Tools = null;
-            Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.UnmanagedVariables;
+            Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.Array;
             // 
             // Label1
             // 
