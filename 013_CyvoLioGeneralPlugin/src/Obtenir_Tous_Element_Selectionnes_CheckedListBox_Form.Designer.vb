@@ -1,7 +1,7 @@
 Namespace CyvoLio.GeneralPlugin
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Obtenir_Tous_Element_Selectionnes_CheckedListBox_Form
-    Inherits CyvoLio.Plugins3.ActionForm
+    Inherits CyvoLio.Plugins4.ActionForm
 
     'Form remplace la méthode Dispose pour nettoyer la liste des composants.
     <System.Diagnostics.DebuggerNonUserCode()> _

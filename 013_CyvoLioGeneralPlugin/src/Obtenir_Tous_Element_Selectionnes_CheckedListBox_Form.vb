@@ -12,7 +12,7 @@ Public Class Obtenir_Tous_Element_Selectionnes_CheckedListBox_Form
 
             .Boutons_ComboBox.Items.Clear()
 
-            For Each Bouton As CyvoLio.Plugins3.Windows.Core.Object In .Tools.GetCurrentProjectWindowsControls
+            For Each Bouton As CyvoLio.Plugins4.Windows.Core.Object In .Tools.GetCurrentProjectWindowsControls
                 ' Only fields typed as a standard or Krypton checked list are offered. All other
                 ' project controls are skipped.
                 If Bouton.ObjectType = GetType(System.CodeDom.CodeMemberField) Then
