@@ -2,7 +2,6 @@ using System;
 using System.ComponentModel;
 using System.Windows.Forms;
 using Microsoft.VisualBasic;
-using CyvoLio.SZC;
 using CyvoLio.SZVB;
 using CyvoLio.SZVB.Projet;
 using CyvoLio.Plugins4;

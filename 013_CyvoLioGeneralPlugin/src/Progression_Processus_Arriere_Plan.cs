@@ -1,6 +1,5 @@
 using System;
 using System.ComponentModel;
-using CyvoLio.SZC;
 using CyvoLio.SZVB;
 using CyvoLio.SZVB.Projet;
 using CyvoLio.Plugins4;
