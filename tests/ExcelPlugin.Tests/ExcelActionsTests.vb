@@ -7,23 +7,6 @@ Public Class ExcelActionsTests
         Return Host({Plugin, action, "--project", Project, "--var", "Classeur", "--var", "Autre", "--var", "Valeur", "--array", "Feuilles"}.Concat(options).ToArray())
     End Function
 
-    ''' <summary>Fills the dialog's controls from "Control=value|...": a list's item, a box's check, a text.</summary>
-    Private Shared Function Fill(ByVal fields As String) As Action(Of Form)
-        Return Sub(dialog)
-                   For Each field As String In fields.Split("|"c)
-                       Dim parts As String() = field.Split(New Char() {"="c}, 2)
-                       Dim control As Control = Find(Of Control)(dialog, parts(0))
-                       If TypeOf control Is ComboBox Then
-                           CType(control, ComboBox).SelectedItem = parts(1)
-                       ElseIf TypeOf control Is CheckBox Then
-                           CType(control, CheckBox).Checked = CBool(parts(1))
-                       Else
-                           control.Text = parts(1)
-                       End If
-                   Next
-               End Sub
-    End Function
-
     Private Shared ReadOnly ClickOK As Action(Of Form) = Sub(dialog) Click(dialog, "OK_Button")
 
     <Fact>

@@ -49,6 +49,23 @@ Public Module Dialogs
         Return CType(dialog.Controls.Find(name, True).Single(), T)
     End Function
 
+    ''' <summary>Fills the dialog's controls from "Control=value|...": a list's item, a box's check, a text.</summary>
+    Public Function Fill(ByVal fields As String) As Action(Of Form)
+        Return Sub(dialog)
+                   For Each field As String In fields.Split("|"c)
+                       Dim parts As String() = field.Split(New Char() {"="c}, 2)
+                       Dim control As Control = Find(Of Control)(dialog, parts(0))
+                       If TypeOf control Is ComboBox Then
+                           CType(control, ComboBox).SelectedItem = parts(1)
+                       ElseIf TypeOf control Is CheckBox Then
+                           CType(control, CheckBox).Checked = CBool(parts(1))
+                       Else
+                           control.Text = parts(1)
+                       End If
+                   Next
+               End Sub
+    End Function
+
     Public Sub Click(ByVal dialog As Form, ByVal buttonName As String)
         Find(Of Button)(dialog, buttonName).PerformClick()
     End Sub
