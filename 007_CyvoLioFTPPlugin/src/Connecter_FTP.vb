@@ -39,7 +39,7 @@ Public Class Connecter_FTP
         RM = New System.Resources.ResourceManager("CyvoLio.FTPPlugin.Connecter_FTP", GetType(Connecter_FTP).Assembly)
         Using f As New Connecter_FTP_Form()
             f.Tools = Tools
-            If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If f.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 ' The editor text is wrapped as a snippet on every OK, but GetVBCode returns it
                 ' only while UseCustomVBCode is set.
                 UseCustomVBCode = f.CodeEditor_Used
@@ -81,7 +81,7 @@ Public Class Connecter_FTP
             sw.Close()
             f.CodeEditor_Text = sw.ToString
 
-            If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If f.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = f.CodeEditor_Used
                 CustomVBCode = New System.CodeDom.CodeSnippetStatement(f.CodeEditor_Text)
                 Param1 = f.Param1
@@ -122,9 +122,9 @@ Public Class Connecter_FTP
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New System.Resources.ResourceManager("CyvoLio.FTPPlugin.Connecter_FTP", GetType(Connecter_FTP).Assembly)
 
-        ' Only errors of type Erreur_ are handled. Other types fall through and return the default
+        ' Only errors of type Compilation are handled. Other types fall through and return the default
         ' False, as do unlisted error numbers.
-        If errorToResole.Type = Erreur.ErrorType.Erreur_ Then
+        If errorToResole.Type = Erreur.ErrorType.Compilation Then
             Select Case errorToResole.ErrorNumber
                 Case "BC30311" 'Can't convert "String" to "FTPLib.Connect".
                     errorToResole.ErrorExplain = String.Format(System.Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30311"), New String() {Param1})

@@ -158,8 +158,8 @@ Public Class Creer_Dossier_FTP
                     Tools.GetCurrentProjectVariableList.Add(New SZVB.Projet.Variable(Param2, False, Nothing, Nothing, False))
                 End If
                 'Vous pouvez écraser le messages d'erreurs et les solutions de résolutions des erreurs pour ne pas faire avec les messages génériques du compilateur
-                errorToResole.ErrorExplain = String.Format(System.Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30451"), Param5)
-                errorToResole.ErrorSolutionExplain = String.Format(System.Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Solution_Explain_BC30451"), Param5)
+                errorToResole.ErrorExplain = String.Format(System.Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30451"), Param2)
+                errorToResole.ErrorSolutionExplain = String.Format(System.Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Solution_Explain_BC30451"), Param2)
                 Return True
             Else
                 ' Other compilation errors return False. Non-compilation errors fall through

@@ -12,7 +12,7 @@ Imports System.Threading
 
 <System.ComponentModel.Designer(GetType(DéConnecter_FTP_Designer))> _
 Public Class DéConnecter_FTP
-    Inherits Action
+    Inherits CyvoLio.Plugins4.Action
 
 #Region "Constructeur"
 

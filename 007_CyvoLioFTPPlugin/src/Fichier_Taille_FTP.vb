@@ -120,7 +120,7 @@ Public Class Fichier_Taille_FTP
     End Function
 
     ''' <summary>
-    ''' Only UnhandledErrors are handled. For BC30451, Param2 is added as a project variable if no
+    ''' Only Compilation errors are handled. For BC30451, Param2 is added as a project variable if no
     ''' variable has that name, and True is returned. BC30311 only fills in the explanations and has
     ''' no Return, so it yields False, as do all other errors.
     ''' </summary>
@@ -129,7 +129,7 @@ Public Class Fichier_Taille_FTP
         Dim nbrVarType As Integer = 0
         Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New Resources.ResourceManager("CyvoLio.FTPPlugin.Fichier_Taille_FTP", GetType(Fichier_Taille_FTP).Assembly)
-        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.UnhandledErrors Then
+        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Compilation Then
             If errorToResole.ErrorNumber = "BC30311" Then 'Conversion Nothing/Valeur
                 errorToResole.ErrorExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30311"), Param1)
                 errorToResole.ErrorSolutionExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Solution_Explain_BC30311"))
@@ -141,8 +141,8 @@ Public Class Fichier_Taille_FTP
                 Next
                 If Not ExistVariable Then Tools.GetCurrentProjectVariableList.Add(New SZVB.Projet.Variable(Param2, False, Nothing, Nothing, False))
 
-                errorToResole.ErrorExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30451"), Param5)
-                errorToResole.ErrorSolutionExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Solution_Explain_BC30451"), Param5)
+                errorToResole.ErrorExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30451"), Param2)
+                errorToResole.ErrorSolutionExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Solution_Explain_BC30451"), Param2)
                 Return True
             Else
                 Return False

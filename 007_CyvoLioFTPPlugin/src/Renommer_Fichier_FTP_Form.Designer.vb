@@ -58,7 +58,7 @@ Partial Class Renommer_Fichier_FTP_Form
         Me.Boutons_ComboBox.FormattingEnabled = True
         Me.Boutons_ComboBox.Name = "Boutons_ComboBox"
         Me.Boutons_ComboBox.Tools = Nothing
-        Me.Boutons_ComboBox.VariablesToShow = Plugins4.VariablesComboBox.VariableType.StringType
+        Me.Boutons_ComboBox.VariablesToShow = Plugins4.VariablesComboBox.VariableType.Variables
         '
         'Label1
         '
