@@ -44,7 +44,7 @@ Public Class Creer_Base_de_Donnees_SQL_Server : Inherits Action
         Using Form As New Creer_Base_de_Donnees_SQL_Server_Form()
             Form.Tools = Me.Tools
 
-            If Form.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If Form.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 'Gestion du code personnalisé
                 Me.UseCustomVBCode = Form.CodeEditor_Used
                 ' The editor text is saved even when custom code is off, because GetVBCode
@@ -94,7 +94,7 @@ Public Class Creer_Base_de_Donnees_SQL_Server : Inherits Action
             sw.Close()
             Form.CodeEditor_Text = sw.ToString
 
-            If Form.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If Form.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 'Gestion du code personnalisé
                 Me.UseCustomVBCode = Form.CodeEditor_Used
                 Me.CustomVBCode = New CodeSnippetStatement(Form.CodeEditor_Text)

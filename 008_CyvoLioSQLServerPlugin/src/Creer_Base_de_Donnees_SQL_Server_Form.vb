@@ -12,6 +12,7 @@ Public Class Creer_Base_de_Donnees_SQL_Server_Form : Inherits ActionForm
 
             .Title = RM.GetString("DisplayName")
             .Help_File = RM.GetString("Help_File")
+            .ParseCode_Button_Visible = True
 
             'Configuration du Textbox
             .ActionTextBox1.Tools = .Tools
@@ -50,14 +51,14 @@ Public Class Creer_Base_de_Donnees_SQL_Server_Form : Inherits ActionForm
             .Param2 = .ActionTextBox1.Text
 
             'FERMETURE DU FORMULAIRE
-            .DialogResult = Windows.Forms.DialogResult.OK
+            .DialogResult = System.Windows.Forms.DialogResult.OK
             .Close()
         End With
     End Sub
 
     Private Sub FonctionForm_OnCancelButtonClicked(sender As Object, e As EventArgs) Handles Me.OnCancelButtonClicked
         'FERMETURE DU FORMULAIRE
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

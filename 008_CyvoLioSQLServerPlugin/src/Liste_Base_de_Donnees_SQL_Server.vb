@@ -140,7 +140,7 @@ Public Class Liste_Base_de_Donnees_SQL_Server
 #Region "Error Management"
     ''' <summary>
     ''' Returns True only for BC30451. Every other error number, and every error whose type is not
-    ''' Erreur, returns False.
+    ''' Compilation, returns False.
     ''' </summary>
     Public Overrides Function ResolveError(ByVal errorToResole As CyvoLio.SZVB.Projet.Erreur, ByVal e As System.EventArgs) As Boolean
         Dim errorCharNo As Integer = 0
@@ -150,7 +150,7 @@ Public Class Liste_Base_de_Donnees_SQL_Server
         Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         Variables.RM = New ResourceManager("CyvoLio.SQLServerPlugin.Liste_Base_de_Donnees_SQL_Server", GetType(Liste_Base_de_Donnees_SQL_Server).Assembly)
 
-        If errorToResole.Type = Erreur.ErrorType.Erreur Then '0
+        If errorToResole.Type = Erreur.ErrorType.Compilation Then '0
 
             ' This error is only explained. No project change is made.
             If errorToResole.ErrorNumber = "BC30311" Then

@@ -30,6 +30,7 @@ Public Class Liste_Base_de_Donnees_SQL_Server_Form
             .CancelButtonText = Variables.RM.GetString("CancelButtonText")
             .Title = Variables.RM.GetString("DisplayName")
             .Help_File = Variables.RM.GetString("Help_File")
+            .ParseCode_Button_Visible = True
 
             .Boutons_ComboBox.Tools = .Tools
             .Boutons_ComboBox.SetSelectedVariableName(.Param1)
@@ -46,7 +47,7 @@ Public Class Liste_Base_de_Donnees_SQL_Server_Form
             End If
 
             .Param1 = .Boutons_ComboBox.GetSelectedVariableName
-            .DialogResult = Windows.Forms.DialogResult.OK
+            .DialogResult = System.Windows.Forms.DialogResult.OK
             .Close()
         End With
     End Sub
@@ -80,7 +81,7 @@ Public Class Liste_Base_de_Donnees_SQL_Server_Form
     ''' <summary>
     ''' Reverse of the refresh: restores the selected variable from edited code. It expects the
     ''' first member of the first type in the first namespace to be a method. Only assignments whose
-    ''' right side is a property reference named GetDatabases_SQLServer count, other statements are
+    ''' right side is a call of GetDatabases_SQLServer count, other statements are
     ''' ignored, and the last match wins.
     ''' </summary>
     Private Sub FonctionForm_OnParseCodeButtonClick(sender As CodeDom.CodeCompileUnit, e As System.EventArgs) Handles Me.OnParseCodeButtonClick
@@ -88,9 +89,9 @@ Public Class Liste_Base_de_Donnees_SQL_Server_Form
             If sender.Namespaces.Count > 0 Then
                 For Each statement As CodeDom.CodeStatement In CType(sender.Namespaces.Item(0).Types(0).Members(0), CodeDom.CodeMemberMethod).Statements
                     If TypeOf statement Is CodeDom.CodeAssignStatement Then
-                        If TypeOf CType(statement, CodeDom.CodeAssignStatement).Right Is CodeDom.CodePropertyReferenceExpression Then
-                            Dim temp As CodeDom.CodePropertyReferenceExpression = CType(statement, CodeDom.CodeAssignStatement).Right
-                            If temp.PropertyName = "GetDatabases_SQLServer" Then
+                        If TypeOf CType(statement, CodeDom.CodeAssignStatement).Right Is CodeDom.CodeMethodInvokeExpression Then
+                            Dim temp As CodeDom.CodeMethodInvokeExpression = CType(statement, CodeDom.CodeAssignStatement).Right
+                            If temp.Method.MethodName = "GetDatabases_SQLServer" Then
                                 If TypeOf CType(statement, CodeDom.CodeAssignStatement).Left Is CodeDom.CodeVariableReferenceExpression Then
                                     Boutons_ComboBox.SetSelectedVariableName(CType(CType(statement, CodeDom.CodeAssignStatement).Left, CodeDom.CodeVariableReferenceExpression).VariableName)
                                 End If

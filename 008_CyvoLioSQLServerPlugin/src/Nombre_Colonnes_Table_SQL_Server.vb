@@ -78,7 +78,7 @@ Public Class Nombre_Colonnes_Table_SQL_Server
         Using form As New Nombre_Colonnes_Table_SQL_Server_Form
             form.Tools = Tools
 
-            If form.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If form.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = form.CodeEditor_Used
                 ' The editor text is always wrapped, even when the custom editor is unused;
                 ' GetVBCode returns it only when UseCustomVBCode is True.
@@ -118,7 +118,7 @@ Public Class Nombre_Colonnes_Table_SQL_Server
             sw.Close()
             form.CodeEditor_Text = sw.ToString()
 
-            If form.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If form.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = form.CodeEditor_Used
                 CustomVBCode = New CodeSnippetStatement(form.CodeEditor_Text)
                 Param1 = form.Param1

@@ -21,6 +21,7 @@ Public Partial Class Nombre_Elements_Table_SQL_Server_Form
 
         '// Fichier d'aide
         Me.Help_File = Variables.RM.GetString("Help_File")
+        Me.ParseCode_Button_Visible = True
 
         '// Outils
         ActionTextBox1.Tools = Tools
@@ -52,12 +53,12 @@ Public Partial Class Nombre_Elements_Table_SQL_Server_Form
         Param1 = Boutons_ComboBox.GetSelectedVariableName
         Param2 = ActionTextBox1.Text
 
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 
     Private Sub FonctionForm_OnCancelButtonClicked(sender As Object, e As EventArgs) Handles Me.OnCancelButtonClicked
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

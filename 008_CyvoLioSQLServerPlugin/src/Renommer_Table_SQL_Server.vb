@@ -44,7 +44,7 @@ Public Class Renommer_Table_SQL_Server
 
         Using Form As New Renommer_Table_SQL_Server_Form
             Form.Tools = Tools
-            If Form.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If Form.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = Form.CodeEditor_Used
                 ' The editor text is stored even when the editor was not used; GetVBCode only
                 ' returns it while UseCustomVBCode is True.
@@ -77,7 +77,7 @@ Public Class Renommer_Table_SQL_Server
             stringWriter.Close()
             Form.CodeEditor_Text = stringWriter.ToString()
 
-            If Form.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If Form.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = Form.CodeEditor_Used
                 CustomVBCode = New System.CodeDom.CodeSnippetStatement(Form.CodeEditor_Text)
                 Param1 = Form.Param1
@@ -118,7 +118,7 @@ Public Class Renommer_Table_SQL_Server
 
         ' Any other error type reaches the end of the function and returns False, the Boolean
         ' default.
-        If errorToResole.Type = Erreur.ErrorType.Erreur Then
+        If errorToResole.Type = Erreur.ErrorType.Compilation Then
             ' BC30311 is only explained, not fixed, so False is returned.
             If errorToResole.ErrorNumber = "BC30311" Then
                 errorToResole.ErrorExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30311"), Param1)
