@@ -137,7 +137,7 @@ namespace CyvoLio.AccessPlugin
 			Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
 			Variables.RM = new ResourceManager("CyvoLio.AccessPlugin.Nombre_Colonnes_Table_Access", typeof(Nombre_Colonnes_Table_Access).Assembly);
 
-			if (errorToResole.Type == Erreur.ErrorType.ERREUR_COMPILATION)
+			if (errorToResole.Type == Erreur.ErrorType.Compilation)
 			{
 				if (errorToResole.ErrorNumber == "BC30311")
 				{

@@ -72,7 +72,7 @@ namespace CyvoLio.AccessPlugin
 			Boutons_ComboBox.FormattingEnabled = true;
 			Boutons_ComboBox.Name = "Boutons_ComboBox";
 			Boutons_ComboBox.Tools = null;
-			Boutons_ComboBox.VariablesToShow = VariablesComboBox.VariableType.TABLEAU_2D;
+			Boutons_ComboBox.VariablesToShow = VariablesComboBox.VariableType.Array;
 			// 
 			// Label1
 			// 
