@@ -12,7 +12,6 @@ Public Class Creer_Base_de_Donnees_SQL_Server_Form : Inherits ActionForm
 
             .Title = RM.GetString("DisplayName")
             .Help_File = RM.GetString("Help_File")
-            .ParseCode_Button_Visible = True
 
             'Configuration du Textbox
             .ActionTextBox1.Tools = .Tools

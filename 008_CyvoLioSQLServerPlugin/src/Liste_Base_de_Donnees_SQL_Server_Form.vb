@@ -30,7 +30,6 @@ Public Class Liste_Base_de_Donnees_SQL_Server_Form
             .CancelButtonText = Variables.RM.GetString("CancelButtonText")
             .Title = Variables.RM.GetString("DisplayName")
             .Help_File = Variables.RM.GetString("Help_File")
-            .ParseCode_Button_Visible = True
 
             .Boutons_ComboBox.Tools = .Tools
             .Boutons_ComboBox.SetSelectedVariableName(.Param1)

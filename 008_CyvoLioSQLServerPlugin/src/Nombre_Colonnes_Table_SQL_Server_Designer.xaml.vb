@@ -25,7 +25,7 @@ Class Nombre_Colonnes_Table_SQL_Server_Designer
         End If
     End Sub
 
-    Private Sub ActivityDesigner_Loaded(sender As Object, e As System.Windows.RoutedEventArgs)
+    Private Sub ActivityDesigner_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded
 
         '//Se produit lorsque le contrôle a été chargé et est prêt à afficher dans la application
 

@@ -21,7 +21,6 @@ Public Partial Class Nombre_Elements_Table_SQL_Server_Form
 
         '// Fichier d'aide
         Me.Help_File = Variables.RM.GetString("Help_File")
-        Me.ParseCode_Button_Visible = True
 
         '// Outils
         ActionTextBox1.Tools = Tools
