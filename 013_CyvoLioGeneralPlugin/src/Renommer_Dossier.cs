@@ -109,7 +109,7 @@ namespace CyvoLio.GeneralPlugin
 
             if (fromFunction == true)
             {
-                if (this.Tools.GetCurrentProjectType() == Projet.Types.Basics_Programmation)
+                if (this.Tools.GetCurrentProjectType() == Projet.Types.Class)
                 {
                     return new System.CodeDom.CodeMethodInvokeExpression(new System.CodeDom.CodeTypeReferenceExpression("_computer.FileSystem"), "RenameDirectory", new System.CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(this.Param1, true, true)), new System.CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(this.Param2, true, true)));
                 }
@@ -132,7 +132,7 @@ namespace CyvoLio.GeneralPlugin
             System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Renommer_Dossier", typeof(CyvoLio.GeneralPlugin.Renommer_Dossier).Assembly);
 
-            if (errorToResole.Type == Erreur.ErrorType.Erreur_VB)
+            if (errorToResole.Type == Erreur.ErrorType.Compilation)
             {
                 if (errorToResole.ErrorNumber == "BC30452")
                 {

@@ -140,7 +140,7 @@ namespace CyvoLio.GeneralPlugin
         {
             Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Sous_Chaine_Texte", base.GetType().Assembly);
-            if (errorToResole.Type == Erreur.ErrorType.VbCompilerError)
+            if (errorToResole.Type == Erreur.ErrorType.Compilation)
             {
                 // Every code other than BC30518 is handled inside this branch. BC30518 falls
                 // through to the repair below it.

@@ -5,7 +5,6 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Threading;
 using System.Resources;
-using CyvoLio.SZC;
 using Microsoft.VisualBasic;
 using System.Security;
 using System.CodeDom;

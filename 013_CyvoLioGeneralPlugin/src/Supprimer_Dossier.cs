@@ -148,7 +148,7 @@ namespace CyvoLio.GeneralPlugin
 
                     // As in the rename action, class projects call through "_computer" rather than
                     // My.Computer.
-                    if (Tools.GetCurrentProjectType() == Projet.Types.Classes)
+                    if (Tools.GetCurrentProjectType() == Projet.Types.Class)
                     {
                         return new CodeMethodInvokeExpression(new CodeTypeReferenceExpression("_computer.FileSystem"), "DeleteDirectory", new CodeSnippetExpression(Tools.TransformKeyVariables(Param1, true, true)), new CodeSnippetExpression(f_OnlyError), new CodeSnippetExpression(f_Recycle));
                     }
@@ -180,7 +180,7 @@ namespace CyvoLio.GeneralPlugin
             System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Supprimer_Dossier", typeof(Supprimer_Dossier).Assembly);
 
-            if (errorToResole.Type == Erreur.ErrorType.Error)
+            if (errorToResole.Type == Erreur.ErrorType.Compilation)
             {
                 if (errorToResole.ErrorNumber == "BC30452")
                 {

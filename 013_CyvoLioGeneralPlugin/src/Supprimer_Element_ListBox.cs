@@ -129,7 +129,7 @@ namespace CyvoLio.GeneralPlugin {
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Supprimer_Element_ListBox", typeof(Supprimer_Element_ListBox).Assembly);
 
             bool tBoolean = false;
-            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.ERROR) {
+            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation) {
                 // BC30456 is the VB "member not found" error, most likely when the chosen list box
                 // has been renamed or removed; the explanation quotes Param1.
                 if (errorToResole.ErrorNumber == "BC30456") {

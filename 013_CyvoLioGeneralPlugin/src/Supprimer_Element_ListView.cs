@@ -158,7 +158,7 @@ namespace CyvoLio.GeneralPlugin
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Supprimer_Element_ListView", typeof(Supprimer_Element_ListView).Assembly);
 
             // Check if is an error and not a warning
-            if (errorToResole.Type == Erreur.ErrorType.Error)
+            if (errorToResole.Type == Erreur.ErrorType.Compilation)
             {
                 // BC30456 is the VB "member not found" error. Here it most likely means the
                 // ListView named in Param1 no longer exists, so the message is built with Param1.

@@ -17,7 +17,6 @@ using System.Activities.Presentation.View;
 using System.IO;
 using System.Windows.Forms;
 using CyvoLio.Plugins4;
-using CyvoLio.SZVB.AdminTools;
 using CyvoLio.SZVB.Projet;
 using CyvoLio.SZVB;
 using System.Activities.Presentation;
@@ -173,7 +172,7 @@ namespace CyvoLio.GeneralPlugin
             bool a = default(bool);
             System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new System.Resources.ResourceManager(GetType().FullName, this.GetType().Assembly);
-            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Erreur) //Error
+            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation) //Error
             {
                 if (errorToResole.ErrorNumber == "BC30518")
                 {

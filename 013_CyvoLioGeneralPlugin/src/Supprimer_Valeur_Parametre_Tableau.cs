@@ -129,7 +129,7 @@ namespace CyvoLio.GeneralPlugin
             System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
             Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Supprimer_Valeur_Parametre_Tableau", typeof(Supprimer_Valeur_Parametre_Tableau).Assembly);
 
-            if (errorToResole.Type == Erreur.ErrorType.Code)
+            if (errorToResole.Type == Erreur.ErrorType.Compilation)
             {
                 if (Operators.CompareString(errorToResole.ErrorNumber, "BC30451", false) == 0)
                 {
