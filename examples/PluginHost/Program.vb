@@ -15,7 +15,7 @@ Imports Microsoft.CodeAnalysis.VisualBasic
 ''' action generates; with --error it hands the action a compiler error of that number.
 ''' </summary>
 Public Module Program
-    Const Usage As String = "PluginHost <plugin.dll> [<ActionClass> [--project DIR] [--document FORM] [--var NAME]... [--array NAME]... [--setting NAME]... [--param N=VALUE]... [--modify] [--error BCnnnnn]]"
+    Const Usage As String = "PluginHost <plugin.dll> [<ActionClass> [--project DIR] [--document FORM] [--var NAME]... [--array NAME]... [--setting NAME[()]]... [--param N=VALUE]... [--modify] [--error BCnnnnn]]"
 
     <STAThread()>
     Function Main(ByVal args As String()) As Integer
@@ -69,7 +69,7 @@ Public Module Program
             projet.Variables.Add(New Variable(name, True))
         Next
         For Each name As String In OptionValues(options, "--setting")
-            projet.Parametres.Add(New Parametre(name, False, Nothing))
+            projet.Parametres.Add(New Parametre(name.TrimEnd("("c, ")"c), name.EndsWith("()"), Nothing))
         Next
         Dim tools As New Tools(projet, document)
         Dim action As CyvoLio.Plugins4.Action = CType(Activator.CreateInstance(actionType), CyvoLio.Plugins4.Action)
