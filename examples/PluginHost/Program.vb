@@ -138,13 +138,14 @@ Public Module Program
 
     ''' <summary>
     ''' The VB compiler's message of that number for the action's code, compiled in a module that
-    ''' declares the project's variables: the message names what it is about between quotes. Empty
-    ''' when the compiler gives no such error.
+    ''' declares the project's variables, beside My.Settings holding its settings: the message names
+    ''' what it is about between quotes. Empty when the compiler gives no such error.
     ''' </summary>
     Function CompilerMessage(ByVal number As String, ByVal code As String, ByVal inFunction As Boolean, ByVal projet As Projet) As String
         Dim declarations As String = String.Concat(projet.Variables.Select(Function(v) "Dim " & v.Name & If(v.Array, "() As Object", " As Object") & vbLf))
         Dim body As String = If(inFunction, "Sub Run()" & vbLf & code & vbLf & "End Sub", code)
-        Dim tree As SyntaxTree = VisualBasicSyntaxTree.ParseText("Module Program" & vbLf & declarations & body & vbLf & "End Module")
+        Dim settings As String = String.Concat(projet.Parametres.Select(Function(p) "Public " & p.Name & " As Object" & vbLf))
+        Dim tree As SyntaxTree = VisualBasicSyntaxTree.ParseText("Module Program" & vbLf & declarations & body & vbLf & "End Module" & If(settings = "", "", vbLf & "Namespace My" & vbLf & "Module Settings" & vbLf & settings & "End Module" & vbLf & "End Namespace"))
         Dim references As MetadataReference() = {MetadataReference.CreateFromFile(GetType(Object).Assembly.Location), MetadataReference.CreateFromFile(GetType(Microsoft.VisualBasic.Constants).Assembly.Location)}
         Dim compilation As VisualBasicCompilation = VisualBasicCompilation.Create("Generated", {tree}, references, New VisualBasicCompilationOptions(OutputKind.DynamicallyLinkedLibrary))
         Dim diagnostic As Diagnostic = compilation.GetDiagnostics().FirstOrDefault(Function(d) d.Id = number)
