@@ -198,14 +198,14 @@ namespace CyvoLio.GeneralPlugin
                     }
                     if (Operators.CompareString(errorToResole.ErrorNumber, "BC30311", false) == 0)
                     {
-                        // Param5 fills the {0} placeholder of the explanation text.
-                        errorToResole.ErrorExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), new object[] { this.Param5 });
+                        // Param1, the variable that gets the result, fills the {0} placeholder of the explanation text.
+                        errorToResole.ErrorExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), new object[] { this.Param1 });
                         errorToResole.ErrorSolutionExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30311"), new object[0]);
                         return false;
                     }
                     if (Operators.CompareString(errorToResole.ErrorNumber, "BC30451", false) == 0)
                     {
-                        errorToResole.ErrorExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30451"), new object[] { this.Param5 });
+                        errorToResole.ErrorExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30451"), new object[] { this.Param1 });
                         errorToResole.ErrorSolutionExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30451"), new object[0]);
                         return false;
                     }

@@ -230,14 +230,14 @@ namespace CyvoLio.GeneralPlugin
                 //Erreur BC30311 : Object Conversion
                 else if (errorToResole.ErrorNumber == "BC30311")
                 {
-                    errorToResole.ErrorExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), this.Param5);
+                    errorToResole.ErrorExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), this.Param1);
                     errorToResole.ErrorSolutionExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30311"));
                     return false;
                 }
                 //Erreur BC30451
                 else if (errorToResole.ErrorNumber == "BC30451")
                 {
-                    errorToResole.ErrorExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30451"), this.Param5);
+                    errorToResole.ErrorExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30451"), this.Param1);
                     errorToResole.ErrorSolutionExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30451"));
                     return false;
                 }
