@@ -17,7 +17,6 @@ using System.Activities.Presentation.View;
 using System.IO;
 using System.Windows.Forms;
 using CyvoLio.Plugins4;
-using CyvoLio.SZVB.AdminTools;
 using CyvoLio.SZVB.Projet;
 using CyvoLio.SZVB;
 using System.Activities.Presentation;
@@ -173,7 +172,7 @@ namespace CyvoLio.GeneralPlugin
             bool a = default(bool);
             System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new System.Resources.ResourceManager(GetType().FullName, this.GetType().Assembly);
-            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Erreur) //Error
+            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation) //Error
             {
                 if (errorToResole.ErrorNumber == "BC30518")
                 {
@@ -231,14 +230,14 @@ namespace CyvoLio.GeneralPlugin
                 //Erreur BC30311 : Object Conversion
                 else if (errorToResole.ErrorNumber == "BC30311")
                 {
-                    errorToResole.ErrorExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), this.Param5);
+                    errorToResole.ErrorExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), this.Param1);
                     errorToResole.ErrorSolutionExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30311"));
                     return false;
                 }
                 //Erreur BC30451
                 else if (errorToResole.ErrorNumber == "BC30451")
                 {
-                    errorToResole.ErrorExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30451"), this.Param5);
+                    errorToResole.ErrorExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30451"), this.Param1);
                     errorToResole.ErrorSolutionExplain = String.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30451"));
                     return false;
                 }
