@@ -100,7 +100,7 @@ public class Definir_Titre_Console : CyvoLio.Plugins4.Action
     Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
     Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Definir_Titre_Console", typeof(Definir_Titre_Console).Assembly);
     
-    if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.ERROR)
+    if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation)
         {
         if (errorToResole.ErrorNumber == "BC30518")                              // L'expression n'a pas de valeur
             {

@@ -102,7 +102,7 @@ public class Demander_Ecrire_Console : CyvoLio.Plugins4.Action
     Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
     Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Demander_Ecrire_Console", typeof(Demander_Ecrire_Console).Assembly);
     
-    if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.ERROR)
+    if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation)
         {
         if (errorToResole.ErrorNumber == "BC30311") // // Type incompatible                 
             {

@@ -125,7 +125,7 @@ namespace CyvoLio.GeneralPlugin
         {
             System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Determiner_Fenetre_Ouverte", typeof(Determiner_Fenetre_Ouverte).Assembly);
-            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.VBError)
+            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation)
             {
                 if (errorToResole.ErrorNumber == "BC30456")
                 {

@@ -169,7 +169,7 @@ namespace CyvoLio.GeneralPlugin
 
             Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Determiner_Valeur_Existe_Variable_Tableau", System.Reflection.Assembly.GetExecutingAssembly());
 
-            if (errorToResole.Type == Erreur.ErrorType.ERROR)
+            if (errorToResole.Type == Erreur.ErrorType.Compilation)
             {
 
                 if ((Operators.CompareString(errorToResole.ErrorNumber, "BC30451", false) == 0))

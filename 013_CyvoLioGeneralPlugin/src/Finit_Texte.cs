@@ -23,7 +23,7 @@ namespace CyvoLio.GeneralPlugin {
             CompatibleClass = false;
             CompatibleFonctions = true;
             FileHelp = Variables.RM.GetString("Help_File");
-            TargetCompatibility = Compatibility.Both;
+            TargetCompatibility = Compatibility.All;
             Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
             Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
             Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression1"));
@@ -94,7 +94,7 @@ namespace CyvoLio.GeneralPlugin {
         public override bool ResolveError(CyvoLio.SZVB.Projet.Erreur errorToResole, EventArgs e) {
             global::System.Threading.Thread.CurrentThread.CurrentUICulture = Plugins4.Other.CurrentCulture;
             Variables.RM = new global::System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Finit_Texte", typeof(Finit_Texte).Assembly);
-            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Contexte) {
+            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation) {
                 if (Operators.CompareString(errorToResole.ErrorNumber, "BC30518", false) == 0) {
                     if (Operators.CompareString(Param2, null, false) == 0) {
                         Param2 = " ";

@@ -23,7 +23,7 @@ namespace CyvoLio.GeneralPlugin
             CompatibleClass = false;
             CompatibleFonctions = true;
             FileHelp = Variables.RM.GetString("Help_File");
-            TargetCompatibility = CyvoLio.Plugins4.Action.Compatibility.ALL;
+            TargetCompatibility = CyvoLio.Plugins4.Action.Compatibility.All;
             Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
             Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
             Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression1"));
@@ -131,7 +131,7 @@ namespace CyvoLio.GeneralPlugin
 
             System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
             Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Modifier_Propriete_Contrôle", typeof(Modifier_Propriete_Contrôle).Assembly);
-            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.VBNetError)
+            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation)
             {
                 if (errorToResole.ErrorNumber == "BC30311")
                 {

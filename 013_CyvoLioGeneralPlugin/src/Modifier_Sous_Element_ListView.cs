@@ -133,7 +133,7 @@ namespace CyvoLio.GeneralPlugin
         {
             Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Modifier_Sous_Element_ListView", typeof(Modifier_Sous_Element_ListView).Assembly);
-            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.@interface)
+            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation)
             {
                 // BC30456 is the only error code given an explanation here. Param1 fills the
                 // message, and false is returned so the error stays open for the user.
