@@ -126,12 +126,12 @@ namespace CyvoLio.GeneralPlugin {
                     errorToResole.ErrorSolutionExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30452"));
                     return true;
                 } else if (Operators.CompareString(errorToResole.ErrorNumber, "BC30311", false) == 0) {
-                    errorToResole.ErrorExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), Param5);
+                    errorToResole.ErrorExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), Param1);
                     errorToResole.ErrorSolutionExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30311"));
                     return false;
                 } else if (Operators.CompareString(errorToResole.ErrorNumber, "BC30451", false) == 0) {
                     errorToResole.ErrorExplain = string.Format(CultureInfo.InvariantCulture
-                        , Variables.RM.GetString("Error_Explain_BC30451"), Param5);
+                        , Variables.RM.GetString("Error_Explain_BC30451"), Param1);
                     errorToResole.ErrorSolutionExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30451"));
                     return false;
                 }
