@@ -11,8 +11,6 @@ namespace CyvoLio.GeneralPlugin
 [Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
 public class Modifier_Sous_Element_ListView_Form : ActionForm
 {
-    private System.ComponentModel.IContainer components;
-
     public Modifier_Sous_Element_ListView_Form() : base()
     {
 
@@ -25,23 +23,6 @@ public class Modifier_Sous_Element_ListView_Form : ActionForm
         OnRefreshCodeButtonClick += FonctionForm_OnRefreshCodeButtonClick;
         OnParseCodeButtonClick += FonctionForm_OnParseCodeButtonClick;
         Load += FonctionForm_Load;
-    }
-
-    // Form remplace la méthode Dispose pour nettoyer la liste des composants.
-    [System.Diagnostics.DebuggerNonUserCode()]
-    protected override void Dispose(bool disposing)
-    {
-        try
-        {
-            if (disposing && components != null)
-            {
-                components.Dispose();
-            }
-        }
-        finally
-        {
-            base.Dispose(disposing);
-        }
     }
 
     // REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
