@@ -23,7 +23,7 @@ namespace CyvoLio.GeneralPlugin {
             CompatibleClass = false;
             CompatibleFonctions = true;
             FileHelp = Variables.RM.GetString("Help_File");
-            TargetCompatibility = Compatibility.Both;
+            TargetCompatibility = Compatibility.All;
             Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
             Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
             Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression1"));
@@ -94,7 +94,7 @@ namespace CyvoLio.GeneralPlugin {
         public override bool ResolveError(CyvoLio.SZVB.Projet.Erreur errorToResole, EventArgs e) {
             global::System.Threading.Thread.CurrentThread.CurrentUICulture = Plugins4.Other.CurrentCulture;
             Variables.RM = new global::System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Finit_Texte", typeof(Finit_Texte).Assembly);
-            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Contexte) {
+            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation) {
                 if (Operators.CompareString(errorToResole.ErrorNumber, "BC30518", false) == 0) {
                     if (Operators.CompareString(Param2, null, false) == 0) {
                         Param2 = " ";
@@ -126,12 +126,12 @@ namespace CyvoLio.GeneralPlugin {
                     errorToResole.ErrorSolutionExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30452"));
                     return true;
                 } else if (Operators.CompareString(errorToResole.ErrorNumber, "BC30311", false) == 0) {
-                    errorToResole.ErrorExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), Param5);
+                    errorToResole.ErrorExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), Param1);
                     errorToResole.ErrorSolutionExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30311"));
                     return false;
                 } else if (Operators.CompareString(errorToResole.ErrorNumber, "BC30451", false) == 0) {
                     errorToResole.ErrorExplain = string.Format(CultureInfo.InvariantCulture
-                        , Variables.RM.GetString("Error_Explain_BC30451"), Param5);
+                        , Variables.RM.GetString("Error_Explain_BC30451"), Param1);
                     errorToResole.ErrorSolutionExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30451"));
                     return false;
                 }
