@@ -249,7 +249,6 @@ Namespace VBNetParser.Visitors
 
         Private Shared ReadOnly Operators As New Dictionary(Of SyntaxKind, CodeBinaryOperatorType) From {
             {SyntaxKind.AddExpression, CodeBinaryOperatorType.Add},
-            {SyntaxKind.ConcatenateExpression, CodeBinaryOperatorType.Add},
             {SyntaxKind.SubtractExpression, CodeBinaryOperatorType.Subtract},
             {SyntaxKind.MultiplyExpression, CodeBinaryOperatorType.Multiply},
             {SyntaxKind.DivideExpression, CodeBinaryOperatorType.Divide},
