@@ -154,7 +154,7 @@ namespace CyvoLio.GeneralPlugin
             // Only compiler error BC30456 gets an explanation here, filled in with the Param1
             // name. Every path returns false, so the error is never reported as resolved by this
             // action.
-            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilator)
+            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation)
             {
                 if ((errorToResole.ErrorNumber ?? "") == "BC30456")
                 {

@@ -1,4 +1,3 @@
-using CyvoLio.Plugins4.Other;
 using CyvoLio.SZVB.Projet;
 
 namespace CyvoLio.GeneralPlugin
@@ -150,7 +149,7 @@ namespace CyvoLio.GeneralPlugin
             System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
             GeneralPlugin.Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Ajouter_Element_DataGridView", System.Reflection.Assembly.GetExecutingAssembly());
 
-            if (errorToResole.Type == Erreur.ErrorType.Compiler)
+            if (errorToResole.Type == Erreur.ErrorType.Compilation)
             {
                 if (errorToResole.ErrorNumber == "BC30456") // La propriété 'NomDeVariable' n'est pas déclarée. Elle peut être inaccessible en raison de son niveau de protection.
                 {

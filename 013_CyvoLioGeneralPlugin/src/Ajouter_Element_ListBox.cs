@@ -167,7 +167,7 @@ public class Ajouter_Element_ListBox : global::CyvoLio.Plugins4.Action
     {
         global::System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
         Variables.RM = new global::System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Ajouter_Element_ListBox", typeof(CyvoLio.GeneralPlugin.Ajouter_Element_ListBox).Assembly);
-        if (errorToResole.Type == global::CyvoLio.SZVB.Projet.Erreur.ErrorType.Erreur)
+        if (errorToResole.Type == global::CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation)
         {
             if (Operators.CompareString(errorToResole.ErrorNumber, "BC30456", false) == 0)
             {

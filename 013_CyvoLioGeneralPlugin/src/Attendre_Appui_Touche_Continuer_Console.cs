@@ -118,7 +118,7 @@ namespace CyvoLio.GeneralPlugin
             Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Attendre_Appui_Touche_Continuer_Console", typeof(Attendre_Appui_Touche_Continuer_Console).Assembly);
             bool flag;
-            if (errorToResole.Type == Erreur.ErrorType.Error)
+            if (errorToResole.Type == Erreur.ErrorType.Compilation)
             {
                 if (Operators.CompareString(errorToResole.ErrorNumber, "BC30518", false) == 0)
                 {

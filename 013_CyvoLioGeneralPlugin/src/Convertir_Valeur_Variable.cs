@@ -31,7 +31,7 @@ namespace CyvoLio.GeneralPlugin
             MyIniFonction.CompatibleClass = false;
             MyIniFonction.CompatibleFonctions = true;
             MyIniFonction.FileHelp = Variables.RM.GetString("Help_File");
-            MyIniFonction.TargetCompatibility = CyvoLio.Plugins4.Action.Compatibility.x32_x64;
+            MyIniFonction.TargetCompatibility = CyvoLio.Plugins4.Action.Compatibility.All;
             // Three resource strings are added as voice-recognition words for this action.
             MyIniFonction.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
             MyIniFonction.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));

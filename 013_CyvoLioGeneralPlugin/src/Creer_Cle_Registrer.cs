@@ -2,7 +2,6 @@ using System;
 using System.Linq;
 using System.Text;
 using CyvoLio.SZVB.Projet;
-using CyvoLio.SZC.IntegratedScript.Basic;
 using System.Globalization;
 using System.Resources;
 using CyvoLio.GeneralPlugin.My.Resources;
@@ -111,10 +110,10 @@ namespace CyvoLio.GeneralPlugin
             }
             if (fromFunction)
             {
-                // WPF projects reach the registry through the _computer field rather than
+                // Class projects reach the registry through the _computer field rather than
                 // My.Computer, so the receiver text depends on the project type; Param2 is joined
                 // in as the hive member name.
-                if (Tools.GetCurrentProjectType() == CyvoLio.SZVB.Projet.Projet.Types.WPF)
+                if (Tools.GetCurrentProjectType() == CyvoLio.SZVB.Projet.Projet.Types.Class)
                 {
                     // Param1 is passed through TransformKeyVariables and inserted as a raw
                     // snippet, so variable markers in the key path become VB expressions in the

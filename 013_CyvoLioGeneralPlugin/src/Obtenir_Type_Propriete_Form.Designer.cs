@@ -74,7 +74,7 @@ namespace CyvoLio.GeneralPlugin
             Var2_ComboBox.FormattingEnabled = true;
             Var2_ComboBox.Name = "Var2_ComboBox";
             Var2_ComboBox.Tools = null;
-            Var2_ComboBox.VariablesToShow = VariablesComboBox.VariableType.StringVariablesOnly;
+            Var2_ComboBox.VariablesToShow = VariablesComboBox.VariableType.Variables;
             // 
             // Label5
             // 
