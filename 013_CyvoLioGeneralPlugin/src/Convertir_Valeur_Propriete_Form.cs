@@ -84,7 +84,7 @@ namespace CyvoLio.GeneralPlugin
                     continue;
 
                 this.TextBox1.Text = ((CodePropertyReferenceExpression)cast.Expression).PropertyName;
-                this.TextBox2.Text = cast.TargetType.BaseType;
+                this.TextBox2.Text = Convertir_Valeur_Variable_Form.TypeName(cast.TargetType.BaseType);
                 this.ComboBox1.SetSelectedVariableName(((CodeVariableReferenceExpression)assign.Left).VariableName);
             }
         }

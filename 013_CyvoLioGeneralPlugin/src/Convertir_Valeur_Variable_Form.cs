@@ -85,9 +85,24 @@ namespace CyvoLio.GeneralPlugin
                     continue;
 
                 this.ComboBox1.SetSelectedVariableName(((CodeVariableReferenceExpression)cast.Expression).VariableName);
-                this.TextBox1.Text = cast.TargetType.BaseType;
+                this.TextBox1.Text = TypeName(cast.TargetType.BaseType);
                 this.ComboBox2.SetSelectedVariableName(((CodeVariableReferenceExpression)assign.Left).VariableName);
             }
+        }
+
+        /// <summary>
+        /// Le code VB nomme les types de base par leur mot-clé (Integer) ; l'action attend le nom
+        /// .NET du type (System.Int32), que le générateur de code VB écrit Integer.
+        /// </summary>
+        internal static string TypeName(string name)
+        {
+            CodeDomProvider provider = CodeDomProvider.CreateProvider("VB");
+            foreach (Type type in new[] { typeof(bool), typeof(byte), typeof(char), typeof(DateTime), typeof(decimal), typeof(double), typeof(short), typeof(int), typeof(long), typeof(object), typeof(sbyte), typeof(float), typeof(string), typeof(ushort), typeof(uint), typeof(ulong) })
+            {
+                if (string.Equals(provider.GetTypeOutput(new CodeTypeReference(type)), name, StringComparison.OrdinalIgnoreCase))
+                    return type.FullName;
+            }
+            return name;
         }
     }
 }
