@@ -1,5 +1,6 @@
 using System;
 using System.CodeDom;
+using System.Collections.Generic;
 using System.CodeDom.Compiler;
 using System.IO;
 using System.Text.RegularExpressions;
@@ -109,12 +110,12 @@ namespace CyvoLio.GeneralPlugin
                 // Les éléments entre accolades, séparés par les virgules qui ne sont pas dans un texte
                 string array = ((CodeSnippetExpression)add.Parameters[0]).Value;
                 int start = array.IndexOf('{') + 1;
-                string values = "";
+                List<string> values = new List<string>();
                 foreach (Match value in Regex.Matches(array.Substring(start, Math.Max(array.LastIndexOf('}') - start, 0)), "(\"(?:[^\"]|\"\")*\"|[^,\"])+"))
                 {
-                    values += this.Tools.ReverseKeyVariable(value.Value.Trim()) + Environment.NewLine;
+                    values.Add(this.Tools.ReverseKeyVariable(value.Value.Trim()));
                 }
-                this.ActionTextBox1.Text = values.TrimEnd('\r', '\n');
+                this.ActionTextBox1.Text = string.Join(Environment.NewLine, values);
             }
         }
     }
