@@ -4,7 +4,6 @@ Public Class Issue7RowsElevenToNineteenTests
     Private Shared ReadOnly Project As String = ProjectFolder(
         "Form1.Designer.vb", "Partial Class Form1" & vbLf & "Inherits System.Windows.Forms.Form" & vbLf & "Friend WithEvents Button1 As System.Windows.Forms.Button" & vbLf & "Friend WithEvents ListView1 As System.Windows.Forms.ListView" & vbLf & "End Class" & vbLf,
         "Form2.vb", "Public Class Form2" & vbLf & "Inherits System.Windows.Forms.Form" & vbLf & "Friend WithEvents Label1 As System.Windows.Forms.Label" & vbLf & "End Class" & vbLf)
-    Private Const WaitsForDeclarerPropriete As String = "Modifier_Propriete_Propriete builds once Declarer_Propriete (row 10, the other half of issue 7) is in the build"
 
     Private Shared Function Run(ByVal action As String, ByVal params As String, ByVal ParamArray options As String()) As String
         Dim paramOptions As IEnumerable(Of String) = params.Split({"|"c}, StringSplitOptions.RemoveEmptyEntries).SelectMany(Function(p) {"--param", p})
@@ -28,7 +27,7 @@ Public Class Issue7RowsElevenToNineteenTests
     <InlineData("Modifier_Propriete_Contrôle", "ComboBox1=Me|ComboBox2=Text (type : System.String)|TextBox1=""Titre""", "", "Me.Text = ""Titre""", "Text>Tag", "ComboBox2=Tag (type : System.Object)")>
     <InlineData("Modifier_Propriete_Contrôle", "ComboBox1=Form2.Label1|ComboBox2=Text (type : System.String)|TextBox1=""OK""", "", "Variables.Form2.Label1.Text = ""OK""", "OK>Fin", "TextBox1=""Fin""")>
     <InlineData("Modifier_Sous_Element_ListView", "Boutons_ComboBox=Item|ActionTextBox2=2|ActionTextBox1=Total %(VARIABLE=Titre)%", "", "Item.SubItems(2).Text = ""Total "" & Titre", "Titre>Autre", "ActionTextBox1=Total %(VARIABLE=Autre)%")>
-    <InlineData("Modifier_Propriete_Propriete", "", "1=Bouton|2=System.Windows.Forms.Button|3=Text (type : System.String)|5=""OK""", "CType(Me.Bouton,System.Windows.Forms.Button).Text = ""OK""", "Text>Tag", "ComboBox3=Tag (type : System.Object)", Skip:=WaitsForDeclarerPropriete)>
+    <InlineData("Modifier_Propriete_Propriete", "", "1=Bouton|2=System.Windows.Forms.Button|3=Text (type : System.String)|5=""OK""", "CType(Me.Bouton,System.Windows.Forms.Button).Text = ""OK""", "Text>Tag", "ComboBox3=Tag (type : System.Object)")>
     Public Sub TheDialogPrintsItsCodeAndReadsItBack(ByVal action As String, ByVal fields As String, ByVal params As String, ByVal code As String, ByVal edit As String, ByVal parsed As String)
         Dim edited As String = code.Replace(edit.Split(">"c)(0), edit.Split(">"c)(1))
         Dim output As String = Answer(Function() Run(action, params, If(params = "", New String() {}, {"--modify"})),
