@@ -101,7 +101,12 @@ Public Module Program
 
         For Each number As String In OptionValues(options, "--error")
             Dim erreur As New Erreur(Erreur.ErrorType.Compilation, number, CompilerMessage(number, code, action.CompatibleFonctions, projet))
-            Console.WriteLine("ResolveError " & number & ": " & action.ResolveError(erreur, EventArgs.Empty))
+            Try
+                Console.WriteLine("ResolveError " & number & ": " & action.ResolveError(erreur, EventArgs.Empty))
+            Catch ex As Exception
+                ' The compiler gave no such error: an action that reads the name from its text fails.
+                Console.WriteLine("ResolveError " & number & ": " & ex.GetType().Name & ": " & ex.Message)
+            End Try
             Console.WriteLine("ErrorExplain: " & erreur.ErrorExplain)
             Console.WriteLine("ErrorSolutionExplain: " & erreur.ErrorSolutionExplain)
             Console.WriteLine("Variables: " & String.Join(", ", projet.Variables.Select(Function(v) v.Name & If(v.Array, "()", ""))))
@@ -145,9 +150,12 @@ Public Module Program
         Dim declarations As String = String.Concat(projet.Variables.Select(Function(v) "Dim " & v.Name & If(v.Array, "() As Object", " As Object") & vbLf))
         Dim body As String = If(inFunction, "Sub Run()" & vbLf & code & vbLf & "End Sub", code)
         Dim settings As String = String.Concat(projet.Parametres.Select(Function(p) "Public " & p.Name & " As Object" & vbLf))
-        Dim tree As SyntaxTree = VisualBasicSyntaxTree.ParseText("Module Program" & vbLf & declarations & body & vbLf & "End Module" & If(settings = "", "", vbLf & "Namespace My" & vbLf & "Module Settings" & vbLf & settings & "End Module" & vbLf & "End Namespace"))
-        Dim references As MetadataReference() = {MetadataReference.CreateFromFile(GetType(Object).Assembly.Location), MetadataReference.CreateFromFile(GetType(Microsoft.VisualBasic.Constants).Assembly.Location)}
-        Dim compilation As VisualBasicCompilation = VisualBasicCompilation.Create("Generated", {tree}, references, New VisualBasicCompilationOptions(OutputKind.DynamicallyLinkedLibrary))
+        ' A Windows program's My namespace (My.Computer, My.Application) comes with _MYTYPE.
+        Dim parseOptions As New VisualBasicParseOptions(preprocessorSymbols:={New KeyValuePair(Of String, Object)("_MYTYPE", "Windows")})
+        Dim tree As SyntaxTree = VisualBasicSyntaxTree.ParseText("Module Program" & vbLf & declarations & body & vbLf & "End Module" & If(settings = "", "", vbLf & "Namespace My" & vbLf & "Module Settings" & vbLf & settings & "End Module" & vbLf & "End Namespace"), parseOptions)
+        Dim references As MetadataReference() = {GetType(Object), GetType(Uri), GetType(Microsoft.VisualBasic.Constants), GetType(Form), GetType(Drawing.Point)}.
+            Select(Function(t) CType(MetadataReference.CreateFromFile(t.Assembly.Location), MetadataReference)).ToArray()
+        Dim compilation As VisualBasicCompilation = VisualBasicCompilation.Create("Generated", {tree}, references, New VisualBasicCompilationOptions(OutputKind.DynamicallyLinkedLibrary, parseOptions:=parseOptions))
         Dim diagnostic As Diagnostic = compilation.GetDiagnostics().FirstOrDefault(Function(d) d.Id = number)
         Return If(diagnostic Is Nothing, "", diagnostic.GetMessage())
     End Function

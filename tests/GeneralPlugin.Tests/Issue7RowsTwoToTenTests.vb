@@ -1,5 +1,3 @@
-Imports CyvoLio.SZVB.Projet
-
 ''' <summary>Rows 2 to 10 of the General plug-in's actions (issue 7), run from the example host as a user runs them.</summary>
 Public Class Issue7RowsTwoToTenTests
     Private Shared ReadOnly Plugin As String = PluginPath("CyvoLio.GeneralPlugin.dll")
@@ -116,24 +114,10 @@ Public Class Issue7RowsTwoToTenTests
     <InlineData("Convertir_Valeur_Propriete", "1=Age|2=System.Int32|3=z", "BC30451", "False" & vbLf & "ErrorExplain: " & vbLf & "ErrorSolutionExplain: " & vbLf & "Variables: x, y, Tab()" & vbLf)>
     <InlineData("Convertir_Valeur_Variable", "1=x|2=System.Int32|3=z", "BC30451", "True" & vbLf & "ErrorExplain: La variable « z » n'est pas déclarée dans le projet." & vbLf & "ErrorSolutionExplain: La variable « z » a été ajoutée aux variables du projet." & vbLf & "Variables: x, y, Tab(), z" & vbLf)>
     <InlineData("Convertir_Valeur_Variable", "1=x|2=System.Int32|3=y", "BC30311", "False" & vbLf & "ErrorExplain: La valeur de la variable « x » ne peut pas être convertie")>
-    <InlineData("Creer_Cle_Registrer", "1=Software\%(VARIABLE=Cle)%|2=CurrentUser", "BC30451", "False" & vbLf & "ErrorExplain: La variable « My » n'est pas déclarée dans le projet." & vbLf & "ErrorSolutionExplain: " & vbLf)>
+    <InlineData("Creer_Cle_Registrer", "1=Software\%(VARIABLE=Cle)%|2=CurrentUser", "BC30451", "True" & vbLf & "ErrorExplain: La variable « Cle » n'est pas déclarée dans le projet." & vbLf & "ErrorSolutionExplain: La variable « Cle » a été ajoutée aux variables du projet." & vbLf & "Variables: x, y, Tab(), Cle" & vbLf)>
     <InlineData("Declarer_Propriete", "1=%(VARIABLE=Tab)%Age", "BC30452", "True" & vbLf & "ErrorExplain: Le nom de la propriété contient une variable tableau")>
     <InlineData("Declarer_Propriete", "1=Age", "BC32017", "False" & vbLf & "ErrorExplain: Cette erreur vient du .NET Framework")>
     Public Sub ResolveErrorExplainsOrMendsItsErrors(ByVal action As String, ByVal values As String, ByVal number As String, ByVal result As String)
         Assert.Contains("ResolveError " & number & ": " & result, Run(action, Params(values).Concat({"--error", number}).ToArray()))
-    End Sub
-
-    ''' <summary>
-    ''' The host's compile knows no My namespace, so the name the compiler gives is My; the tool's
-    ''' gives the key's variable, which Creer_Cle_Registrer declares.
-    ''' </summary>
-    <Fact>
-    Public Sub ARegistryKeyDeclaresTheUndeclaredVariableOfItsPath()
-        Dim projet As New Projet(Project, Projet.Types.WindowsForms)
-        Dim action As New CyvoLio.GeneralPlugin.Creer_Cle_Registrer() With {.Tools = New CyvoLio.Plugins4.Tools(projet, "Form1"), .Param1 = "Software\%(VARIABLE=Cle)%", .Param2 = "CurrentUser"}
-        Dim erreur As New Erreur(Erreur.ErrorType.Compilation, "BC30451", "'Cle' is not declared. It may be inaccessible due to its protection level.")
-        Assert.True(action.ResolveError(erreur, EventArgs.Empty))
-        Assert.Equal("La variable « Cle » a été ajoutée aux variables du projet.", erreur.ErrorSolutionExplain)
-        Assert.Equal({"Cle"}, projet.Variables.Select(Function(v) v.Name))
     End Sub
 End Class
