@@ -91,7 +91,7 @@ namespace CyvoLio.GeneralPlugin
         {
             Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Obtenir_Fenêtres_Ouvertes", typeof(Obtenir_Fenêtres_Ouvertes).Assembly);
-            if ((errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.ERROR))
+            if ((errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation))
             {
                 if ((errorToResole.ErrorNumber == "BC30451"))
                 {

@@ -24,7 +24,7 @@ namespace CyvoLio.GeneralPlugin
 			this.CompatibleClass = false;
 			this.CompatibleFonctions = true;
 			this.FileHelp = Variables.RM.GetString("Help_File");
-			this.TargetCompatibility = Compatibility.Available;
+			this.TargetCompatibility = Compatibility.All;
 			this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
 			this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
 			this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary3"));

@@ -27,7 +27,7 @@ namespace CyvoLio.GeneralPlugin
             This.CompatibleClass = false;
             This.CompatibleFonctions = true;
             This.FileHelp = Variables.RM.GetString("Help_File");
-            This.TargetCompatibility = CyvoLio.Plugins4.Action.Compatibility.AllVersions;
+            This.TargetCompatibility = CyvoLio.Plugins4.Action.Compatibility.All;
 
             This.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
             This.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));

@@ -19,7 +19,7 @@ namespace CyvoLio.GeneralPlugin
             this.CompatibleClass = false;
             this.CompatibleFonctions = true;
             this.FileHelp = Variables.RM.GetString("Help_File");
-            this.TargetCompatibility = default(CyvoLio.Plugins4.Action.Compatibility);
+            this.TargetCompatibility = CyvoLio.Plugins4.Action.Compatibility.All;
             this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
             this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
         }
@@ -107,7 +107,7 @@ namespace CyvoLio.GeneralPlugin
             System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
             CyvoLio.GeneralPlugin.Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Obtenir_Propriete_Variable", typeof(CyvoLio.GeneralPlugin.Obtenir_Propriete_Variable).Assembly);
 
-            if (errorToResole.Type == Erreur.ErrorType.Error)
+            if (errorToResole.Type == Erreur.ErrorType.Compilation)
             {
                 if (errorToResole.ErrorNumber == "BC30451")
                 {

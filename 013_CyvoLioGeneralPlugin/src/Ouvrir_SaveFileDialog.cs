@@ -3,9 +3,7 @@ using System.Data;
 using System.Activities;
 using System.Activities.Presentation.Metadata;
 using CyvoLio.Plugins4;
-using CyvoLio.SZC.Logic;
 using System.CodeDom;
-using CyvoLio.SZVB.Zelf;
 using CyvoLio.SZVB;
 using Microsoft.VisualBasic;
 

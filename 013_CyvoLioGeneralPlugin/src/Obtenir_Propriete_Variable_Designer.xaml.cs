@@ -1,0 +1,108 @@
+using System;
+using CyvoLio.Plugins4;
+
+namespace CyvoLio.GeneralPlugin
+{
+    /// <summary>
+    /// Shows the variable (Param1), the type it is read as (Param2), the property read (Param3)
+    /// and the variable that receives it (Param4).
+    /// </summary>
+    public partial class Obtenir_Propriete_Variable_Designer : System.Activities.Presentation.ActivityDesigner
+    {
+        public Obtenir_Propriete_Variable_Designer()
+        {
+            this.Loaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Loaded);
+            InitializeComponent();
+        }
+
+        private Obtenir_Propriete_Variable Current
+        {
+            get { return (Obtenir_Propriete_Variable)this.ModelItem.GetCurrentValue(); }
+        }
+
+        void ActionChanged(object sender, string propertyName, EventArgs e)
+        {
+            if (propertyName == "Param1")
+            {
+                ComboBox1.SelectedItem = Current.Param1;
+            }
+            if (propertyName == "Param2")
+            {
+                Label2.Content = Current.Param2;
+                ComboBox3_DropDownOpened(this, EventArgs.Empty);
+            }
+            if (propertyName == "Param3")
+            {
+                ComboBox3.SelectedItem = Current.Param3;
+            }
+            if (propertyName == "Param4")
+            {
+                ComboBox4.SelectedItem = Current.Param4;
+            }
+        }
+
+        private void ActivityDesigner_Loaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
+            Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Obtenir_Propriete_Variable", typeof(Obtenir_Propriete_Variable).Assembly);
+            Label1.Content = Variables.RM.GetString("Designer_Text");
+            Label22.Content = Variables.RM.GetString("Designer_Text2");
+            Label3.Content = Variables.RM.GetString("Designer_Text3");
+            Label4.Content = Variables.RM.GetString("Designer_Text4");
+            TextBlock1.Text = Variables.RM.GetString("Designer_Collaspe");
+            ComboBox1_DropDownOpened(this, EventArgs.Empty);
+            ComboBox1.SelectedItem = Current.Param1;
+            Label2.Content = Current.Param2;
+            ComboBox3_DropDownOpened(this, EventArgs.Empty);
+            ComboBox3.SelectedItem = Current.Param3;
+            ComboBox4_DropDownOpened(this, EventArgs.Empty);
+            ComboBox4.SelectedItem = Current.Param4;
+            Current.ActionChanged += new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
+        }
+
+        /// <summary>The variables that are not arrays, listed again at each opening.</summary>
+        private void ComboBox1_DropDownOpened(object sender, EventArgs e)
+        {
+            string selected = ComboBox1.Text;
+            ComboBox1.Items.Clear();
+            foreach (CyvoLio.SZVB.Projet.Variable var in Current.Tools.GetCurrentProjectVariableList())
+            {
+                if (!var.Array)
+                {
+                    ComboBox1.Items.Add(var.Name);
+                }
+            }
+            ComboBox1.SelectedItem = selected;
+        }
+
+        /// <summary>The readable properties of the type shown in Label2, listed again at each opening.</summary>
+        private void ComboBox3_DropDownOpened(object sender, EventArgs e)
+        {
+            string selected = ComboBox3.Text;
+            ComboBox3.Items.Clear();
+            if (!string.IsNullOrEmpty(Label2.Content as string))
+            {
+                foreach (string property in Formulaires.Proprietes(Current.Tools, (string)Label2.Content))
+                {
+                    ComboBox3.Items.Add(property);
+                }
+            }
+            ComboBox3.SelectedItem = selected;
+        }
+
+        /// <summary>The variables that are not arrays, listed again at each opening.</summary>
+        private void ComboBox4_DropDownOpened(object sender, EventArgs e)
+        {
+            string selected = ComboBox4.Text;
+            ComboBox4.Items.Clear();
+            foreach (CyvoLio.SZVB.Projet.Variable var in Current.Tools.GetCurrentProjectVariableList())
+            {
+                if (!var.Array)
+                {
+                    ComboBox4.Items.Add(var.Name);
+                }
+            }
+            ComboBox4.SelectedItem = selected;
+        }
+    }
+}
