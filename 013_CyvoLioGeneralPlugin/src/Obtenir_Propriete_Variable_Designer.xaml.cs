@@ -80,12 +80,9 @@ namespace CyvoLio.GeneralPlugin
         {
             string selected = ComboBox3.Text;
             ComboBox3.Items.Clear();
-            if (!string.IsNullOrEmpty(Label2.Content as string))
+            foreach (string property in Formulaires.Proprietes(Current.Tools, Label2.Content as string))
             {
-                foreach (string property in Formulaires.Proprietes(Current.Tools, (string)Label2.Content))
-                {
-                    ComboBox3.Items.Add(property);
-                }
+                ComboBox3.Items.Add(property);
             }
             ComboBox3.SelectedItem = selected;
         }
