@@ -1,9 +1,9 @@
 using System.CodeDom;
 using System.CodeDom.Compiler;
+using System.Collections;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
-using System.Windows.Forms;
 using CyvoLio.Plugins4;
 
 namespace CyvoLio.GeneralPlugin
@@ -38,28 +38,18 @@ namespace CyvoLio.GeneralPlugin
             return tools.GetPropertyList(typeName).Where(p => p.CanRead).Select(p => p.Name + " (type : " + p.PropertyType.FullName + ")");
         }
 
-        /// <summary>Lists the properties of that type in the box and chooses the one of that name, if listed.</summary>
-        internal static void ListerProprietes(ComboBox box, Tools tools, string typeName, string property)
+        /// <summary>The names of the project's variables that are arrays, or of those that are not.</summary>
+        internal static IEnumerable<string> NomsVariables(Tools tools, bool array)
         {
-            box.Items.Clear();
-            box.Items.AddRange(Proprietes(tools, typeName).ToArray());
-            box.SelectedItem = box.Items.Cast<string>().FirstOrDefault(p => p.Split('(')[0].Trim() == (property ?? "").Split('(')[0].Trim());
+            return tools.GetCurrentProjectVariableList().Where(v => v.Array == array).Select(v => v.Name);
         }
 
-        /// <summary>
-        /// The cast of "variable = CType(source, Type).Property", the statement the Obtenir_Propriete_*
-        /// actions generate, with its variable and property; null for another statement.
-        /// </summary>
-        internal static CodeCastExpression Lecture(CodeStatement statement, out string variable, out string property)
+        /// <summary>Lists the names in a designer's list, in place of what it held.</summary>
+        internal static void Lister(IList items, IEnumerable<string> names)
         {
-            variable = null;
-            property = null;
-            CodeAssignStatement assign = statement as CodeAssignStatement;
-            if (assign == null || !(assign.Left is CodeVariableReferenceExpression) || !(assign.Right is CodePropertyReferenceExpression))
-                return null;
-            variable = ((CodeVariableReferenceExpression)assign.Left).VariableName;
-            property = ((CodePropertyReferenceExpression)assign.Right).PropertyName;
-            return ((CodePropertyReferenceExpression)assign.Right).TargetObject as CodeCastExpression;
+            items.Clear();
+            foreach (string name in names)
+                items.Add(name);
         }
     }
 }

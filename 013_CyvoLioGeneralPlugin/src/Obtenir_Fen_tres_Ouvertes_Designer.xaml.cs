@@ -33,14 +33,7 @@ namespace CyvoLio.GeneralPlugin
         private void ComboBox1_DropDownOpened(object sender, EventArgs e)
         {
             string selected = this.ComboBox1.Text;
-            this.ComboBox1.Items.Clear();
-            foreach (CyvoLio.SZVB.Projet.Variable var in ((Obtenir_Fenêtres_Ouvertes)this.ModelItem.GetCurrentValue()).Tools.GetCurrentProjectVariableList())
-            {
-                if (var.Array)
-                {
-                    this.ComboBox1.Items.Add(var.Name);
-                }
-            }
+            Formulaires.Lister(this.ComboBox1.Items, Formulaires.NomsVariables(((Obtenir_Fenêtres_Ouvertes)this.ModelItem.GetCurrentValue()).Tools, true));
             this.ComboBox1.SelectedItem = selected;
         }
     }

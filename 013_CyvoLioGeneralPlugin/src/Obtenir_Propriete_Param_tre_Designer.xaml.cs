@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using CyvoLio.Plugins4;
 
 namespace CyvoLio.GeneralPlugin
@@ -64,14 +65,7 @@ namespace CyvoLio.GeneralPlugin
         private void ComboBox1_DropDownOpened(object sender, EventArgs e)
         {
             string selected = ComboBox1.Text;
-            ComboBox1.Items.Clear();
-            foreach (CyvoLio.SZVB.Projet.Parametre setting in Current.Tools.GetCurrentProjectSettings())
-            {
-                if (!setting.Array)
-                {
-                    ComboBox1.Items.Add(setting.Name);
-                }
-            }
+            Formulaires.Lister(ComboBox1.Items, Current.Tools.GetCurrentProjectSettings().Where(setting => !setting.Array).Select(setting => setting.Name));
             ComboBox1.SelectedItem = selected;
         }
 
@@ -79,11 +73,7 @@ namespace CyvoLio.GeneralPlugin
         private void ComboBox3_DropDownOpened(object sender, EventArgs e)
         {
             string selected = ComboBox3.Text;
-            ComboBox3.Items.Clear();
-            foreach (string property in Formulaires.Proprietes(Current.Tools, Label2.Content as string))
-            {
-                ComboBox3.Items.Add(property);
-            }
+            Formulaires.Lister(ComboBox3.Items, Formulaires.Proprietes(Current.Tools, Label2.Content as string));
             ComboBox3.SelectedItem = selected;
         }
 
@@ -91,14 +81,7 @@ namespace CyvoLio.GeneralPlugin
         private void ComboBox4_DropDownOpened(object sender, EventArgs e)
         {
             string selected = ComboBox4.Text;
-            ComboBox4.Items.Clear();
-            foreach (CyvoLio.SZVB.Projet.Variable var in Current.Tools.GetCurrentProjectVariableList())
-            {
-                if (!var.Array)
-                {
-                    ComboBox4.Items.Add(var.Name);
-                }
-            }
+            Formulaires.Lister(ComboBox4.Items, Formulaires.NomsVariables(Current.Tools, false));
             ComboBox4.SelectedItem = selected;
         }
     }

@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using CyvoLio.Plugins4;
 
 namespace CyvoLio.GeneralPlugin
@@ -63,11 +64,7 @@ namespace CyvoLio.GeneralPlugin
         private void ComboBox3_DropDownOpened(object sender, EventArgs e)
         {
             string selected = ComboBox3.Text;
-            ComboBox3.Items.Clear();
-            foreach (string property in Formulaires.Proprietes(Current.Tools, Label2.Content as string))
-            {
-                ComboBox3.Items.Add(property);
-            }
+            Formulaires.Lister(ComboBox3.Items, Formulaires.Proprietes(Current.Tools, Label2.Content as string));
             ComboBox3.SelectedItem = selected;
         }
 
@@ -75,14 +72,7 @@ namespace CyvoLio.GeneralPlugin
         private void ComboBox4_DropDownOpened(object sender, EventArgs e)
         {
             string selected = ComboBox4.Text;
-            ComboBox4.Items.Clear();
-            foreach (CyvoLio.SZVB.Projet.Variable var in Current.Tools.GetCurrentProjectVariableList())
-            {
-                if (!var.Array)
-                {
-                    ComboBox4.Items.Add(var.Name);
-                }
-            }
+            Formulaires.Lister(ComboBox4.Items, Formulaires.NomsVariables(Current.Tools, false));
             ComboBox4.SelectedItem = selected;
         }
     }

@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using CyvoLio.Plugins4;
 
 namespace CyvoLio.GeneralPlugin
@@ -60,19 +61,14 @@ namespace CyvoLio.GeneralPlugin
             Current.ActionChanged += new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
         }
 
-        /// <summary>The properties the Declarer_Propriete actions of the document declare, listed again at each opening.</summary>
+        /// <summary>
+        /// The properties the Declarer_Propriete actions of the document declare, listed again at
+        /// each opening. Declarer_Propriete is named, not referenced: it builds with issue 7.
+        /// </summary>
         private void ComboBox1_DropDownOpened(object sender, EventArgs e)
         {
             string selected = ComboBox1.Text;
-            ComboBox1.Items.Clear();
-            // Declarer_Propriete is named, not referenced: it builds with issue 7.
-            foreach (CyvoLio.Plugins4.Action declaration in Current.Tools.GetActionsOfFuntion(Current.Tools.GetCurrentDocumentName()))
-            {
-                if (declaration.GetType().Name == "Declarer_Propriete")
-                {
-                    ComboBox1.Items.Add(declaration.Param1);
-                }
-            }
+            Formulaires.Lister(ComboBox1.Items, Current.Tools.GetActionsOfFuntion(Current.Tools.GetCurrentDocumentName()).Where(declaration => declaration.GetType().Name == "Declarer_Propriete").Select(declaration => declaration.Param1));
             ComboBox1.SelectedItem = selected;
         }
 
@@ -80,11 +76,7 @@ namespace CyvoLio.GeneralPlugin
         private void ComboBox3_DropDownOpened(object sender, EventArgs e)
         {
             string selected = ComboBox3.Text;
-            ComboBox3.Items.Clear();
-            foreach (string property in Formulaires.Proprietes(Current.Tools, Label2.Content as string))
-            {
-                ComboBox3.Items.Add(property);
-            }
+            Formulaires.Lister(ComboBox3.Items, Formulaires.Proprietes(Current.Tools, Label2.Content as string));
             ComboBox3.SelectedItem = selected;
         }
 
@@ -92,14 +84,7 @@ namespace CyvoLio.GeneralPlugin
         private void ComboBox4_DropDownOpened(object sender, EventArgs e)
         {
             string selected = ComboBox4.Text;
-            ComboBox4.Items.Clear();
-            foreach (CyvoLio.SZVB.Projet.Variable var in Current.Tools.GetCurrentProjectVariableList())
-            {
-                if (!var.Array)
-                {
-                    ComboBox4.Items.Add(var.Name);
-                }
-            }
+            Formulaires.Lister(ComboBox4.Items, Formulaires.NomsVariables(Current.Tools, false));
             ComboBox4.SelectedItem = selected;
         }
     }
