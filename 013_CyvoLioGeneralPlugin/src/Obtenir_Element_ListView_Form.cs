@@ -135,8 +135,8 @@ namespace CyvoLio.GeneralPlugin
                         {
                             // The "Me." form is tried first. If no form control matches, the bare
                             // name is tried as a variable.
-                            if (!ControlsComboBox1.SetSelectedControl("Me." + ((CodePropertyReferenceExpression)((CodePropertyReferenceExpression)myExp.Method.TargetObject).TargetObject).PropertyName)) // Supported only by Visual Basic
-                                ControlsComboBox1.SetSelectedControl(((CodePropertyReferenceExpression)((CodePropertyReferenceExpression)myExp.Method.TargetObject).TargetObject).PropertyName);
+                            if (!ControlsComboBox1.SetSelectedControl("Me." + ((CodePropertyReferenceExpression)myExp.Method.TargetObject).PropertyName)) // Supported only by Visual Basic
+                                ControlsComboBox1.SetSelectedControl(((CodePropertyReferenceExpression)myExp.Method.TargetObject).PropertyName);
                             // Only a literal index is copied back. Expressions and variables leave
                             // the text box as it was.
                             if (myExp.Parameters[0] is CodePrimitiveExpression)

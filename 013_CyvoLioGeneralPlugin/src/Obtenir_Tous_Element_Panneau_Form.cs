@@ -169,16 +169,16 @@ namespace CyvoLio.GeneralPlugin
                             tempStatementInvoke = (CodeMethodInvokeExpression)((CodeObjectCreateExpression)((CodeAssignStatement)temp_state).Right).Parameters[0];
 
                             // The panel name is taken from the property two levels down the Cast
-                            // target. "Me." is tried first for form members, and the bare name
+                            // argument. "Me." is tried first for form members, and the bare name
                             // after that for members of Variables.
                             if (Operators.CompareString(tempStatementInvoke.Method.MethodName, "Cast", false) == 0 && tempStatementInvoke.Parameters.Count == 1 && tempStatementInvoke.Parameters[0] is CodePropertyReferenceExpression && Operators.CompareString(((CodePropertyReferenceExpression)tempStatementInvoke.Parameters[0]).PropertyName, "Controls", false) == 0)
                             {
                                 //Si c'est un panel à partir de la classse
-                                if (!ControlsComboBox1.SetSelectedControl("Me." + ((CodePropertyReferenceExpression)((CodePropertyReferenceExpression)tempStatementInvoke.Method.TargetObject).TargetObject).PropertyName))
+                                if (!ControlsComboBox1.SetSelectedControl("Me." + ((CodePropertyReferenceExpression)((CodePropertyReferenceExpression)tempStatementInvoke.Parameters[0]).TargetObject).PropertyName))
                                 {
 
                                     //Si c'est un panel à partir d'une fonction
-                                    ControlsComboBox1.SetSelectedControl(((CodePropertyReferenceExpression)((CodePropertyReferenceExpression)tempStatementInvoke.Method.TargetObject).TargetObject).PropertyName);
+                                    ControlsComboBox1.SetSelectedControl(((CodePropertyReferenceExpression)((CodePropertyReferenceExpression)tempStatementInvoke.Parameters[0]).TargetObject).PropertyName);
                                 }
                             }
 
