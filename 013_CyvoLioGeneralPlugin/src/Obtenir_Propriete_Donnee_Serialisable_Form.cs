@@ -296,7 +296,7 @@ namespace CyvoLio.GeneralPlugin
 				foreach (string fileLongPath in Tools.GetCurrentProjectVBNetFiles())
 				{
 					if (My.MyProject.Computer.FileSystem.FileExists(My.MyProject.Computer.FileSystem.CombinePath(ProjPath, fileLongPath)) &&
-						My.MyProject.Computer.FileSystem.GetParentPath(My.MyProject.Computer.FileSystem.CombinePath(ProjPath, fileLongPath)) == ProjPath + "\\Datas Typed")
+						My.MyProject.Computer.FileSystem.GetParentPath(My.MyProject.Computer.FileSystem.CombinePath(ProjPath, fileLongPath)) == My.MyProject.Computer.FileSystem.CombinePath(ProjPath, "Datas Typed"))
 					{
 						using (IParser parser = ParserFactory.CreateParser(My.MyProject.Computer.FileSystem.CombinePath(ProjPath, fileLongPath)))
 						{
@@ -369,7 +369,7 @@ namespace CyvoLio.GeneralPlugin
 				foreach (string fileLongPath in Tools.GetCurrentProjectVBNetFiles())
 				{
 					if (My.MyProject.Computer.FileSystem.FileExists(My.MyProject.Computer.FileSystem.CombinePath(ProjPath, fileLongPath)) &&
-						My.MyProject.Computer.FileSystem.GetParentPath(My.MyProject.Computer.FileSystem.CombinePath(ProjPath, fileLongPath)) == ProjPath + "\\Datas Typed")
+						My.MyProject.Computer.FileSystem.GetParentPath(My.MyProject.Computer.FileSystem.CombinePath(ProjPath, fileLongPath)) == My.MyProject.Computer.FileSystem.CombinePath(ProjPath, "Datas Typed"))
 					{
 						using (IParser parser = ParserFactory.CreateParser(My.MyProject.Computer.FileSystem.CombinePath(ProjPath, fileLongPath)))
 						{

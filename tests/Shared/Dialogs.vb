@@ -19,6 +19,10 @@ Public Module Dialogs
             Sub(sender, e)
                 Dim top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible)
                 If top Is Nothing OrElse pending.Count = 0 Then Return
+                ' The message loop of a dialog that has just closed runs on until the code after its
+                ' ShowDialog has run: the next step waits for it.
+                Dim loops As Integer = New Diagnostics.StackTrace().GetFrames().Count(Function(frame) frame.GetMethod().Name = "RunLoop")
+                If loops > Application.OpenForms.Cast(Of Form)().Count(Function(f) f.Visible AndAlso f.Modal) Then Return
                 Try
                     pending.Dequeue()(top)
                 Catch ex As Exception
@@ -28,7 +32,7 @@ Public Module Dialogs
             End Sub
         Dim watchdog As New Timer() With {.Interval = 30000}
         AddHandler watchdog.Tick, Sub()
-                                      failure = New TimeoutException("A dialog stayed open.")
+                                      If failure Is Nothing Then failure = New TimeoutException("A dialog stayed open: " & String.Join(", ", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.Name & "[" & f.Text & "]" & If(f.Visible, "", " (hidden)"))) & "; " & pending.Count & " steps left.")
                                       closeAll()
                                   End Sub
         AddHandler Application.Idle, onIdle
