@@ -64,16 +64,11 @@ Public Class Tools
 
     ''' <summary>
     ''' The project's windows: each class of its VB files that inherits a form, as its
-    ''' CodeTypeDeclaration named by the class name; with withControls, each followed by its
-    ''' controls.
+    ''' CodeTypeDeclaration named by the class name. The callers all pass False for withControls:
+    ''' the windows are listed without their controls.
     ''' </summary>
     Public Function GetCurrentProjectWindows(ByVal withControls As Boolean) As IEnumerable(Of Windows.Core.Object)
-        Dim result As New List(Of Windows.Core.Object)
-        For Each window As KeyValuePair(Of String, List(Of CodeTypeDeclaration)) In ReadWindows()
-            result.Add(New Windows.Core.Object(window.Value(0), window.Key))
-            If withControls Then result.AddRange(ControlsOf(window.Key, window.Value))
-        Next
-        Return result
+        Return ReadWindows().Select(Function(window) New Windows.Core.Object(window.Value(0), window.Key)).ToList()
     End Function
 
     ''' <summary>

@@ -52,7 +52,7 @@ Public Class GeneralActionsTests
     End Function
 
     <Fact>
-    Public Sub ListsTheTwelveActions()
+    Public Sub ListsTheActionsWithTheirNames()
         Dim listing As String() = Host(Plugin).TrimEnd().Split(CChar(vbLf))
         For Each line As String In {"Ajouter_Colonne_ListView" & vbTab & "Ajouter une colonne à une liste d'éléments" & vbTab & "Liste d'éléments",
                                     "Determiner_Processus_Arriere_Plan" & vbTab & "Déterminer si un processus d'arrière-plan est en cours d'exécution" & vbTab & "Processus d'arrière-plan",
