@@ -29,12 +29,10 @@ namespace CyvoLio.GeneralPlugin
 
         /// <summary>
         /// The readable properties of the type of that name, as "Name (type : Full.Type.Name)": the
-        /// actions keep the text before the '('. No type, no property.
+        /// actions keep the text before the '('.
         /// </summary>
         internal static IEnumerable<string> Proprietes(Tools tools, string typeName)
         {
-            if (string.IsNullOrEmpty(typeName))
-                return Enumerable.Empty<string>();
             return tools.GetPropertyList(typeName).Where(p => p.CanRead).Select(p => p.Name + " (type : " + p.PropertyType.FullName + ")");
         }
 

@@ -34,8 +34,13 @@ Public Class ControlsComboBox
         Return SelectedName()
     End Function
 
-    ''' <summary>Chooses the control of that name; False when it is not listed.</summary>
+    ''' <summary>
+    ''' Chooses the control of that name, or else the control of another window that bears it (the
+    ''' code reaches it as Variables.Window.name); False when neither is listed.
+    ''' </summary>
     Public Function SetSelectedControl(ByVal name As String) As Boolean
-        Return SelectName(name)
+        If SelectName(name) Then Return True
+        Dim other As String = Items.Cast(Of String)().FirstOrDefault(Function(item) Not item.StartsWith("Me.") AndAlso item.EndsWith("." & name))
+        Return other IsNot Nothing AndAlso SelectName(other)
     End Function
 End Class

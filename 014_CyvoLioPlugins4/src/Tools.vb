@@ -109,8 +109,9 @@ Public Class Tools
             ToDictionary(Function(c) c.Key, Function(c) c.Value)
     End Function
 
-    ''' <summary>The public properties of the type of that name, among the loaded assemblies.</summary>
+    ''' <summary>The public properties of the type of that name, among the loaded assemblies; none for no name.</summary>
     Public Function GetPropertyList(ByVal typeName As String) As List(Of PropertyInfo)
+        If String.IsNullOrEmpty(typeName) Then Return New List(Of PropertyInfo)
         For Each assembly As Assembly In AppDomain.CurrentDomain.GetAssemblies()
             Dim type As Type = assembly.GetType(typeName, False)
             If type IsNot Nothing Then Return type.GetProperties().ToList()
