@@ -154,7 +154,7 @@ namespace CyvoLio.GeneralPlugin
             //
             Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Annuler_TextBox", typeof(Annuler_TextBox).Assembly);
 
-            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Warning)
+            if (errorToResole.Type == CyvoLio.SZVB.Projet.Erreur.ErrorType.Compilation)
             {
                 if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(errorToResole.ErrorNumber, "BC30456", false) == 0)
                 {

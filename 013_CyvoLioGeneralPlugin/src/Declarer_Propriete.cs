@@ -50,6 +50,8 @@ namespace CyvoLio.GeneralPlugin
 				// and returns false.
 				if (frm.ShowDialog() == DialogResult.OK)
 				{
+					UseCustomVBCode = frm.CodeEditor_Used;
+					CustomVBCode = new CodeSnippetTypeMember(frm.CodeEditor_Text);
 					Param1 = frm.Param1;
 
 					return true;
@@ -70,8 +72,13 @@ namespace CyvoLio.GeneralPlugin
 				// Seed the dialog with the stored name so editing starts from the current value.
 				frm.Param1 = Param1;
 				frm.Tools = Tools;
+				frm.CodeEditor_Shown = UseCustomVBCode;
+				frm.CodeEditor_Used = UseCustomVBCode;
+				if (CustomVBCode != null) frm.CodeEditor_Text = ((CodeSnippetTypeMember)CustomVBCode).Text;
 				if (frm.ShowDialog() == DialogResult.OK)
 				{
+					UseCustomVBCode = frm.CodeEditor_Used;
+					CustomVBCode = new CodeSnippetTypeMember(frm.CodeEditor_Text);
 					Param1 = frm.Param1;
 					return true;
 				}

@@ -97,7 +97,15 @@ public class Definir_Titre_Console_Form : ActionForm
     this.Help_File = Variables.RM.GetString("Help_File");
     // Rafraichie les infos sur les boutons
     Boutons_ComboBox.Tools = this.Tools;
-    Boutons_ComboBox.SetSelectedVariableName(this.Param1);
+    SelectVariable(this.Param1);
+    }
+
+    // Choisit la variable dont la clé %(VARIABLE=nom)% est donnée : un titre écrit en texte n'en choisit aucune
+    private void SelectVariable(string key)
+    {
+        foreach (string name in Boutons_ComboBox.Items)
+            if (key == "%(VARIABLE=" + name + ")%")
+                Boutons_ComboBox.SetSelectedVariableName(name);
     }
 
     private void FonctionForm_OnOKButtonClicked(object sender, EventArgs e)
@@ -109,7 +117,7 @@ public class Definir_Titre_Console_Form : ActionForm
             return;
             }
         // Récupérer les variables du form
-        this.Param1 = Boutons_ComboBox.GetSelectedVariableName();
+        this.Param1 = "%(VARIABLE=" + Boutons_ComboBox.GetSelectedVariableName() + ")%";
         this.DialogResult = System.Windows.Forms.DialogResult.OK;
         this.Close();
     }
@@ -123,7 +131,7 @@ public class Definir_Titre_Console_Form : ActionForm
     private void FonctionForm_OnRefreshCodeButtonClick(object sender, EventArgs e)
     {
     // Création du code à partir du Form
-    var stat = new CodeAssignStatement(new CodePropertyReferenceExpression(new CodeTypeReferenceExpression("System.Console"), "Title"), new CodeSnippetExpression(Tools.TransformKeyVariables(Boutons_ComboBox.GetSelectedVariableName(), true, true)));
+    var stat = new CodeAssignStatement(new CodePropertyReferenceExpression(new CodeTypeReferenceExpression("System.Console"), "Title"), new CodeSnippetExpression(Tools.TransformKeyVariables("%(VARIABLE=" + Boutons_ComboBox.GetSelectedVariableName() + ")%", true, true)));
     // Générer le code source de l'instruction
     var provider = CodeDomProvider.CreateProvider("VB");
     var sw = new System.IO.StringWriter();
@@ -144,7 +152,7 @@ public class Definir_Titre_Console_Form : ActionForm
                 // Lignes de code à utiliser                    
                 CodeExpression Expression = ((CodeAssignStatement)Statement).Right;
                 if (Expression is CodeSnippetExpression)
-                    Boutons_ComboBox.SetSelectedVariableName(Tools.ReverseKeyVariable(((CodeSnippetExpression)Expression).Value));
+                    SelectVariable(Tools.ReverseKeyVariable(((CodeSnippetExpression)Expression).Value));
                 }
             }
 

@@ -141,8 +141,8 @@ Namespace VBNetParser.Visitors
             If s.IsKind(SyntaxKind.SimpleAssignmentStatement) Then
                 Dim assignment As AssignmentStatementSyntax = CType(s, AssignmentStatementSyntax)
                 Dim right As CodeExpression = VisitExpression(assignment.Right)
-                ' A value on the right (a literal, a sum, a concatenation) stays the source text.
-                If TypeOf right Is CodePrimitiveExpression OrElse TypeOf right Is CodeBinaryOperatorExpression Then right = New CodeSnippetExpression(assignment.Right.ToString().Trim())
+                ' A value on the right (a literal, a name, a sum, a concatenation) stays the source text.
+                If TypeOf right Is CodePrimitiveExpression OrElse TypeOf right Is CodeVariableReferenceExpression OrElse TypeOf right Is CodeBinaryOperatorExpression Then right = New CodeSnippetExpression(assignment.Right.ToString().Trim())
                 Return New CodeAssignStatement(VisitExpression(assignment.Left), right)
             End If
             If TypeOf s Is ExpressionStatementSyntax Then

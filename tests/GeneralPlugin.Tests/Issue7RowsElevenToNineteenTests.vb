@@ -17,7 +17,7 @@ Public Class Issue7RowsElevenToNineteenTests
     ''' ("old>new") is parsed back into the dialog, whose OK then prints the edited code.
     ''' </summary>
     <Theory>
-    <InlineData("Definir_Titre_Console", "Boutons_ComboBox=Titre", "", "System.Console.Title = ""Titre""", "Titre>Autre", "Boutons_ComboBox=Autre")>
+    <InlineData("Definir_Titre_Console", "Boutons_ComboBox=Titre", "", "System.Console.Title = Titre", "Titre>Autre", "Boutons_ComboBox=Autre")>
     <InlineData("Demander_Ecrire_Console", "Boutons_ComboBox=Titre", "", "Titre = System.Console.ReadLine", "Titre>Autre", "Boutons_ComboBox=Autre")>
     <InlineData("Determiner_Fenetre_Ouverte", "ComboBox1=Me|Boutons_ComboBox=Resultat", "", "Resultat = Me.Visible", "Resultat>Autre", "Boutons_ComboBox=Autre")>
     <InlineData("Determiner_Fenetre_Ouverte", "ComboBox1=Form2|Boutons_ComboBox=Resultat", "", "Resultat = Variables.Form2.Visible", "Form2>Form1", "ComboBox1=Form1")>
@@ -67,7 +67,7 @@ Public Class Issue7RowsElevenToNineteenTests
 
     ''' <summary>Modify opens the dialog filled with the saved Params; OK keeps them.</summary>
     <Theory>
-    <InlineData("Definir_Titre_Console", "1=Titre", "System.Console.Title = ""Titre""")>
+    <InlineData("Definir_Titre_Console", "1=%(VARIABLE=Titre)%", "System.Console.Title = Titre")>
     <InlineData("Demander_Ecrire_Console", "1=Titre", "Titre = System.Console.ReadLine")>
     <InlineData("Determiner_Fenetre_Ouverte", "1=Form2|2=Resultat", "Resultat = Variables.Form2.Visible")>
     <InlineData("Determiner_Valeur_Existe_Variable_Tableau", "1=Noms|3=12|5=Resultat", "Resultat = Noms.Contains(12)")>
@@ -77,6 +77,19 @@ Public Class Issue7RowsElevenToNineteenTests
     Public Sub ModifyRestoresTheSavedChoices(ByVal action As String, ByVal params As String, ByVal code As String)
         Dim output As String = Answer(Function() Run(action, params, "--modify"), ClickOK)
         Assert.Contains("Modify: True" & vbLf & "Code:" & vbLf & code & vbLf, output)
+    End Sub
+
+    ''' <summary>Main opens the dialog with no type written and so no member listed; a type lists its members.</summary>
+    <Fact>
+    Public Sub ModifierProprieteProprieteOpensWithNoType()
+        Dim output As String = Answer(Function() Run("Modifier_Propriete_Propriete", ""),
+            Sub(dialog)
+                Assert.Empty(Find(Of ComboBox)(dialog, "ComboBox3").Items)
+                Find(Of ComboBox)(dialog, "ComboBox1").Text = "Bouton"
+                Fill("TextBox1=System.Windows.Forms.Button|ComboBox3=Text (type : System.String)|TextBox2=""OK""")(dialog)
+            End Sub,
+            ClickOK)
+        Assert.Contains("Main: True" & vbLf & "Code:" & vbLf & "CType(Me.Bouton,System.Windows.Forms.Button).Text = ""OK""" & vbLf, output)
     End Sub
 
     <Fact>

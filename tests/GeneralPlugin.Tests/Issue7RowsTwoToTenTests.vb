@@ -27,7 +27,7 @@ Public Class Issue7RowsTwoToTenTests
     <InlineData("Ajouter_Controle_Onglet_Panel", "ControlsComboBox1=Me.Onglets|ActionTextBox1=Page %(VARIABLE=x)%|TextBox1=Me.Button1", "Me.Onglets.TabPages(""Page "" & x).Controls.Add(Me.Button1)", "Variables.Form2.Onglets2.TabPages(""P2"").Controls.Add(New Button())")>
     <InlineData("Ajouter_Element_DataGridView", "ControlsComboBox1=Me.Grille|ActionTextBox1=a" & vbLf & "%(VARIABLE=x)%", "Me.Grille.Rows.Add(New String() {""a"",x})", "Variables.Form2.Grille2.Rows.Add(New String() {""b, c"",y,""""})")>
     <InlineData("Ajouter_Element_ListBox", "ControlsComboBox1=Me.Liste|ActionTextBox1=Nom %(VARIABLE=x)%", "Me.Liste.Items.Add(""Nom "" & x)", "Variables.Form2.Liste2.Items.Insert(2, ""Deux"")")>
-    <InlineData("Annuler_TextBox", "ControlsComboBox1=Me.Saisie", "Me.Saisie.Undo", "Me.Notes.Undo")>
+    <InlineData("Annuler_TextBox", "ControlsComboBox1=Me.Saisie", "Me.Saisie.Undo", "Variables.Form2.Saisie2.Undo")>
     <InlineData("Attendre_Appui_Touche_Continuer_Console", "ActionTextBox1=Suite %(VARIABLE=x)%", "System.Console.WriteLine(""Suite "" & x) : System.Console.ReadKey(False)", "System.Console.ReadKey(False)")>
     <InlineData("Convertir_Valeur_Propriete", "TextBox1=Age|TextBox2=System.Int32|ComboBox1=x", "x = CType(Me.Age,Integer)", "y = CType(Me.Taille,Double)")>
     <InlineData("Convertir_Valeur_Variable", "ComboBox1=x|TextBox1=System.Int32|ComboBox2=y", "y = CType(x,Integer)", "x = CType(y,String)")>
@@ -87,6 +87,18 @@ Public Class Issue7RowsTwoToTenTests
         Assert.Contains(vbLf & code & vbLf & "References: ", output)
     End Sub
 
+    ''' <summary>The code edited in the dialog and chosen with "Utiliser ce code" is the property the action declares.</summary>
+    <Fact>
+    Public Sub DeclarerProprieteDeclaresTheEditedCode()
+        Dim output As String = Answer(Function() Run("Declarer_Propriete"), Fill("ActionTextBox1=Age"),
+            Sub(dialog)
+                CType(dialog, CyvoLio.Plugins4.ActionForm).CodeEditor_Text = "Public Property Age As Integer"
+                CType(dialog, CyvoLio.Plugins4.ActionForm).CodeEditor_Used = True
+            End Sub,
+            ClickOK)
+        Assert.Contains(vbLf & "Public Property Age As Integer" & vbLf & "References: ", output)
+    End Sub
+
     ''' <summary>In a class project the registry is reached through _computer, in the dialog's code as in the action's.</summary>
     <Fact>
     Public Sub ARegistryKeyOfAClassProjectGoesThroughComputer()
@@ -107,7 +119,7 @@ Public Class Issue7RowsTwoToTenTests
     <InlineData("Ajouter_Controle_Onglet_Panel", "1=Me.Autre|3=Me.B|5=P", "BC30456", "False" & vbLf & "ErrorExplain: Le contrôle d'onglets « Me.Autre » n'existe pas")>
     <InlineData("Ajouter_Element_DataGridView", "1=Me.Autre|2=a", "BC30456", "False" & vbLf & "ErrorExplain: Le tableau « Me.Autre » n'existe pas")>
     <InlineData("Ajouter_Element_ListBox", "1=Me.Autre|2=a|3=True", "BC30456", "False" & vbLf & "ErrorExplain: La liste « Me.Autre » n'existe pas")>
-    <InlineData("Annuler_TextBox", "1=Me.Autre", "BC30456", "False" & vbLf & "ErrorExplain: " & vbLf & "ErrorSolutionExplain: " & vbLf)>
+    <InlineData("Annuler_TextBox", "1=Me.Autre", "BC30456", "False" & vbLf & "ErrorExplain: La zone de texte « Me.Autre » n'existe pas dans la fenêtre." & vbLf & "ErrorSolutionExplain: Modifiez l'action")>
     <InlineData("Attendre_Appui_Touche_Continuer_Console", "1=", "BC30518", "True" & vbLf & "ErrorExplain: La console ne peut pas écrire le message")>
     <InlineData("Attendre_Appui_Touche_Continuer_Console", "1=a %(VARIABLE=Tab)%", "BC30452", "True" & vbLf & "ErrorExplain: Le message à écrire dans la console contient une variable tableau")>
     <InlineData("Attendre_Appui_Touche_Continuer_Console", "1=a", "BC32017", "False" & vbLf & "ErrorExplain: Cette erreur vient du .NET Framework")>
