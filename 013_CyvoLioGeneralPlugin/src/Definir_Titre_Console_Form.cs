@@ -131,7 +131,7 @@ public class Definir_Titre_Console_Form : ActionForm
     private void FonctionForm_OnRefreshCodeButtonClick(object sender, EventArgs e)
     {
     // Création du code à partir du Form
-    var stat = new CodeAssignStatement(new CodePropertyReferenceExpression(new CodeTypeReferenceExpression("System.Console"), "Title"), new CodeSnippetExpression(Tools.TransformKeyVariables("%(VARIABLE=" + Boutons_ComboBox.GetSelectedVariableName() + ")%", true, true)));
+    var stat = new CodeAssignStatement(new CodePropertyReferenceExpression(new CodeTypeReferenceExpression("System.Console"), "Title"), new CodeSnippetExpression(Boutons_ComboBox.GetSelectedVariableName()));
     // Générer le code source de l'instruction
     var provider = CodeDomProvider.CreateProvider("VB");
     var sw = new System.IO.StringWriter();
