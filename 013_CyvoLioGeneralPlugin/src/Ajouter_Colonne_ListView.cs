@@ -161,8 +161,8 @@ namespace CyvoLio.GeneralPlugin
                 }
                 else
                 {
-                    // Cas ou la propriété viens d'une autre et qu'on la voit
-                    return new System.CodeDom.CodeMethodInvokeExpression(new System.CodeDom.CodeMethodReferenceExpression(new System.CodeDom.CodeTypeReferenceExpression("Variables." + Param1 + ".Columns"), "Add"), new System.CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(Param2, true, true)));
+                    // Aucune liste choisie : rien à générer
+                    return null;
                 }
             }
 
