@@ -353,6 +353,10 @@ namespace CyvoLio.GeneralPlugin
                         if (Operators.CompareString(invoke.Method.MethodName, "Add", false) == 0)
                         {
                             this.RadioButton1.Checked = true;
+                            if (invoke.Parameters.Count > 0 && invoke.Parameters[0] is CodePrimitiveExpression)
+                            {
+                                this.Texte_Message_ActionTextBox.Text = Conversions.ToString(((CodePrimitiveExpression) invoke.Parameters[0]).Value);
+                            }
                         }
                         else if (Operators.CompareString(invoke.Method.MethodName, "Insert", false) == 0)
                         {
@@ -360,6 +364,10 @@ namespace CyvoLio.GeneralPlugin
                             if (invoke.Parameters[0] is CodePrimitiveExpression && Versioned.IsNumeric(((CodePrimitiveExpression) invoke.Parameters[0]).Value))
                             {
                                 this.ActionTextBox1.Text = Conversions.ToString(Conversions.ToInteger(((CodePrimitiveExpression) invoke.Parameters[0]).Value));
+                            }
+                            if (invoke.Parameters.Count > 1 && invoke.Parameters[1] is CodePrimitiveExpression)
+                            {
+                                this.Texte_Message_ActionTextBox.Text = Conversions.ToString(((CodePrimitiveExpression) invoke.Parameters[1]).Value);
                             }
                         }
                         if (invoke.Method.TargetObject is CodePropertyReferenceExpression)
