@@ -335,8 +335,8 @@ namespace CyvoLio.GeneralPlugin
                             if (Operators.CompareString(value.Method.MethodName, "CopyDirectory", false) == 0 && value.Method.TargetObject is CodeTypeReferenceExpression)
                             {
                                 // Only literal arguments are taken back; a variable or a
-                                // concatenation leaves the current text as it is. At least three
-                                // arguments are assumed, so a shorter call throws.
+                                // concatenation leaves the current text as it is. At least two
+                                // arguments are assumed; the overwrite flag is optional.
                                 if (value.Parameters[0] is CodePrimitiveExpression)
                                 {
                                     Texte_Message_ActionTextBox.Text = Conversions.ToString(((CodePrimitiveExpression)value.Parameters[0]).Value); // Dossier à copier
@@ -345,7 +345,7 @@ namespace CyvoLio.GeneralPlugin
                                 {
                                     ActionTextBox1.Text = Conversions.ToString(((CodePrimitiveExpression)value.Parameters[1]).Value); // Dossier de destination
                                 }
-                                if (value.Parameters[2] is CodePrimitiveExpression)
+                                if (value.Parameters.Count > 2 && value.Parameters[2] is CodePrimitiveExpression)
                                 {
                                     // A literal string such as "abc" in the third position makes
                                     // ToBoolean throw.
