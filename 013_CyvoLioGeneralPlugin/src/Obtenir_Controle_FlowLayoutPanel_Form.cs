@@ -105,7 +105,10 @@ namespace CyvoLio.GeneralPlugin
                             }
                             else
                             {
-                                ControlsComboBox1.SetSelectedControl(((CodePropertyReferenceExpression)((CodePropertyReferenceExpression)CMI1.Method.TargetObject).TargetObject).PropertyName);
+                                if (!ControlsComboBox1.SetSelectedControl("Me." + ((CodePropertyReferenceExpression)CMI1.Method.TargetObject).PropertyName))
+                                {
+                                    ControlsComboBox1.SetSelectedControl(((CodePropertyReferenceExpression)CMI1.Method.TargetObject).PropertyName);
+                                }
                             }
                         }
                     }
