@@ -97,6 +97,18 @@ namespace CyvoLio.GeneralPlugin
 							this.Boutons_ComboBox.SetSelectedVariableName(((System.CodeDom.CodeVariableReferenceExpression)((System.CodeDom.CodeAssignStatement)o).Left).VariableName);
 						}
 					}
+                    else if (o is System.CodeDom.CodeAssignStatement && ((System.CodeDom.CodeAssignStatement)o).Right is System.CodeDom.CodeMethodInvokeExpression)
+					{
+                        var objMethodInvokeExpression1 = (System.CodeDom.CodeMethodInvokeExpression)((System.CodeDom.CodeAssignStatement)o).Right;
+                        if (objMethodInvokeExpression1.Method.MethodName == "DateValue" && objMethodInvokeExpression1.Method.TargetObject is System.CodeDom.CodeTypeReferenceExpression && ((System.CodeDom.CodeTypeReferenceExpression)objMethodInvokeExpression1.Method.TargetObject).Type.BaseType == "Microsoft.VisualBasic" && ((System.CodeDom.CodeAssignStatement)o).Left is System.CodeDom.CodeVariableReferenceExpression)
+						{
+							this.Boutons_ComboBox.SetSelectedVariableName(((System.CodeDom.CodeVariableReferenceExpression)((System.CodeDom.CodeAssignStatement)o).Left).VariableName);
+							if (objMethodInvokeExpression1.Parameters.Count > 0 && objMethodInvokeExpression1.Parameters[0] is System.CodeDom.CodePrimitiveExpression)
+							{
+								this.Annee_ActionTextBox1.Text = Convert.ToString(((System.CodeDom.CodePrimitiveExpression)objMethodInvokeExpression1.Parameters[0]).Value);
+							}
+						}
+					}
 				}
 			}
 		}
