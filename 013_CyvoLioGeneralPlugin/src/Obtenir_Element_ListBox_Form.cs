@@ -343,7 +343,7 @@ namespace CyvoLio.GeneralPlugin {
                             // Only a literal index is copied back into the text box; an expression
                             // or variable index leaves the text unchanged, so the user must retype
                             // it.
-                            if (tCodeMethodInvokeExpression.Parameters[0] is CodePrimitiveExpression) {
+                            if (tCodeMethodInvokeExpression.Parameters.Count > 0 && tCodeMethodInvokeExpression.Parameters[0] is CodePrimitiveExpression) {
                                 ActionTextBox1.Text = Conversions.ToString(((CodePrimitiveExpression)tCodeMethodInvokeExpression.Parameters[0]).Value);
                             }
                         }
