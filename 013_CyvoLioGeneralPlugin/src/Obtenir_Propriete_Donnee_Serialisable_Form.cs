@@ -457,7 +457,11 @@ namespace CyvoLio.GeneralPlugin
 							ComboBox4.SetSelectedVariableName(((CodeVariableReferenceExpression)((CodeAssignStatement)statement).Left).VariableName);
 						}
 						
-						CodePropertyReferenceExpression codeProp = ((CodePropertyReferenceExpression)((CodeAssignStatement)statement).Right);
+						CodePropertyReferenceExpression codeProp = ((CodeAssignStatement)statement).Right as CodePropertyReferenceExpression;
+						if (codeProp == null)
+						{
+							continue;
+						}
 						if (codeProp.TargetObject is CodeCastExpression && ((CodeCastExpression)codeProp.TargetObject).Expression is CodeVariableReferenceExpression)
 						{
 							ComboBox2.SetSelectedVariableName(((CodeVariableReferenceExpression)((CodeCastExpression)codeProp.TargetObject).Expression).VariableName);
