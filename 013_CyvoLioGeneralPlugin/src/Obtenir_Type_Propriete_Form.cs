@@ -48,9 +48,9 @@ namespace CyvoLio.GeneralPlugin
                 enumerator.Dispose();
             }
 
-            if (!string.IsNullOrEmpty(This.Param1) && This.Var1_ComboBox.FindString(This.Param1) != -1)
+            if (!string.IsNullOrEmpty(This.Param1) && This.Var1_ComboBox.FindStringExact(This.Param1) != -1)
             {
-                This.Var1_ComboBox.Text = Conversions.ToString(This.Var1_ComboBox.Items[This.Var1_ComboBox.FindString(This.Param1)]);
+                This.Var1_ComboBox.Text = Conversions.ToString(This.Var1_ComboBox.Items[This.Var1_ComboBox.FindStringExact(This.Param1)]);
             }
 
             This.Var2_ComboBox.Tools = This.Tools;
