@@ -207,8 +207,8 @@ namespace CyvoLio.GeneralPlugin
                         {
                             if (((CodePropertyReferenceExpression)tmpTestFonction.Method.TargetObject).TargetObject is CodePropertyReferenceExpression)
                                 this.ControlsComboBox1.SetSelectedControl("Me." + ((CodePropertyReferenceExpression)((CodePropertyReferenceExpression)tmpTestFonction.Method.TargetObject).TargetObject).PropertyName);
-                            else
-                                this.ControlsComboBox1.SetSelectedControl(((CodePropertyReferenceExpression)((CodePropertyReferenceExpression)tmpTestFonction.Method.TargetObject).TargetObject).PropertyName);
+                            else if (((CodePropertyReferenceExpression)tmpTestFonction.Method.TargetObject).TargetObject is CodeFieldReferenceExpression)
+                                this.ControlsComboBox1.SetSelectedControl(((CodeFieldReferenceExpression)((CodePropertyReferenceExpression)tmpTestFonction.Method.TargetObject).TargetObject).FieldName);
                         }
                     }
                 }
