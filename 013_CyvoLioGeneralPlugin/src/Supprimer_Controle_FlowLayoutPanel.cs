@@ -154,8 +154,6 @@ namespace CyvoLio.GeneralPlugin
                 // Outside a function no code is produced.
                 if (fromFunction)
                 {
-                    // An empty or null Param1 falls through to the Variables form, which yields
-                    // "Variables..Controls".
                     if (!string.IsNullOrEmpty(Param1))
                     {
 
@@ -166,7 +164,8 @@ namespace CyvoLio.GeneralPlugin
 
                     }
                     else
-                        return new CodeMethodInvokeExpression(new CodeMethodReferenceExpression(new CodeTypeReferenceExpression("Variables." + Param1 + ".Controls"), "RemoveByKey"), new CodeSnippetExpression(Tools.TransformKeyVariables(Param2, true, true)));
+                        // Aucun panneau choisi : rien à générer
+                        return null;
 
                 }
                 else
