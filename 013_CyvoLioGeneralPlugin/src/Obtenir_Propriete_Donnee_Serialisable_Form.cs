@@ -321,9 +321,9 @@ namespace CyvoLio.GeneralPlugin
 			{
 				form.ComboBox1.Text = Conversions.ToString(form.ComboBox1.Items[form.ComboBox1.FindString(form.Param2)]);
 			}
-			if (Operators.CompareString(form.Param3, null, false) != 0 && form.ComboBox3.FindString(form.Param3) != -1)
+			if (Operators.CompareString(form.Param3, null, false) != 0 && form.ComboBox3.FindStringExact(form.Param3) != -1)
 			{
-				form.ComboBox3.Text = Conversions.ToString(form.ComboBox3.Items[form.ComboBox3.FindString(form.Param3)]);
+				form.ComboBox3.Text = Conversions.ToString(form.ComboBox3.Items[form.ComboBox3.FindStringExact(form.Param3)]);
 			}
 			form.ComboBox4.Tools = form.Tools;
 			form.ComboBox4.SetSelectedVariableName(form.Param4);
