@@ -38,18 +38,17 @@ Public Class Obtenir_Tous_Element_Selectionnes_CheckedListBox_Form
             Next
 
             If .Param1 <> Nothing Then
-                ' FindString matches the first item that starts with the saved text and ignores
-                ' case. A stored choice is restored only while that control still exists in the
-                ' project.
-                If .Boutons_ComboBox.FindString(.Param1) <> -1 Then
-                    .Boutons_ComboBox.Text = .Boutons_ComboBox.Items(.Boutons_ComboBox.FindString(.Param1))
+                ' FindStringExact matches the item equal to the saved text and ignores case. A
+                ' stored choice is restored only while that control still exists in the project.
+                If .Boutons_ComboBox.FindStringExact(.Param1) <> -1 Then
+                    .Boutons_ComboBox.Text = .Boutons_ComboBox.Items(.Boutons_ComboBox.FindStringExact(.Param1))
                 End If
             End If
             ' A string compared with Nothing is compared with "", so an empty Param2 leaves
             ' ComboBox1 unselected.
             If .Param2 <> Nothing Then
-                If .ComboBox1.FindString(.Param2) <> -1 Then
-                    .ComboBox1.Text = .ComboBox1.Items(.ComboBox1.FindString(.Param2))
+                If .ComboBox1.FindStringExact(.Param2) <> -1 Then
+                    .ComboBox1.Text = .ComboBox1.Items(.ComboBox1.FindStringExact(.Param2))
                 End If
             End If
         End With
