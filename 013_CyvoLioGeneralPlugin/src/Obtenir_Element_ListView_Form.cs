@@ -139,7 +139,7 @@ namespace CyvoLio.GeneralPlugin
                                 ControlsComboBox1.SetSelectedControl(((CodePropertyReferenceExpression)myExp.Method.TargetObject).PropertyName);
                             // Only a literal index is copied back. Expressions and variables leave
                             // the text box as it was.
-                            if (myExp.Parameters[0] is CodePrimitiveExpression)
+                            if (myExp.Parameters.Count > 0 && myExp.Parameters[0] is CodePrimitiveExpression)
                             {
                                 // Set the action text value
                                 ActionTextBox1.Text = Conversions.ToString(((CodePrimitiveExpression)myExp.Parameters[0]).Value);
