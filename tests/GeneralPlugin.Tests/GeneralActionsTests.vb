@@ -102,7 +102,25 @@ Public Class GeneralActionsTests
         Assert.Contains("Main: True" & vbLf & "Code:" & vbLf & code.Replace(edit, edited) & vbLf, output)
     End Sub
 
-    ''' <summary>The Params of a saved workflow: controls of another window, and a class project.</summary>
+    ''' <summary>Code of another shape than the refresh writes is read back as far as it goes.</summary>
+    <Theory>
+    <InlineData("Ajouter_Colonne_ListView", "Me.ListView1.Columns.Add(""Prenom"")", "Texte_Message_ActionTextBox=Prenom")>
+    <InlineData("Obtenir_Element_ListView", "Autre = Me.ListView1.Items()", "ComboBox1=Autre")>
+    <InlineData("Obtenir_Propriete_Donnee_Serialisable", "Autre = Donnee", "ComboBox4=Autre")>
+    <InlineData("Supprimer_Controle_FlowLayoutPanel", "Me.Controls.RemoveByKey(""Image"")", "Annee_ActionTextBox1=Image")>
+    Public Sub EditedCodeOfAnotherShapeIsReadBack(ByVal action As String, ByVal edited As String, ByVal parsed As String)
+        Answer(Function() Run(action),
+            Sub(dialog)
+                Dim form As ActionForm = CType(dialog, ActionForm)
+                form.CodeEditor_Shown = True
+                form.CodeEditor_Text = edited
+                Click(dialog, "ParseCode_Button")
+                Assert.Equal(parsed.Split("="c)(1), ValueOf(Find(Of Control)(dialog, parsed.Split("="c)(0))))
+                Click(dialog, "Cancel_Button")
+            End Sub)
+    End Sub
+
+    ''' <summary>The Params of a saved workflow: controls of another window, none, and a class project.</summary>
     <Theory>
     <InlineData("Ajouter_Colonne_ListView", "1=Form2.ListView2|2=Nom|3=False|4=1", "Variables.Form2.ListView2.Columns.Insert(1, ""Nom"")")>
     <InlineData("Determiner_Processus_Arriere_Plan", "1=Form2.BackgroundWorker2|2=Valeur", "Valeur = Variables.Form2.BackgroundWorker2.IsBusy")>
@@ -112,6 +130,8 @@ Public Class GeneralActionsTests
     <InlineData("Remove_Date_MonthCalendar", "1=Form2.MonthCalendar2|3=Date.Today", "Variables.Form2.MonthCalendar2.RemoveBoldedDate(Date.Today)")>
     <InlineData("Supprimer_Controle_FlowLayoutPanel", "1=Form2.FlowLayoutPanel2|2=Bouton", "Variables.Form2.FlowLayoutPanel2.Controls.RemoveByKey(""Bouton"")")>
     <InlineData("Vider_CheckedListBox", "1=Form2.CheckedListBox2", "Variables.Form2.CheckedListBox2.Items.Clear")>
+    <InlineData("Ajouter_Colonne_ListView", "2=Nom|3=True", "")>
+    <InlineData("Supprimer_Controle_FlowLayoutPanel", "2=Bouton", "")>
     <InlineData("Obtenir_Copyright_Projet", "1=Valeur|project=class", "Valeur = _manager.Info.Copyright")>
     <InlineData("Obtenir_Version_Projet", "1=Valeur|project=class", "Valeur = _manager.Info.Version.ToString()")>
     Public Sub TheSavedParamsGiveTheirCode(ByVal action As String, ByVal params As String, ByVal code As String)
@@ -204,6 +224,18 @@ Public Class GeneralActionsTests
             ClickOK)
         Assert.Contains("Code:" & vbLf & "Valeur = CType(Donnee,CyvoLio_GeneralPlugin_Types.Client).New_Property1" & vbLf, output)
         Assert.Contains("        Public Property New_Property2 As Object", IO.File.ReadAllLines(typed))
+    End Sub
+
+    ''' <summary>Reopened, the typed-data form chooses the saved property, not one whose name begins with it.</summary>
+    <Fact>
+    Public Sub ReopenedTheSavedPropertyIsChosen()
+        Dim folder As String = ProjectFolder()
+        IO.Directory.CreateDirectory(IO.Path.Combine(folder, "Datas Typed"))
+        IO.File.WriteAllText(IO.Path.Combine(folder, "Datas Typed", "Client.vb"), "Namespace CyvoLio_GeneralPlugin_Types" & vbLf & "    Public Class Client" & vbLf &
+                             "        Public Property NomComplet As Object" & vbLf & "        Public Property Nom As Object" & vbLf & "    End Class" & vbLf & "End Namespace" & vbLf)
+        Dim output As String = Answer(Function() Host(Plugin, "Obtenir_Propriete_Donnee_Serialisable", "--project", folder, "--var", "Donnee", "--var", "Valeur", "--modify",
+                                                      "--param", "1=Donnee", "--param", "2=Client (" & IO.Path.Combine("Datas Typed", "Client.vb") & ")", "--param", "3=Nom", "--param", "4=Valeur"), ClickOK)
+        Assert.Contains("Code:" & vbLf & "Valeur = CType(Donnee,CyvoLio_GeneralPlugin_Types.Client).Nom" & vbLf, output)
     End Sub
 
     ''' <summary>What each action's ResolveError makes of a compiler error about its Params.</summary>
