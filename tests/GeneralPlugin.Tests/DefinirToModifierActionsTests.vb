@@ -1,5 +1,5 @@
-''' <summary>The General plug-in's actions of issue 7, rows 11 to 19 (but 14), run from the example host as a user runs them.</summary>
-Public Class Issue7RowsElevenToNineteenTests
+''' <summary>The General plug-in's actions from Definir_Titre_Console to Modifier_Sous_Element_ListView, run from the example host as a user runs them.</summary>
+Public Class DefinirToModifierActionsTests
     Private Shared ReadOnly Plugin As String = PluginPath("CyvoLio.GeneralPlugin.dll")
     Private Shared ReadOnly Project As String = ProjectFolder(
         "Form1.Designer.vb", "Partial Class Form1" & vbLf & "Inherits System.Windows.Forms.Form" & vbLf & "Friend WithEvents Button1 As System.Windows.Forms.Button" & vbLf & "Friend WithEvents ListView1 As System.Windows.Forms.ListView" & vbLf & "End Class" & vbLf,

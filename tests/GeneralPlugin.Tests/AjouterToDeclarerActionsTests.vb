@@ -1,5 +1,5 @@
-''' <summary>Rows 2 to 10 of the General plug-in's actions (issue 7), run from the example host as a user runs them.</summary>
-Public Class Issue7RowsTwoToTenTests
+''' <summary>The General plug-in's actions from Ajouter_Controle_Onglet_Panel to Declarer_Propriete, run from the example host as a user runs them.</summary>
+Public Class AjouterToDeclarerActionsTests
     Private Shared ReadOnly Plugin As String = PluginPath("CyvoLio.GeneralPlugin.dll")
     Private Shared ReadOnly Project As String = ProjectFolder(
         "Form1.Designer.vb", Window("Form1", "Onglets As System.Windows.Forms.TabControl", "Grille As System.Windows.Forms.DataGridView", "Liste As System.Windows.Forms.ListBox", "Saisie As System.Windows.Forms.TextBox", "Notes As System.Windows.Forms.RichTextBox"),

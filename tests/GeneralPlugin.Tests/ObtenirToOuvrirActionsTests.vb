@@ -1,5 +1,5 @@
-''' <summary>The General plug-in's actions of rows 22 to 28 and 32, run from the example host as a user runs them.</summary>
-Public Class Issue8RowsTwentyTwoToThirtyTwoTests
+''' <summary>The General plug-in's actions from Obtenir_Information_Dates to Ouvrir_SaveFileDialog, run from the example host as a user runs them.</summary>
+Public Class ObtenirToOuvrirActionsTests
     Private Shared ReadOnly Plugin As String = PluginPath("CyvoLio.GeneralPlugin.dll")
     Private Shared ReadOnly Project As String = ProjectFolder(
         "Form1.Designer.vb", "Partial Class Form1" & vbLf & "Inherits System.Windows.Forms.Form" & vbLf & "Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog" & vbLf & "End Class",

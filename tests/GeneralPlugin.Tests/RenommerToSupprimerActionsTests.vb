@@ -1,5 +1,5 @@
-''' <summary>The General plug-in's actions of rows 35 to 43, run from the example host as a user runs them.</summary>
-Public Class Issue8RowsThirtyFiveToFortyThreeTests
+''' <summary>The General plug-in's actions from Renommer_Dossier to Supprimer_Valeur_Parametre_Tableau, run from the example host as a user runs them.</summary>
+Public Class RenommerToSupprimerActionsTests
     Private Shared ReadOnly Plugin As String = PluginPath("CyvoLio.GeneralPlugin.dll")
     Private Const Form1 As String = "Partial Class Form1" & vbLf & "Inherits System.Windows.Forms.Form" & vbLf &
         "Friend WithEvents Panel1 As System.Windows.Forms.Panel" & vbLf & "Friend WithEvents Panel2 As System.Windows.Forms.Panel" & vbLf &
