@@ -19,20 +19,17 @@ namespace CyvoLio.GeneralPlugin
             Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Obtenir_Propriete_Propriete", typeof(Obtenir_Propriete_Propriete).Assembly);
 
-            Obtenir_Propriete_Propriete This = this;
-            This.DisplayName = Variables.RM.GetString("DisplayName");
-            This.Description = Variables.RM.GetString("Description");
-            This.Category = Variables.RM.GetString("Category");
-            This.ToolBoxImage = global::CyvoLio.GeneralPlugin.My.Resources.Resources.obtenir_propriété_propriete;
-            This.CompatibleClass = false;
-            This.CompatibleFonctions = true;
-            This.FileHelp = Variables.RM.GetString("Help_File");
-            This.TargetCompatibility = CyvoLio.Plugins4.Action.Compatibility.All;
+            this.DisplayName = Variables.RM.GetString("DisplayName");
+            this.Description = Variables.RM.GetString("Description");
+            this.Category = Variables.RM.GetString("Category");
+            this.ToolBoxImage = global::CyvoLio.GeneralPlugin.My.Resources.Resources.obtenir_propriété_propriete;
+            this.CompatibleClass = false;
+            this.CompatibleFonctions = true;
+            this.FileHelp = Variables.RM.GetString("Help_File");
+            this.TargetCompatibility = CyvoLio.Plugins4.Action.Compatibility.All;
 
-            This.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
-            This.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
-
-            This = null;
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
         }
 
         public override bool Main()

@@ -24,16 +24,15 @@ namespace CyvoLio.GeneralPlugin
 
         void FonctionForm_Load(object sender, EventArgs e)
         {
-            Obtenir_Type_Propriete_Form This = this;
-            This.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-            This.Title = Variables.RM.GetString("DisplayName");
-            This.Help_File = Variables.RM.GetString("Help_File");
+            this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+            this.Title = Variables.RM.GetString("DisplayName");
+            this.Help_File = Variables.RM.GetString("Help_File");
 
-            This.Var1_ComboBox.Items.Clear();
+            this.Var1_ComboBox.Items.Clear();
             List<Plugins4.Action>.Enumerator enumerator = default(List<Plugins4.Action>.Enumerator);
             try
             {
-                enumerator = This.Tools.GetActionsOfFuntion(This.Tools.GetCurrentDocumentName()).GetEnumerator();
+                enumerator = this.Tools.GetActionsOfFuntion(this.Tools.GetCurrentDocumentName()).GetEnumerator();
                 while (enumerator.MoveNext())
                 {
                     Plugins4.Action a = enumerator.Current;
@@ -48,31 +47,28 @@ namespace CyvoLio.GeneralPlugin
                 enumerator.Dispose();
             }
 
-            if (!string.IsNullOrEmpty(This.Param1) && This.Var1_ComboBox.FindStringExact(This.Param1) != -1)
+            if (!string.IsNullOrEmpty(this.Param1) && this.Var1_ComboBox.FindStringExact(this.Param1) != -1)
             {
-                This.Var1_ComboBox.Text = Conversions.ToString(This.Var1_ComboBox.Items[This.Var1_ComboBox.FindStringExact(This.Param1)]);
+                this.Var1_ComboBox.Text = Conversions.ToString(this.Var1_ComboBox.Items[this.Var1_ComboBox.FindStringExact(this.Param1)]);
             }
 
-            This.Var2_ComboBox.Tools = This.Tools;
-            This.Var2_ComboBox.SetSelectedVariableName(This.Param2);
-            This = null;
+            this.Var2_ComboBox.Tools = this.Tools;
+            this.Var2_ComboBox.SetSelectedVariableName(this.Param2);
         }
 
         void FonctionForm_OnOKButtonClicked(object sender, EventArgs e)
         {
-            Obtenir_Type_Propriete_Form This = this;
-            if (Operators.CompareString(This.Var1_ComboBox.Text, "", false) == 0 || Operators.CompareString(This.Var2_ComboBox.GetSelectedVariableName(), "", false) == 0)
+            if (Operators.CompareString(this.Var1_ComboBox.Text, "", false) == 0 || Operators.CompareString(this.Var2_ComboBox.GetSelectedVariableName(), "", false) == 0)
             {
                 Interaction.MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), MsgBoxStyle.Exclamation, null);
                 return;
             }
 
-            This.Param1 = This.Var1_ComboBox.Text;
-            This.Param2 = This.Var2_ComboBox.GetSelectedVariableName();
+            this.Param1 = this.Var1_ComboBox.Text;
+            this.Param2 = this.Var2_ComboBox.GetSelectedVariableName();
 
-            This.DialogResult = DialogResult.OK;
-            This.Close();
-            This = null;
+            this.DialogResult = DialogResult.OK;
+            this.Close();
         }
 
         void FonctionForm_OnCancelButtonClicked(object sender, EventArgs e)

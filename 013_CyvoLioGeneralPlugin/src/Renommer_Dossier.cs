@@ -14,20 +14,17 @@ namespace CyvoLio.GeneralPlugin
             System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Renommer_Dossier", typeof(CyvoLio.GeneralPlugin.Renommer_Dossier).Assembly);
 
-            Renommer_Dossier This = this;
-            This.DisplayName = Variables.RM.GetString("DisplayName");
-            This.Description = Variables.RM.GetString("Description");
-            This.Category = Variables.RM.GetString("Category");
-            This.ToolBoxImage = CyvoLio.GeneralPlugin.My.Resources.Resources.Renommer_Fichier;
-            This.CompatibleClass = false;
-            This.CompatibleFonctions = true;
+            this.DisplayName = Variables.RM.GetString("DisplayName");
+            this.Description = Variables.RM.GetString("Description");
+            this.Category = Variables.RM.GetString("Category");
+            this.ToolBoxImage = CyvoLio.GeneralPlugin.My.Resources.Resources.Renommer_Fichier;
+            this.CompatibleClass = false;
+            this.CompatibleFonctions = true;
 
-            This.FileHelp = Variables.RM.GetString("Help_File");
+            this.FileHelp = Variables.RM.GetString("Help_File");
 
-            This.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
-            This.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
-
-            This = null;
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
         }
 
         public override bool Main()
