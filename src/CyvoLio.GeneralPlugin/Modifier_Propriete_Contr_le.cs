@@ -71,7 +71,7 @@ namespace CyvoLio.GeneralPlugin
                 StringWriter str = new StringWriter();
                 if (CustomVBCode != null)
                 {
-                    CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement((CodeStatement)(object)CustomVBCode, str, new CodeGeneratorOptions());
+                    CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement((CodeStatement)CustomVBCode, str, new CodeGeneratorOptions());
                 }
                 str.Close();
                 frm.CodeEditor_Text = str.ToString();

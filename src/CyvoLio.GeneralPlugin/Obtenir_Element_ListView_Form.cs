@@ -121,7 +121,7 @@ namespace CyvoLio.GeneralPlugin
             {
                 // This assumes the parsed unit holds one type whose first member is a method. A
                 // unit with a namespace but no type or member throws here.
-                foreach (CodeStatement statement in ((CodeMemberMethod)(object)sender.Namespaces[0].Types[0].Members[0]).Statements) // Supported only by Visual Basic
+                foreach (CodeStatement statement in ((CodeMemberMethod)sender.Namespaces[0].Types[0].Members[0]).Statements) // Supported only by Visual Basic
                 {
                     // Check if is a good statement
                     if (statement is CodeAssignStatement && ((CodeAssignStatement)statement).Left is CodeVariableReferenceExpression && ((CodeAssignStatement)statement).Right is CodeMethodInvokeExpression)

@@ -86,7 +86,7 @@ namespace CyvoLio.GeneralPlugin
 				StringWriter CustomVBCodeString = new StringWriter();
 				if (!(CustomVBCode is null))
 				{
-					CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement((CodeStatement)(object)CustomVBCode, CustomVBCodeString, new CodeGeneratorOptions());
+					CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement((CodeStatement)CustomVBCode, CustomVBCodeString, new CodeGeneratorOptions());
 				}
 				CustomVBCodeString.Close();
 				Fenetre.CodeEditor_Text = CustomVBCodeString.ToString();
