@@ -26,7 +26,7 @@ Partial Module AccessDatabaseTool
         For I As Integer = 1 To args.Count - 1
             argument = args(I)
             If argument.Contains(StringLookup.vJTYPmoav1CWes3o3W.xuhSNeqXf(26)) Then
-                argumentValue = argument.Split(New Char() {"="c})(1)
+                argumentValue = argument.Split(New Char() {"="c}, 2)(1)
                 Select Case argument.Split(New Char() {"="c})(0)
                     Case StringLookup.vJTYPmoav1CWes3o3W.xuhSNeqXf(32)
                         databasePath = argumentValue
@@ -109,11 +109,13 @@ Partial Module AccessDatabaseTool
                 If Not My.Computer.FileSystem.FileExists(My.Application.Info.DirectoryPath & StringLookup.vJTYPmoav1CWes3o3W.xuhSNeqXf(394)) Then
                     OpenConnection(databasePath, databasePassword)
                     Dim tableData As DataTable = GetTable(tableName)
-                    Dim exportStream As Stream = File.Create(My.Application.Info.DirectoryPath & StringLookup.vJTYPmoav1CWes3o3W.xuhSNeqXf(428))
-                    Dim serializer As BinaryFormatter = New BinaryFormatter
-                    serializer.Serialize(exportStream, tableData)
-                    exportStream.Close()
-                    Console.WriteLine(My.Application.Info.DirectoryPath & StringLookup.vJTYPmoav1CWes3o3W.xuhSNeqXf(462))
+                    If tableData.Columns.Count > 0 Then
+                        Dim exportStream As Stream = File.Create(My.Application.Info.DirectoryPath & StringLookup.vJTYPmoav1CWes3o3W.xuhSNeqXf(428))
+                        Dim serializer As BinaryFormatter = New BinaryFormatter
+                        serializer.Serialize(exportStream, tableData)
+                        exportStream.Close()
+                        Console.WriteLine(My.Application.Info.DirectoryPath & StringLookup.vJTYPmoav1CWes3o3W.xuhSNeqXf(462))
+                    End If
                     CloseConnection()
                 End If
             Case RunMode.ImportTable
@@ -121,10 +123,13 @@ Partial Module AccessDatabaseTool
                     OpenConnection(databasePath, databasePassword)
                     Dim importStream As Stream = File.OpenRead(importFile)
                     Dim serializer As BinaryFormatter = New BinaryFormatter
-                    Console.WriteLine(UpdateTable(CType(serializer.Deserialize(importStream), DataTable), tableName))
+                    Dim result As Int32 = UpdateTable(CType(serializer.Deserialize(importStream), DataTable), tableName)
+                    Console.WriteLine(result)
                     importStream.Close()
                     CloseConnection()
-                    My.Computer.FileSystem.DeleteFile(importFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                    If result > 0 Then
+                        My.Computer.FileSystem.DeleteFile(importFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                    End If
                 End If
         End Select
     End Sub
