@@ -41,8 +41,13 @@ Partial Public Class Creer_Donnee_Excel_Designer
         ' If Param1 is not among the listed names, the combo is left with no selection.
         ComboBox1.SelectedItem = CType(Me.ModelItem.GetCurrentValue, Creer_Donnee_Excel).Param1
 
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Creer_Donnee_Excel).ActionChanged, AddressOf ActionChanged
         AddHandler CType(Me.ModelItem.GetCurrentValue, Creer_Donnee_Excel).ActionChanged, AddressOf ActionChanged
 
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Creer_Donnee_Excel).ActionChanged, AddressOf ActionChanged
     End Sub
 
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox1.DropDownOpened
