@@ -42,6 +42,7 @@ Partial Public Class Définir_Feuille_Excel_Designer
         ' If Param1 is not among the listed names, the combo shows no selection.
         ComboBox1.SelectedItem = CType(Me.ModelItem.GetCurrentValue, Définir_Feuille_Excel).Param1
 
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Définir_Feuille_Excel).ActionChanged, AddressOf ActionChanged
         AddHandler CType(Me.ModelItem.GetCurrentValue, Définir_Feuille_Excel).ActionChanged, AddressOf ActionChanged
 
     End Sub
