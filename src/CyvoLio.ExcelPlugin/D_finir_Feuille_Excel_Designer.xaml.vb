@@ -8,6 +8,8 @@ Imports System.ComponentModel
 
 Partial Public Class Définir_Feuille_Excel_Designer
 
+    Private subscribedAction As Définir_Feuille_Excel
+
     Public Sub New()
         InitializeComponent()
     End Sub
@@ -51,7 +53,18 @@ Partial Public Class Définir_Feuille_Excel_Designer
 
         ' The handler is subscribed only after the list is filled, so later Param1 changes only
         ' update the shown text.
-        AddHandler CType(Me.ModelItem.GetCurrentValue(), Définir_Feuille_Excel).ActionChanged, AddressOf ActionChanged
+        If subscribedAction IsNot Nothing Then
+            RemoveHandler subscribedAction.ActionChanged, AddressOf ActionChanged
+        End If
+        subscribedAction = CType(Me.ModelItem.GetCurrentValue(), Définir_Feuille_Excel)
+        AddHandler subscribedAction.ActionChanged, AddressOf ActionChanged
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        If subscribedAction IsNot Nothing Then
+            RemoveHandler subscribedAction.ActionChanged, AddressOf ActionChanged
+            subscribedAction = Nothing
+        End If
     End Sub
 
     ''' <summary>
