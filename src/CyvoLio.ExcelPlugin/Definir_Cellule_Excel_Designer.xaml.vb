@@ -52,7 +52,12 @@ Partial Public Class Definir_Cellule_Excel_Designer
 
         ' The subscription comes after the list is filled, so later Param1 updates replace only
         ' the displayed text.
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue(), Definir_Cellule_Excel).ActionChanged, AddressOf ActionChanged
         AddHandler CType(Me.ModelItem.GetCurrentValue(), Definir_Cellule_Excel).ActionChanged, AddressOf ActionChanged
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue(), Definir_Cellule_Excel).ActionChanged, AddressOf ActionChanged
     End Sub
 
     ''' <summary>
