@@ -27,7 +27,12 @@ Public Class Enregistrer_Donnee_Excel_Designer
             End If
         Next
         ComboBox1.SelectedItem = (CType(Me.ModelItem.GetCurrentValue, Enregistrer_Donnee_Excel)).Param1
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Enregistrer_Donnee_Excel).ActionChanged, AddressOf ActionChanged
         AddHandler CType(Me.ModelItem.GetCurrentValue, Enregistrer_Donnee_Excel).ActionChanged, AddressOf ActionChanged
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Enregistrer_Donnee_Excel).ActionChanged, AddressOf ActionChanged
     End Sub
 
     Private Sub ComboBox1_DropDownOpened(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox1.DropDownOpened
