@@ -62,7 +62,7 @@ Partial Class Fermer_Donnee_Excel_Form
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Icon_Windows = My.Resources.Resources.fermer_donnee_excel
         Me.Name = "Fermer_Donnee_Excel_Form"
-        Me.Title = "Obtenir la description du projet"
+        Me.Title = "Fermer le classeur Excel"
         Me.Center_Panel.ResumeLayout(False)
         Me.Controls_Panel.ResumeLayout(False)
         Me.ResumeLayout(False)
