@@ -29,7 +29,12 @@ Public Class Fermer_Donnee_Excel_Designer
             If Not Variable.Array Then ComboBox1.Items.Add(Variable.Name)
         Next
         ComboBox1.SelectedItem = CType(Me.ModelItem.GetCurrentValue, Fermer_Donnee_Excel).Param1
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Fermer_Donnee_Excel).ActionChanged, AddressOf ActionChanged
         AddHandler CType(Me.ModelItem.GetCurrentValue, Fermer_Donnee_Excel).ActionChanged, AddressOf ActionChanged
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Fermer_Donnee_Excel).ActionChanged, AddressOf ActionChanged
     End Sub
 
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As System.EventArgs) Handles ComboBox1.DropDownOpened
