@@ -36,6 +36,10 @@ Public Class Imprimer_Feuille_Excel_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue, Imprimer_Feuille_Excel).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Imprimer_Feuille_Excel).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As System.EventArgs) Handles ComboBox1.DropDownOpened
         ' The current text is saved before the list is cleared, because clearing would lose the
         ' choice. If that name is no longer a variable, nothing stays selected.
