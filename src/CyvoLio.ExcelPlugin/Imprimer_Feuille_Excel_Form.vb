@@ -85,8 +85,9 @@ Public Class Imprimer_Feuille_Excel_Form
                         Dim code As CodeMethodInvokeExpression = CType((CType(item, CodeExpressionStatement).Expression), CodeMethodInvokeExpression)
                         If TypeOf code.Method.TargetObject Is CodeVariableReferenceExpression Then
                             ' Each matching call overwrites the selection, so the last one wins;
-                            ' the method name is not read, so the check box keeps its state.
+                            ' the method name sets the check box.
                             Boutons_ComboBox.SetSelectedVariableName(CType(code.Method.TargetObject, CodeVariableReferenceExpression).VariableName)
+                            CheckBox1.Checked = String.Equals(code.Method.MethodName, "PrintAllWorksheets", StringComparison.OrdinalIgnoreCase)
                         End If
                     End If
                 End If
