@@ -1,5 +1,7 @@
 Class Obtenir_Cellule_Excel_Designer
 
+    Private SubscribedAction As Obtenir_Cellule_Excel
+
     Public Sub New()
         InitializeComponent()
     End Sub
@@ -41,7 +43,18 @@ Class Obtenir_Cellule_Excel_Designer
         ComboBox1.SelectedItem = CType(Me.ModelItem.GetCurrentValue(), Obtenir_Cellule_Excel).Param1
 
         'Handle Action changed
-        AddHandler CType(Me.ModelItem.GetCurrentValue(), Obtenir_Cellule_Excel).ActionChanged, New Plugins4.Action.OnActionChangedEventHandler(AddressOf ActionChanged)
+        If SubscribedAction IsNot Nothing Then
+            RemoveHandler SubscribedAction.ActionChanged, New Plugins4.Action.OnActionChangedEventHandler(AddressOf ActionChanged)
+        End If
+        SubscribedAction = CType(Me.ModelItem.GetCurrentValue(), Obtenir_Cellule_Excel)
+        AddHandler SubscribedAction.ActionChanged, New Plugins4.Action.OnActionChangedEventHandler(AddressOf ActionChanged)
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        If SubscribedAction IsNot Nothing Then
+            RemoveHandler SubscribedAction.ActionChanged, New Plugins4.Action.OnActionChangedEventHandler(AddressOf ActionChanged)
+            SubscribedAction = Nothing
+        End If
     End Sub
 
     ''' <summary>
