@@ -9,6 +9,8 @@ Class Obtenir_Feuille_Excel_Designer
         End If
     End Sub
 
+    Private _Action As Obtenir_Feuille_Excel
+
     Private Sub ActivityDesigner_Loaded(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         ' Set before the ResourceManager reads any string so the texts come out in the plugin's
         ' culture.
@@ -26,7 +28,18 @@ Class Obtenir_Feuille_Excel_Designer
         Next
         ComboBox1.SelectedItem = CType(ModelItem.GetCurrentValue(), Obtenir_Feuille_Excel).Param1
 
-        AddHandler CType(ModelItem.GetCurrentValue(), Obtenir_Feuille_Excel).ActionChanged, AddressOf ActionChanged
+        If _Action IsNot Nothing Then
+            RemoveHandler _Action.ActionChanged, AddressOf ActionChanged
+        End If
+        _Action = CType(ModelItem.GetCurrentValue(), Obtenir_Feuille_Excel)
+        AddHandler _Action.ActionChanged, AddressOf ActionChanged
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        If _Action IsNot Nothing Then
+            RemoveHandler _Action.ActionChanged, AddressOf ActionChanged
+            _Action = Nothing
+        End If
     End Sub
 
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As System.EventArgs) Handles ComboBox1.DropDownOpened
