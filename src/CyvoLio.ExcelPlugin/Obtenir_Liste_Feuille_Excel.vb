@@ -173,10 +173,17 @@ Public Class Obtenir_Liste_Feuille_Excel
                         If Variable.Name = Me.Param1 Then
                             ok1 = True
                         End If
+                        If Variable.Name = Me.Param3 Then
+                            ok2 = True
+                        End If
                     Next
 
                     If ok1 = False Then
                         Tools.GetCurrentProjectVariableList.Add(New Variable(Param1, False, Nothing, Nothing, False))
+                    End If
+
+                    If ok2 = False AndAlso Param3 <> Param1 Then
+                        Tools.GetCurrentProjectVariableList.Add(New Variable(Param3, True, Nothing, Nothing, False))
                     End If
 
                     ' Adapter l'information de l'erreur :
