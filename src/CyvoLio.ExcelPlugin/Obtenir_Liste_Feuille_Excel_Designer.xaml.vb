@@ -35,7 +35,12 @@ Partial Public Class Obtenir_Liste_Feuille_Excel_Designer
 
         Me.ComboBox1.SelectedItem = DirectCast(Me.ModelItem.GetCurrentValue, Obtenir_Liste_Feuille_Excel).Param1
 
+        RemoveHandler DirectCast(Me.ModelItem.GetCurrentValue, Obtenir_Liste_Feuille_Excel).ActionChanged, AddressOf ActionChanged
         AddHandler DirectCast(Me.ModelItem.GetCurrentValue, Obtenir_Liste_Feuille_Excel).ActionChanged, AddressOf ActionChanged
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler DirectCast(Me.ModelItem.GetCurrentValue, Obtenir_Liste_Feuille_Excel).ActionChanged, AddressOf ActionChanged
     End Sub
 
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox1.DropDownOpened
