@@ -32,7 +32,12 @@ Partial Public Class Ouvrir_Fichier_Excel_Designer
         ' This selects a name only if it is among the listed non-array variables.
         ComboBox1.SelectedItem = DirectCast(Me.ModelItem.GetCurrentValue(), Ouvrir_Fichier_Excel).Param1
         ' This keeps the combo box in step when Param1 is changed through the Modify dialog.
+        RemoveHandler DirectCast(Me.ModelItem.GetCurrentValue(), Ouvrir_Fichier_Excel).ActionChanged, AddressOf ActionChanged
         AddHandler DirectCast(Me.ModelItem.GetCurrentValue(), Ouvrir_Fichier_Excel).ActionChanged, AddressOf ActionChanged
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler DirectCast(Me.ModelItem.GetCurrentValue(), Ouvrir_Fichier_Excel).ActionChanged, AddressOf ActionChanged
     End Sub
 
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As System.EventArgs) Handles ComboBox1.DropDownOpened
