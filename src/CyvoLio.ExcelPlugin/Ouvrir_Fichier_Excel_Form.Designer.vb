@@ -97,7 +97,7 @@ Partial Class Ouvrir_Fichier_Excel_Form
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Icon_Windows = My.Resources.ouvrir_fichier_excel
         Me.Name = "Ouvrir_Fichier_Excel_Form"
-        Me.Title = "Obtenir la description du projet"
+        Me.Title = "Ouvrir un fichier Excel"
         Me.Center_Panel.ResumeLayout(False)
         Me.Controls_Panel.ResumeLayout(False)
         Me.ResumeLayout(False)
