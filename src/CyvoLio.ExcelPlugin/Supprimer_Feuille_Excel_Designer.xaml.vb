@@ -30,7 +30,12 @@ Partial Public Class Supprimer_Feuille_Excel_Designer
         Next
         Me.ComboBox1.SelectedItem = CType(Me.ModelItem.GetCurrentValue(), Supprimer_Feuille_Excel).Param1
         ' From here on, model changes to Param1 update the card through ActionChanged.
+        RemoveHandler DirectCast(Me.ModelItem.GetCurrentValue(), Supprimer_Feuille_Excel).ActionChanged, AddressOf ActionChanged
         AddHandler DirectCast(Me.ModelItem.GetCurrentValue(), Supprimer_Feuille_Excel).ActionChanged, AddressOf ActionChanged
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As RoutedEventArgs) Handles MyBase.Unloaded
+        RemoveHandler DirectCast(Me.ModelItem.GetCurrentValue(), Supprimer_Feuille_Excel).ActionChanged, AddressOf ActionChanged
     End Sub
 
     Private Sub ComboBox1_DropDownOpened(sender As System.Object, e As System.EventArgs) Handles ComboBox1.DropDownOpened
