@@ -27,7 +27,12 @@ Partial Public Class Demarrer_Vocale_Designer
         Me.ComboBox1.SelectedItem = CType(Me.ModelItem.GetCurrentValue, Demarrer_Vocale).Param1
 
         ' Later Param1 changes, such as those made through the dialog, then update the combo text.
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Demarrer_Vocale).ActionChanged, AddressOf ActionChanged
         AddHandler CType(Me.ModelItem.GetCurrentValue, Demarrer_Vocale).ActionChanged, AddressOf ActionChanged
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles MyBase.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Demarrer_Vocale).ActionChanged, AddressOf ActionChanged
     End Sub
 
     Private Sub ComboBox1_DropDownOpened(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.DropDownOpened
