@@ -2,6 +2,8 @@ Imports System.Activities.Presentation.Model
 
 Partial Public Class Creer_Dossier_FTP_Designer
 
+    Private _subscribedActivity As Creer_Dossier_FTP
+
     Private Sub ActionChanged(sender As Object, propertyName As String, e As System.EventArgs)
 
         ' Only Param1 and Param2 refresh a control; other property names are ignored.
@@ -42,7 +44,20 @@ Partial Public Class Creer_Dossier_FTP_Designer
         Me.TextBox1.Text = CType(Me.ModelItem.GetCurrentValue(), Creer_Dossier_FTP).Param1
         Me.ComboBox1.SelectedItem = CType(Me.ModelItem.GetCurrentValue(), Creer_Dossier_FTP).Param2
 
-        AddHandler CType(Me.ModelItem.GetCurrentValue(), Creer_Dossier_FTP).ActionChanged, AddressOf ActionChanged
+        If _subscribedActivity IsNot Nothing Then
+            RemoveHandler _subscribedActivity.ActionChanged, AddressOf ActionChanged
+        End If
+        _subscribedActivity = CType(Me.ModelItem.GetCurrentValue(), Creer_Dossier_FTP)
+        AddHandler _subscribedActivity.ActionChanged, AddressOf ActionChanged
+
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+
+        If _subscribedActivity IsNot Nothing Then
+            RemoveHandler _subscribedActivity.ActionChanged, AddressOf ActionChanged
+            _subscribedActivity = Nothing
+        End If
 
     End Sub
 
