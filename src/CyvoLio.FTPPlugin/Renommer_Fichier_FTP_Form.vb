@@ -12,10 +12,10 @@ Public Class Renommer_Fichier_FTP_Form
             .Hote_ActionTextBox1.Tools = .Tools
             .ActionTextBox1.Tools = .Tools
 
-            ' These placeholders are not empty, so the emptiness check on OK and on refresh does
-            ' not catch a field the user left untouched.
-            .Hote_ActionTextBox1.Text = "/path/file to rename"
-            .ActionTextBox1.Text = "new name"
+            ' The fields start empty, so the emptiness check on OK and on refresh catches a field
+            ' the user left untouched.
+            .Hote_ActionTextBox1.Text = ""
+            .ActionTextBox1.Text = ""
 
             ' Initialisation des BoutonsVars
             .Boutons_ComboBox.Tools = .Tools
@@ -26,7 +26,7 @@ Public Class Renommer_Fichier_FTP_Form
             ' Chargé les valeurs des différents Params
             If .Param1 <> Nothing Then .Hote_ActionTextBox1.Text = .Param1
             ' As with Param1 just above, comparing a String to Nothing is also true for "", so an
-            ' empty stored parameter keeps the placeholder text.
+            ' empty stored parameter leaves the field empty.
             If .Param2 <> Nothing Then .ActionTextBox1.Text = .Param2
         End With
     End Sub
