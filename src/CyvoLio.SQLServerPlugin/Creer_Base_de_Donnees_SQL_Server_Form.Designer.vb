@@ -87,7 +87,7 @@ Partial Class Creer_Base_de_Donnees_SQL_Server_Form
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Icon_Windows = My.Resources.create_database
         Me.Name = "Creer_Base_de_Donnees_SQL_Server_Form"
-        Me.Title = "Obtenir la description du projet"
+        Me.Title = "Créer une base de données SQL Server"
         Me.Center_Panel.ResumeLayout(False)
         Me.Controls_Panel.ResumeLayout(False)
         Me.ResumeLayout(False)
