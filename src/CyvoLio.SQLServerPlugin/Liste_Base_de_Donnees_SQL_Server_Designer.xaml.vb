@@ -38,7 +38,12 @@ Partial Public Class Liste_Base_de_Donnees_SQL_Server_Designer
         Next
         ComboBox1.SelectedItem = CType(Me.ModelItem.GetCurrentValue, Liste_Base_de_Donnees_SQL_Server).Param1
 
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Liste_Base_de_Donnees_SQL_Server).ActionChanged, AddressOf ActionChanged
         AddHandler CType(Me.ModelItem.GetCurrentValue, Liste_Base_de_Donnees_SQL_Server).ActionChanged, AddressOf ActionChanged
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(ByVal sender As Object, ByVal e As RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Liste_Base_de_Donnees_SQL_Server).ActionChanged, AddressOf ActionChanged
     End Sub
 
     Private Sub ComboBox1_DropDownOpened(sender As System.Object, e As System.EventArgs) Handles ComboBox1.DropDownOpened
