@@ -62,8 +62,13 @@ Class Nombre_Elements_Table_SQL_Server_Designer
         TextBox1.Text = CType(Me.ModelItem.GetCurrentValue, Nombre_Elements_Table_SQL_Server).Param2
 
         '// Ajoute une gestion d'evenement
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Nombre_Elements_Table_SQL_Server).ActionChanged, AddressOf ActionChanged
         AddHandler CType(Me.ModelItem.GetCurrentValue, Nombre_Elements_Table_SQL_Server).ActionChanged, AddressOf ActionChanged
 
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Nombre_Elements_Table_SQL_Server).ActionChanged, AddressOf ActionChanged
     End Sub
 
     ''' <summary>
