@@ -22,7 +22,7 @@ Public Class DataPluginsTests
         New String() {SQL, "Liste_Base_de_Donnees_SQL_Server", "1=Liste", "Boutons_ComboBox=Liste", "Liste = CyvoLio_SQLServerPlugin.GetDatabases_SQLServer()"},
         New String() {SQL, "Liste_Colonnes_Table_SQL_Server", "1=Liste|2=Clients", "ActionTextBox1=Clients|Boutons_ComboBox=Liste", "Liste = CyvoLio_SQLServerPlugin.GetColumnsList_SQLServer(""Clients"")"},
         New String() {SQL, "Nombre_Colonnes_Table_SQL_Server", "1=Nb|2=Clients", "ActionTextBox1=Clients|Boutons_ComboBox=Nb", "Nb = CyvoLio_SQLServerPlugin.GetColumnsCountTable_SQLServer(""Clients"")"},
-        New String() {SQL, "Nombre_Elements_Table_SQL_Server", "1=Liste|2=Clients", "ActionTextBox1=Clients|Boutons_ComboBox=Liste", "Liste = CyvoLio_SQLServerPlugin.GetRowsCountTable_SQLServer(""Clients"")"},
+        New String() {SQL, "Nombre_Elements_Table_SQL_Server", "1=Nb|2=Clients", "ActionTextBox1=Clients|Boutons_ComboBox=Nb", "Nb = CyvoLio_SQLServerPlugin.GetRowsCountTable_SQLServer(""Clients"")"},
         New String() {SQL, "Renommer_Table_SQL_Server", "1=Nb|2=Clients|3=Anciens", "ActionTextBox1=Clients|ActionTextBox2=Anciens|Boutons_ComboBox=Nb", "Nb = CyvoLio_SQLServerPlugin.RenameTable_SQLServer(""Clients"", ""Anciens"")"},
         New String() {FTP, "Connecter_FTP", "1=ftp.exemple.fr|2=21|3=moi|4=secret", "Hote_ActionTextBox1=ftp.exemple.fr|Port_ActionTextBox=21|Utilisateur_ActionTextBox=moi|MotDePasse_ActionTextBox=secret|Boutons_ComboBox=", "CyvoLio_FTPPlugin.Connect(""ftp.exemple.fr"", 21, ""moi"", ""secret"")"},
         New String() {FTP, "Creer_Dossier_FTP", "1=/www/neuf", "Hote_ActionTextBox1=/www/neuf|Boutons_ComboBox=", "CyvoLio_FTPPlugin.CreateDirectory(""/www/neuf"")"},
