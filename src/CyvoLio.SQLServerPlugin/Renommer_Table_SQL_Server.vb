@@ -125,8 +125,9 @@ Public Class Renommer_Table_SQL_Server
                 errorToResole.ErrorSolutionExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Solution_Explain_BC30311"))
                 Return False
             ElseIf errorToResole.ErrorNumber = "BC30451" Then
-                ' BC30451 is handled by adding Param1 to the project variables when no variable
-                ' has that name yet; True reports the error as resolved.
+                ' BC30451 is handled by adding Param1 to the project variables when Param1 is set
+                ' and no variable has that name yet; True reports the error as resolved.
+                If Param1 = Nothing Then Return False
                 Dim Exist As Boolean = False
 
                 For Each Variable As Variable In Tools.GetCurrentProjectVariableList()
