@@ -132,6 +132,7 @@ Public Class Connecter_FTP
                     ' This error is only explained, not corrected, so False is returned.
                     Return False
                 Case "BC30451" 'Name "Connexion" is not declared. ==> Il faut créer la variable "Connect".
+                    If Param5 = Nothing Then Return False
                     Dim Exist As Boolean = False
                     ' Param5 is added as a project variable only if no variable with that name
                     ' exists, so repeating this fix creates no duplicate.
