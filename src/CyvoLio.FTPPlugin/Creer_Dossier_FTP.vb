@@ -146,6 +146,7 @@ Public Class Creer_Dossier_FTP
                 errorToResole.ErrorSolutionExplain = String.Format(System.Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Solution_Explain_BC30311"))
                 Return False
             ElseIf errorToResole.ErrorNumber = "BC30451" Then
+                If Param2 = Nothing Then Return False
                 ' The whole list is scanned without exiting early. The variable is added only
                 ' when no entry has the same name, so repeated resolution never duplicates it.
                 Dim exist As Boolean 'Si on ajoute une variable est ce qu'elle existe déjà (dans la liste ?) si c'est le cas il ne faut pas ajouter la ligne à la liste sinon on duplique la variable
