@@ -152,6 +152,7 @@ Public Class Creer_Base_de_Donnees_SQL_Server : Inherits Action
                 errorToResole.ErrorSolutionExplain = String.Format(System.Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Solution_Explain_BC30311"))
                 Return False
             ElseIf errorToResole.ErrorNumber = "BC30451" Then    'Le paramètre/la variable n'est pas déclaré(e)
+                If Me.Param1 = Nothing Then Return False
                 'Vérifie si la variable n'est pas déjà encodée
                 Dim VariableExists As Boolean = False
                 ' The loop scans the whole list with no early exit, so a single match is
