@@ -72,7 +72,7 @@ namespace CyvoLio.AccessPlugin
 			Boutons_ComboBox.FormattingEnabled = true;
 			Boutons_ComboBox.Name = "Boutons_ComboBox";
 			Boutons_ComboBox.Tools = null;
-			Boutons_ComboBox.VariablesToShow = VariablesComboBox.VariableType.Array;
+			Boutons_ComboBox.VariablesToShow = VariablesComboBox.VariableType.Variables;
 			// 
 			// Label1
 			// 
