@@ -22,6 +22,7 @@ namespace CyvoLio.AccessPlugin
 			this.InitializeComponent();
 
 			Loaded += ActivityDesigner_Loaded;
+			Unloaded += ActivityDesigner_Unloaded;
 		}
 
 		#endregion
@@ -70,6 +71,11 @@ namespace CyvoLio.AccessPlugin
 
 			((Nombre_Colonnes_Table_Access)this.ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
 
+		}
+
+		private void ActivityDesigner_Unloaded(object sender, RoutedEventArgs e)
+		{
+			((Nombre_Colonnes_Table_Access)this.ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
 		}
 
 		private void ComboBox1_DropDownOpened(object sender, EventArgs e)
