@@ -26,6 +26,10 @@ Partial Public Class Connecter_FTP_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue(), Connecter_FTP).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue(), Connecter_FTP).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     ''' <summary>
     ''' A blank entry first (no result variable: a bare call), then the non-array variables.
     ''' </summary>

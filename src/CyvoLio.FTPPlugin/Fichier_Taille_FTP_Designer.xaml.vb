@@ -26,6 +26,10 @@ Partial Public Class Fichier_Taille_FTP_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue(), Fichier_Taille_FTP).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue(), Fichier_Taille_FTP).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     ''' <summary>
     ''' The non-array variables, which can receive the size.
     ''' </summary>
