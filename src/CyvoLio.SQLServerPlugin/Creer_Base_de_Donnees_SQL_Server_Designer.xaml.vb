@@ -33,6 +33,10 @@ Class Creer_Base_de_Donnees_SQL_Server_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue, Creer_Base_de_Donnees_SQL_Server).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Creer_Base_de_Donnees_SQL_Server).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     ''' <summary>A blank entry first (no result variable: a bare call), then the non-array variables.</summary>
     Private Sub FillComboBox1()
         ComboBox1.Items.Clear()

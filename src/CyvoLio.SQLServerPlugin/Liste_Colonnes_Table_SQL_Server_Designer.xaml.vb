@@ -33,6 +33,10 @@ Class Liste_Colonnes_Table_SQL_Server_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue, Liste_Colonnes_Table_SQL_Server).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Liste_Colonnes_Table_SQL_Server).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     ''' <summary>The array variables, which can receive the list of columns.</summary>
     Private Sub FillComboBox1()
         ComboBox1.Items.Clear()
