@@ -21,6 +21,7 @@ namespace CyvoLio.GeneralPlugin
         public Ajouter_Colonne_ListView_Designer()
         {
             Loaded += new RoutedEventHandler(this.ActivityDesigner_Loaded);
+            Unloaded += new RoutedEventHandler(this.ActivityDesigner_Unloaded);
             InitializeComponent();
         }
 
@@ -56,6 +57,11 @@ namespace CyvoLio.GeneralPlugin
 
             // On recoit un UpdateDisplay.
             ((Ajouter_Colonne_ListView)this.ModelItem.GetCurrentValue()).ActionChanged += new Plugins4.Action.OnActionChangedEventHandler(this.ActionChanged);
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, RoutedEventArgs e)
+        {
+            ((Ajouter_Colonne_ListView)this.ModelItem.GetCurrentValue()).ActionChanged -= new Plugins4.Action.OnActionChangedEventHandler(this.ActionChanged);
         }
 
         /// <summary>

@@ -5,6 +5,7 @@ namespace CyvoLio.GeneralPlugin
         public Ajouter_Controle_Onglet_Panel_Designer() : base()
         {
             base.Loaded += this.ActivityDesigner_Loaded;
+            base.Unloaded += this.ActivityDesigner_Unloaded;
             InitializeComponent();
         }
 
@@ -34,6 +35,11 @@ namespace CyvoLio.GeneralPlugin
             this.ComboBox1.SelectedItem = ((Ajouter_Controle_Onglet_Panel)this.ModelItem.GetCurrentValue()).Param1;
 
             ((Ajouter_Controle_Onglet_Panel)this.ModelItem.GetCurrentValue()).ActionChanged += this.ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Ajouter_Controle_Onglet_Panel)this.ModelItem.GetCurrentValue()).ActionChanged -= this.ActionChanged;
         }
 
         private void ComboBox1_DropDownOpened(object sender, System.EventArgs e)

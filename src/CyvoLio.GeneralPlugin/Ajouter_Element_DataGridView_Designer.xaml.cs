@@ -7,6 +7,7 @@ namespace CyvoLio.GeneralPlugin
         public Ajouter_Element_DataGridView_Designer()
         {
             this.Loaded += ActivityDesigner_Loaded;
+            this.Unloaded += ActivityDesigner_Unloaded;
             InitializeComponent();
         }
 
@@ -35,6 +36,11 @@ namespace CyvoLio.GeneralPlugin
             ComboBox1.SelectedItem = ((GeneralPlugin.Ajouter_Element_DataGridView)this.ModelItem.GetCurrentValue()).Param1;
 
             ((GeneralPlugin.Ajouter_Element_DataGridView)this.ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((GeneralPlugin.Ajouter_Element_DataGridView)this.ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
         }
 
         private void ActionChanged(object sender, string propertyName, EventArgs e)

@@ -10,6 +10,7 @@ public partial class Ajouter_Element_ListBox_Designer : global::System.Activitie
     public Ajouter_Element_ListBox_Designer()
     {
         this.Loaded += new global::System.Windows.RoutedEventHandler(this.ActivityDesigner_Loaded);
+        this.Unloaded += new global::System.Windows.RoutedEventHandler(this.ActivityDesigner_Unloaded);
         this.InitializeComponent();
     }
 
@@ -67,6 +68,11 @@ public partial class Ajouter_Element_ListBox_Designer : global::System.Activitie
         // If Param1 is not among the listed names, nothing is selected and the box shows empty.
         this.ComboBox1.SelectedItem = ((Ajouter_Element_ListBox)this.ModelItem.GetCurrentValue()).Param1;
         ((Ajouter_Element_ListBox)this.ModelItem.GetCurrentValue()).ActionChanged += new global::CyvoLio.Plugins4.Action.OnActionChangedEventHandler(this.ActionChanged);
+    }
+
+    private void ActivityDesigner_Unloaded(object sender, global::System.Windows.RoutedEventArgs e)
+    {
+        ((Ajouter_Element_ListBox)this.ModelItem.GetCurrentValue()).ActionChanged -= new global::CyvoLio.Plugins4.Action.OnActionChangedEventHandler(this.ActionChanged);
     }
 
     /// <summary>

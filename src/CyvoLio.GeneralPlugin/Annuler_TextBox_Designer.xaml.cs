@@ -8,6 +8,7 @@ namespace CyvoLio.GeneralPlugin
         public Annuler_TextBox_Designer()
         {
             this.Loaded += this.ActivityDesigner_Loaded;
+            this.Unloaded += this.ActivityDesigner_Unloaded;
             this.InitializeComponent();
         }
 
@@ -29,6 +30,11 @@ namespace CyvoLio.GeneralPlugin
             this.ListTextBoxes();
             this.ComboBox1.SelectedItem = ((Annuler_TextBox)this.ModelItem.GetCurrentValue()).Param1;
             ((Annuler_TextBox)this.ModelItem.GetCurrentValue()).ActionChanged += this.ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Annuler_TextBox)this.ModelItem.GetCurrentValue()).ActionChanged -= this.ActionChanged;
         }
 
         private void ComboBox1_DropDownOpened(object sender, System.EventArgs e)

@@ -5,6 +5,7 @@ namespace CyvoLio.GeneralPlugin
         public Attendre_Appui_Touche_Continuer_Console_Designer()
         {
             this.Loaded += this.ActivityDesigner_Loaded;
+            this.Unloaded += this.ActivityDesigner_Unloaded;
             this.InitializeComponent();
         }
 
@@ -24,6 +25,11 @@ namespace CyvoLio.GeneralPlugin
             this.TextBlock1.Text = Variables.RM.GetString("Designer_Collaspe");
             this.TextBox1.Text = ((Attendre_Appui_Touche_Continuer_Console)this.ModelItem.GetCurrentValue()).Param1;
             ((Attendre_Appui_Touche_Continuer_Console)this.ModelItem.GetCurrentValue()).ActionChanged += this.ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Attendre_Appui_Touche_Continuer_Console)this.ModelItem.GetCurrentValue()).ActionChanged -= this.ActionChanged;
         }
     }
 }

@@ -5,6 +5,7 @@ namespace CyvoLio.GeneralPlugin
         public Convertir_Valeur_Propriete_Designer()
         {
             this.Loaded += this.ActivityDesigner_Loaded;
+            this.Unloaded += this.ActivityDesigner_Unloaded;
             this.InitializeComponent();
         }
 
@@ -33,6 +34,11 @@ namespace CyvoLio.GeneralPlugin
             this.ListVariables();
             this.ComboBox1.SelectedItem = ((Convertir_Valeur_Propriete)this.ModelItem.GetCurrentValue()).Param3;
             ((Convertir_Valeur_Propriete)this.ModelItem.GetCurrentValue()).ActionChanged += this.ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Convertir_Valeur_Propriete)this.ModelItem.GetCurrentValue()).ActionChanged -= this.ActionChanged;
         }
 
         private void ComboBox1_DropDownOpened(object sender, System.EventArgs e)

@@ -5,6 +5,7 @@ namespace CyvoLio.GeneralPlugin
         public Convertir_Valeur_Variable_Designer()
         {
             this.Loaded += this.ActivityDesigner_Loaded;
+            this.Unloaded += this.ActivityDesigner_Unloaded;
             this.InitializeComponent();
         }
 
@@ -34,6 +35,11 @@ namespace CyvoLio.GeneralPlugin
             this.ComboBox1.SelectedItem = ((Convertir_Valeur_Variable)this.ModelItem.GetCurrentValue()).Param1;
             this.ComboBox2.SelectedItem = ((Convertir_Valeur_Variable)this.ModelItem.GetCurrentValue()).Param3;
             ((Convertir_Valeur_Variable)this.ModelItem.GetCurrentValue()).ActionChanged += this.ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Convertir_Valeur_Variable)this.ModelItem.GetCurrentValue()).ActionChanged -= this.ActionChanged;
         }
 
         private void ComboBox_DropDownOpened(object sender, System.EventArgs e)

@@ -9,6 +9,7 @@ namespace CyvoLio.GeneralPlugin
         public Definir_Titre_Console_Designer()
         {
             this.Loaded += ActivityDesigner_Loaded;
+            this.Unloaded += ActivityDesigner_Unloaded;
             InitializeComponent();
         }
 
@@ -21,6 +22,11 @@ namespace CyvoLio.GeneralPlugin
 
             this.TextBox1.Text = ((Definir_Titre_Console)this.ModelItem.GetCurrentValue()).Param1;
             ((Definir_Titre_Console)this.ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Definir_Titre_Console)this.ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
         }
 
         private void ActionChanged(object sender, string propertyName, EventArgs e)

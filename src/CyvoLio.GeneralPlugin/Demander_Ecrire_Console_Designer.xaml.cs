@@ -9,6 +9,7 @@ namespace CyvoLio.GeneralPlugin
         public Demander_Ecrire_Console_Designer()
         {
             this.Loaded += ActivityDesigner_Loaded;
+            this.Unloaded += ActivityDesigner_Unloaded;
             InitializeComponent();
         }
 
@@ -22,6 +23,11 @@ namespace CyvoLio.GeneralPlugin
             ListVariables();
             this.ComboBox1.SelectedItem = ((Demander_Ecrire_Console)this.ModelItem.GetCurrentValue()).Param1;
             ((Demander_Ecrire_Console)this.ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Demander_Ecrire_Console)this.ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
         }
 
         private void ActionChanged(object sender, string propertyName, EventArgs e)

@@ -10,6 +10,7 @@ namespace CyvoLio.GeneralPlugin
         public Determiner_Fenetre_Ouverte_Designer()
         {
             this.Loaded += ActivityDesigner_Loaded;
+            this.Unloaded += ActivityDesigner_Unloaded;
 
             InitializeComponent();
         }
@@ -54,6 +55,11 @@ namespace CyvoLio.GeneralPlugin
             ComboBox2.SelectedItem = ((Determiner_Fenetre_Ouverte)ModelItem.GetCurrentValue()).Param2;
 
             ((Determiner_Fenetre_Ouverte)ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, RoutedEventArgs e)
+        {
+            ((Determiner_Fenetre_Ouverte)ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
         }
 
         private void ComboBox1_DropDownOpened(object sender, System.EventArgs e)

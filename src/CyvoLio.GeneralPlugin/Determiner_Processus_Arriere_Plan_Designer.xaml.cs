@@ -17,6 +17,7 @@ public partial class Determiner_Processus_Arriere_Plan_Designer : System.Activit
     public Determiner_Processus_Arriere_Plan_Designer()
     {
         this.Loaded += ActivityDesigner_Loaded;
+        this.Unloaded += ActivityDesigner_Unloaded;
         InitializeComponent();
     }
 
@@ -71,6 +72,11 @@ public partial class Determiner_Processus_Arriere_Plan_Designer : System.Activit
         ComboBox1.SelectedItem = ((Determiner_Processus_Arriere_Plan)ModelItem.GetCurrentValue()).Param1;
         ComboBox2.SelectedItem = ((Determiner_Processus_Arriere_Plan)ModelItem.GetCurrentValue()).Param2;
         ((Determiner_Processus_Arriere_Plan)ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+    }
+
+    private void ActivityDesigner_Unloaded(object sender, RoutedEventArgs e)
+    {
+        ((Determiner_Processus_Arriere_Plan)ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
     }
 
     /// <summary>

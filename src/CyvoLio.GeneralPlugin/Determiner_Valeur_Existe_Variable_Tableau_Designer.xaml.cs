@@ -7,6 +7,7 @@ namespace CyvoLio.GeneralPlugin
 		public Determiner_Valeur_Existe_Variable_Tableau_Designer()
 		{
 			Loaded += ActivityDesigner_Loaded;
+			Unloaded += ActivityDesigner_Unloaded;
 			InitializeComponent();
 		}
 
@@ -32,6 +33,11 @@ namespace CyvoLio.GeneralPlugin
 			}
 			ComboBox1.SelectedItem = ((Determiner_Valeur_Existe_Variable_Tableau)ModelItem.GetCurrentValue()).Param1;
 			((Determiner_Valeur_Existe_Variable_Tableau)ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+		}
+
+		private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+		{
+			((Determiner_Valeur_Existe_Variable_Tableau)ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
 		}
         private void ComboBox1_DropDownOpened(object sender, System.EventArgs e)
         {

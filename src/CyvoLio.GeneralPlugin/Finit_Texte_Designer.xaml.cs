@@ -9,6 +9,7 @@ namespace CyvoLio.GeneralPlugin
         public Finit_Texte_Designer()
         {
             this.Loaded += ActivityDesigner_Loaded;
+            this.Unloaded += ActivityDesigner_Unloaded;
             InitializeComponent();
         }
 
@@ -24,6 +25,11 @@ namespace CyvoLio.GeneralPlugin
             this.TextBox1.Text = ((Finit_Texte)this.ModelItem.GetCurrentValue()).Param3;
             this.ComboBox1.SelectedItem = ((Finit_Texte)this.ModelItem.GetCurrentValue()).Param1;
             ((Finit_Texte)this.ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Finit_Texte)this.ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
         }
 
         private void ActionChanged(object sender, string propertyName, EventArgs e)

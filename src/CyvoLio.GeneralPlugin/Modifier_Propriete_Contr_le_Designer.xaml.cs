@@ -9,6 +9,7 @@ namespace CyvoLio.GeneralPlugin
         public Modifier_Propriete_Contrôle_Designer()
         {
             this.Loaded += ActivityDesigner_Loaded;
+            this.Unloaded += ActivityDesigner_Unloaded;
             InitializeComponent();
         }
 
@@ -24,6 +25,11 @@ namespace CyvoLio.GeneralPlugin
             this.ComboBox1.SelectedItem = ((Modifier_Propriete_Contrôle)this.ModelItem.GetCurrentValue()).Param1;
             this.Label2.Content = ((Modifier_Propriete_Contrôle)this.ModelItem.GetCurrentValue()).Param2;
             ((Modifier_Propriete_Contrôle)this.ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Modifier_Propriete_Contrôle)this.ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
         }
 
         private void ActionChanged(object sender, string propertyName, EventArgs e)

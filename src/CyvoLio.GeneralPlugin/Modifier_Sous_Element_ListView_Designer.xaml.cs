@@ -14,6 +14,7 @@ namespace CyvoLio.GeneralPlugin
         public Modifier_Sous_Element_ListView_Designer()
         {
             this.Loaded += new RoutedEventHandler(this.ActivityDesigner_Loaded);
+            this.Unloaded += new RoutedEventHandler(this.ActivityDesigner_Unloaded);
             this.InitializeComponent();
         }
 
@@ -45,6 +46,11 @@ namespace CyvoLio.GeneralPlugin
             // If Param1 is not among the listed names, nothing ends up selected.
             this.ComboBox1.SelectedItem = ((Modifier_Sous_Element_ListView) base.ModelItem.GetCurrentValue()).Param1;
             ((Modifier_Sous_Element_ListView) base.ModelItem.GetCurrentValue()).ActionChanged += new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(this.ActionChanged);
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, RoutedEventArgs e)
+        {
+            ((Modifier_Sous_Element_ListView) base.ModelItem.GetCurrentValue()).ActionChanged -= new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(this.ActionChanged);
         }
 
         private void ComboBox1_DropDownOpened(object sender, EventArgs e)

@@ -14,6 +14,7 @@ namespace CyvoLio.GeneralPlugin
         public Modifier_Propriete_Propriete_Designer()
         {
             this.Loaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Loaded);
+            this.Unloaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Unloaded);
             PropList = new System.Collections.Generic.List<PropertyInfo>();
             InitializeComponent();
         }
@@ -100,6 +101,11 @@ namespace CyvoLio.GeneralPlugin
             ComboBox3.SelectedItem = ((Modifier_Propriete_Propriete)this.ModelItem.GetCurrentValue()).Param3;
 
             ((Modifier_Propriete_Propriete)this.ModelItem.GetCurrentValue()).ActionChanged += new Action.OnActionChangedEventHandler(ActionChanged);
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Modifier_Propriete_Propriete)this.ModelItem.GetCurrentValue()).ActionChanged -= new Action.OnActionChangedEventHandler(ActionChanged);
         }
 
         /// <summary>

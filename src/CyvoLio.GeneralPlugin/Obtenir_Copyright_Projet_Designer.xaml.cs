@@ -11,6 +11,7 @@ namespace CyvoLio.GeneralPlugin {
         /// </summary>
         public Obtenir_Copyright_Projet_Designer() {
             this.Loaded += new System.Windows.RoutedEventHandler(this.ActivityDesigner_Loaded);
+            this.Unloaded += new System.Windows.RoutedEventHandler(this.ActivityDesigner_Unloaded);
             // Cet appel est requis par le concepteur.
             InitializeComponent();
         }
@@ -39,6 +40,10 @@ namespace CyvoLio.GeneralPlugin {
             // subscription.
             this.ComboBox1.SelectedItem = ((Obtenir_Copyright_Projet)this.ModelItem.GetCurrentValue()).Param1;
             ((Obtenir_Copyright_Projet)this.ModelItem.GetCurrentValue()).ActionChanged += new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(this.ActionChanged);
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e) {
+            ((Obtenir_Copyright_Projet)this.ModelItem.GetCurrentValue()).ActionChanged -= new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(this.ActionChanged);
         }
 
         private void ComboBox1_DropDownOpened(object sender, EventArgs e) {

@@ -16,6 +16,7 @@ namespace CyvoLio.GeneralPlugin
             // Control filling waits for Loaded because ModelItem is not available in the
             // constructor.
             this.Loaded += ActivityDesigner_Loaded;
+            this.Unloaded += ActivityDesigner_Unloaded;
             InitializeComponent();
         }
 
@@ -81,6 +82,11 @@ namespace CyvoLio.GeneralPlugin
             TextBox1.Text = ((Obtenir_Element_ListView)ModelItem.GetCurrentValue()).Param2;
             //Ajoute un événement de modification
             ((Obtenir_Element_ListView)ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, RoutedEventArgs e)
+        {
+            ((Obtenir_Element_ListView)ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
         }
 
         private void ComboBox1_DropDownOpened(object sender, EventArgs e)

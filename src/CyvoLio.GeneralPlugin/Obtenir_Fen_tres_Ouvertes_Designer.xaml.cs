@@ -7,6 +7,7 @@ namespace CyvoLio.GeneralPlugin
         public Obtenir_Fenêtres_Ouvertes_Designer()
         {
             this.Loaded += new System.Windows.RoutedEventHandler(this.ActivityDesigner_Loaded);
+            this.Unloaded += new System.Windows.RoutedEventHandler(this.ActivityDesigner_Unloaded);
             InitializeComponent();
         }
 
@@ -27,6 +28,11 @@ namespace CyvoLio.GeneralPlugin
             ComboBox1_DropDownOpened(this, EventArgs.Empty);
             this.ComboBox1.SelectedItem = ((Obtenir_Fenêtres_Ouvertes)this.ModelItem.GetCurrentValue()).Param1;
             ((Obtenir_Fenêtres_Ouvertes)this.ModelItem.GetCurrentValue()).ActionChanged += new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(this.ActionChanged);
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Obtenir_Fenêtres_Ouvertes)this.ModelItem.GetCurrentValue()).ActionChanged -= new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(this.ActionChanged);
         }
 
         /// <summary>The array variables of the project, listed again at each opening.</summary>

@@ -14,6 +14,7 @@ namespace CyvoLio.GeneralPlugin
         public Obtenir_Information_Dates_Designer()
         {
             this.Loaded += ActivityDesigner_Loaded;
+            this.Unloaded += ActivityDesigner_Unloaded;
             //This call is required by the designer.
             InitializeComponent();
         }
@@ -44,6 +45,11 @@ namespace CyvoLio.GeneralPlugin
             ComboBox1.SelectedItem = ((Obtenir_Information_Dates)ModelItem.GetCurrentValue()).Param8;
 
             ((Obtenir_Information_Dates)ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, RoutedEventArgs e)
+        {
+            ((Obtenir_Information_Dates)ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
         }
 
         private void ComboBox1_DropDownOpened(object sender, EventArgs e)

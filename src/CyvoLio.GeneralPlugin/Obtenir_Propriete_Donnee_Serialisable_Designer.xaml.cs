@@ -15,6 +15,7 @@ namespace CyvoLio.GeneralPlugin
             // Hook Loaded before building the tree; the model item is only usable once the
             // designer has loaded.
             this.Loaded += this.ActivityDesigner_Loaded;
+            this.Unloaded += this.ActivityDesigner_Unloaded;
             InitializeComponent();
         }
 
@@ -49,6 +50,11 @@ namespace CyvoLio.GeneralPlugin
             // If Param1 is not among the listed names, the selection stays empty.
             this.ComboBox1.SelectedItem = ((Obtenir_Propriete_Donnee_Serialisable)this.ModelItem.GetCurrentValue()).Param1;
             ((Obtenir_Propriete_Donnee_Serialisable)this.ModelItem.GetCurrentValue()).ActionChanged += new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(this.ActionChanged);
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, RoutedEventArgs e)
+        {
+            ((Obtenir_Propriete_Donnee_Serialisable)this.ModelItem.GetCurrentValue()).ActionChanged -= new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(this.ActionChanged);
         }
 
         /// <summary>

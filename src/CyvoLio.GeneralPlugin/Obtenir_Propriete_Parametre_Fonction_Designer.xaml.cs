@@ -13,6 +13,7 @@ namespace CyvoLio.GeneralPlugin
         public Obtenir_Propriete_Parametre_Fonction_Designer()
         {
             this.Loaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Loaded);
+            this.Unloaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Unloaded);
             InitializeComponent();
         }
 
@@ -58,6 +59,11 @@ namespace CyvoLio.GeneralPlugin
             ComboBox4_DropDownOpened(this, EventArgs.Empty);
             ComboBox4.SelectedItem = Current.Param4;
             Current.ActionChanged += new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            Current.ActionChanged -= new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
         }
 
         /// <summary>The readable properties of the type shown in Label2, listed again at each opening.</summary>

@@ -12,6 +12,7 @@ namespace CyvoLio.GeneralPlugin
             // The handler is attached before InitializeComponent, and the combo box lists are
             // filled when the card loads.
             Loaded += ActivityDesigner_Loaded;
+            Unloaded += ActivityDesigner_Unloaded;
 
             InitializeComponent();
         }
@@ -88,6 +89,11 @@ namespace CyvoLio.GeneralPlugin
             //Ajoute un écouteur pour l'action
             ((Obtenir_Tous_Element_Panneau)this.ModelItem.GetCurrentValue()).ActionChanged += this.ActionChanged;
 
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Obtenir_Tous_Element_Panneau)this.ModelItem.GetCurrentValue()).ActionChanged -= this.ActionChanged;
         }
 
         /// <summary>

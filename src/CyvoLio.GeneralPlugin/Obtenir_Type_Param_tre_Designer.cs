@@ -10,6 +10,7 @@ namespace CyvoLio.GeneralPlugin
         public Obtenir_Type_Paramètre_Designer()
         {
             Loaded += new global::System.Windows.RoutedEventHandler(ActivityDesigner_Loaded);
+            Unloaded += new global::System.Windows.RoutedEventHandler(ActivityDesigner_Unloaded);
             InitializeComponent();
         }
 
@@ -65,6 +66,11 @@ namespace CyvoLio.GeneralPlugin
             ComboBox2.SelectedItem = ((Obtenir_Type_Paramètre)ModelItem.GetCurrentValue()).Param2;
 
             ((Obtenir_Type_Paramètre)ModelItem.GetCurrentValue()).ActionChanged += new global::CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, global::System.Windows.RoutedEventArgs e)
+        {
+            ((Obtenir_Type_Paramètre)ModelItem.GetCurrentValue()).ActionChanged -= new global::CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
         }
 
         /// <summary>

@@ -9,6 +9,7 @@ namespace CyvoLio.GeneralPlugin
         public Obtenir_Version_Projet_Designer() : base()
         {
             Loaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Loaded);
+            Unloaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Unloaded);
             this.InitializeComponent();
         }
     }

@@ -47,6 +47,11 @@ namespace CyvoLio.GeneralPlugin
             ((Obtenir_Version_Projet)ModelItem.GetCurrentValue()).ActionChanged += new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
         }
 
+        private void ActivityDesigner_Unloaded(object sender, RoutedEventArgs e)
+        {
+            ((Obtenir_Version_Projet)ModelItem.GetCurrentValue()).ActionChanged -= new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
+        }
+
         private void ComboBox1_DropDownOpened(object sender, EventArgs e)
         {
             // The current text is saved first because clearing Items would lose it.

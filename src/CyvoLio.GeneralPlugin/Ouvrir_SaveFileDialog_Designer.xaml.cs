@@ -16,6 +16,7 @@ namespace CyvoLio.GeneralPlugin
         public Ouvrir_SaveFileDialog_Designer()
         {
             Loaded += ActivityDesigner_Loaded;
+            Unloaded += ActivityDesigner_Unloaded;
             this.InitializeComponent();
         }
 
@@ -72,6 +73,11 @@ namespace CyvoLio.GeneralPlugin
             ComboBox2.SelectedItem = ((Ouvrir_SaveFileDialog)this.ModelItem.GetCurrentValue()).Param2;
 
             ((Ouvrir_SaveFileDialog)this.ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, RoutedEventArgs e)
+        {
+            ((Ouvrir_SaveFileDialog)this.ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
         }
 
         /// <summary>

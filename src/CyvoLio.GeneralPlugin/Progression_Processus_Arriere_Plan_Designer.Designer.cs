@@ -14,6 +14,7 @@ namespace CyvoLio.GeneralPlugin
 		public Progression_Processus_Arriere_Plan_Designer()
 		{
 			this.Loaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Loaded);
+			this.Unloaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Unloaded);
 			InitializeComponent();
 		}
 		

@@ -37,6 +37,11 @@ namespace CyvoLio.GeneralPlugin
 			ComboBox1.SelectedItem = ((Progression_Processus_Arriere_Plan) ModelItem.GetCurrentValue()).Param1;
 			((Progression_Processus_Arriere_Plan) ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
 		}
+
+		private void ActivityDesigner_Unloaded(global::System.Object sender, global::System.Windows.RoutedEventArgs e)
+		{
+			((Progression_Processus_Arriere_Plan) ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
+		}
 		/// <summary>
 		/// Rebuilds the list on every opening so that newly added workers show up. The text is
 		/// saved first because clearing the items resets the selection. If the old name is gone,

@@ -10,6 +10,7 @@ namespace CyvoLio.GeneralPlugin
         public Renommer_Dossier_Designer()
         {
             this.Loaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Loaded);
+            this.Unloaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Unloaded);
             this.InitializeComponent();
         }
 
@@ -38,6 +39,11 @@ namespace CyvoLio.GeneralPlugin
             TextBox2.Text = ((Renommer_Dossier)ModelItem.GetCurrentValue()).Param2;
 
             ((Renommer_Dossier)ModelItem.GetCurrentValue()).ActionChanged += new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Renommer_Dossier)ModelItem.GetCurrentValue()).ActionChanged -= new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
         }
     }
 }

@@ -14,6 +14,7 @@ namespace CyvoLio.GeneralPlugin {
         public Sous_Chaine_Texte_Designer()
         {
             Loaded += ActivityDesigner_Loaded;
+            Unloaded += ActivityDesigner_Unloaded;
             InitializeComponent();
         }
 
@@ -47,6 +48,11 @@ namespace CyvoLio.GeneralPlugin {
             TextBox1.Text = ((Sous_Chaine_Texte)ModelItem.GetCurrentValue()).Param2;
             ComboBox1.SelectedItem = ((Sous_Chaine_Texte)ModelItem.GetCurrentValue()).Param1;
             ((Sous_Chaine_Texte)ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, RoutedEventArgs e)
+        {
+            ((Sous_Chaine_Texte)ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
         }
 
         private void ComboBox1_DropDownOpened(object sender, EventArgs e)

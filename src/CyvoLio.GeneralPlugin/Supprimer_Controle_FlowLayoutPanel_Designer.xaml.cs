@@ -20,6 +20,7 @@ namespace CyvoLio.GeneralPlugin
         public Supprimer_Controle_FlowLayoutPanel_Designer()
         {
             this.Loaded += new RoutedEventHandler(ActivityDesigner_Loaded);
+            this.Unloaded += new RoutedEventHandler(ActivityDesigner_Unloaded);
             InitializeComponent();
         }
 
@@ -68,6 +69,11 @@ namespace CyvoLio.GeneralPlugin
 
             ((Supprimer_Controle_FlowLayoutPanel)this.ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
 
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Supprimer_Controle_FlowLayoutPanel)this.ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
         }
 
         /// <summary>

@@ -18,6 +18,7 @@ namespace CyvoLio.GeneralPlugin
 		public Supprimer_Controle_Panel_Designer() : base()
 		{
 			Loaded += ActivityDesigner_Loaded;
+			Unloaded += ActivityDesigner_Unloaded;
 
 			//Cet appel est requis par le concepteur.
 			InitializeComponent();
@@ -64,6 +65,11 @@ namespace CyvoLio.GeneralPlugin
 			//Chargement des propriétés
 			ComboBox1.SelectedItem = ((Supprimer_Controle_Panel)ModelItem.GetCurrentValue()).Param1;
 			((Supprimer_Controle_Panel)ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+		}
+
+		private void ActivityDesigner_Unloaded(object sender, RoutedEventArgs e)
+		{
+			((Supprimer_Controle_Panel)ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
 		}
 
 		/// <summary>

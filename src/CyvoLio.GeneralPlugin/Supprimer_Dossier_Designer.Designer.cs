@@ -19,6 +19,7 @@ namespace CyvoLio.GeneralPlugin
         public Supprimer_Dossier_Designer()
         {
             this.Loaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Loaded);
+            this.Unloaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Unloaded);
 
             this.InitializeComponent();
         }
@@ -43,6 +44,11 @@ namespace CyvoLio.GeneralPlugin
 
 
             ((Supprimer_Dossier)ModelItem.GetCurrentValue()).ActionChanged += new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Supprimer_Dossier)ModelItem.GetCurrentValue()).ActionChanged -= new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
         }
 
         [DebuggerNonUserCode()]

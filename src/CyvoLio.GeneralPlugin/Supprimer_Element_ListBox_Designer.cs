@@ -11,6 +11,7 @@ namespace CyvoLio.GeneralPlugin {
 
         public Supprimer_Element_ListBox_Designer() : base() {
             this.Loaded += new System.Windows.RoutedEventHandler(this.ActivityDesigner_Loaded);
+            this.Unloaded += new System.Windows.RoutedEventHandler(this.ActivityDesigner_Unloaded);
 
             this.InitializeComponent();
         }
@@ -51,6 +52,10 @@ namespace CyvoLio.GeneralPlugin {
             ComboBox1.SelectedItem = ((Supprimer_Element_ListBox)this.ModelItem.GetCurrentValue()).Param1;
             TextBox1.Text = ((Supprimer_Element_ListBox)this.ModelItem.GetCurrentValue()).Param2;
             ((Supprimer_Element_ListBox)this.ModelItem.GetCurrentValue()).ActionChanged += this.ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, RoutedEventArgs e) {
+            ((Supprimer_Element_ListBox)this.ModelItem.GetCurrentValue()).ActionChanged -= this.ActionChanged;
         }
 
         private void ComboBox1_DropDownOpened(object sender, EventArgs e) {

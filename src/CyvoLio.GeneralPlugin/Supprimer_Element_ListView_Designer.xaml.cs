@@ -13,6 +13,7 @@ namespace CyvoLio.GeneralPlugin
         public Supprimer_Element_ListView_Designer() : base()
         {
             Loaded += ActivityDesigner_Loaded;
+            Unloaded += ActivityDesigner_Unloaded;
             InitializeComponent();
         }
 
@@ -58,6 +59,11 @@ namespace CyvoLio.GeneralPlugin
             TextBox1.Text = ((Supprimer_Element_ListView)ModelItem.GetCurrentValue()).Param2;
 
             ((Supprimer_Element_ListView)ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, RoutedEventArgs e)
+        {
+            ((Supprimer_Element_ListView)ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
         }
 
         // Complèter la liste des Controls sans changer la valeur

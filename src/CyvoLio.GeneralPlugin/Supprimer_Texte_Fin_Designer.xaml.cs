@@ -24,6 +24,7 @@ namespace CyvoLio.GeneralPlugin
             // The handler is attached before InitializeComponent so that the Loaded event cannot
             // fire before a handler is in place.
             this.Loaded += new System.Windows.RoutedEventHandler(this.ActivityDesigner_Loaded);
+            this.Unloaded += new System.Windows.RoutedEventHandler(this.ActivityDesigner_Unloaded);
 
             InitializeComponent();
         }
@@ -63,6 +64,11 @@ namespace CyvoLio.GeneralPlugin
             TextBox1.Text = ((Supprimer_Texte_Fin)this.ModelItem.GetCurrentValue()).Param2;
             ComboBox1.SelectedItem = ((Supprimer_Texte_Fin)this.ModelItem.GetCurrentValue()).Param1;
             ((Supprimer_Texte_Fin)this.ModelItem.GetCurrentValue()).ActionChanged += new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Supprimer_Texte_Fin)this.ModelItem.GetCurrentValue()).ActionChanged -= new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
         }
 
         private void ComboBox1_DropDownOpened(System.Object sender, System.EventArgs e)

@@ -14,6 +14,7 @@ namespace CyvoLio.GeneralPlugin
         public Supprimer_Valeur_Parametre_Tableau_Designer()
         {
             this.Loaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Loaded);
+            this.Unloaded += new System.Windows.RoutedEventHandler(ActivityDesigner_Unloaded);
             InitializeComponent();
         }
 
@@ -35,6 +36,11 @@ namespace CyvoLio.GeneralPlugin
             ComboBox1_DropDownOpened(ComboBox1, EventArgs.Empty);
             ComboBox1.SelectedItem = ((Supprimer_Valeur_Parametre_Tableau)this.ModelItem.GetCurrentValue()).Param1;
             ((Supprimer_Valeur_Parametre_Tableau)this.ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Supprimer_Valeur_Parametre_Tableau)this.ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
         }
 
         private void ComboBox1_DropDownOpened(object sender, EventArgs e)

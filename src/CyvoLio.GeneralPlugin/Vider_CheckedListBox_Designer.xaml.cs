@@ -31,6 +31,7 @@ namespace CyvoLio.GeneralPlugin
             // Loaded is hooked before InitializeComponent; ModelItem is only read in the handler,
             // once the designer is attached.
             Loaded += this.ActivityDesigner_Loaded;
+            Unloaded += this.ActivityDesigner_Unloaded;
             this.InitializeComponent();
         }
         #region "Désigner Events"
@@ -64,6 +65,11 @@ namespace CyvoLio.GeneralPlugin
             ComboBox1.SelectedItem = ((Vider_CheckedListBox)ModelItem.GetCurrentValue()).Param1;
 
             ((Vider_CheckedListBox)this.ModelItem.GetCurrentValue()).ActionChanged += this.ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Vider_CheckedListBox)this.ModelItem.GetCurrentValue()).ActionChanged -= this.ActionChanged;
         }
 
         

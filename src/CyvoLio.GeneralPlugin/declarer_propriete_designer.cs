@@ -9,6 +9,7 @@ namespace CyvoLio.GeneralPlugin
         {
             // Subscribed before InitializeComponent.
             Loaded += ActivityDesigner_Loaded;
+            Unloaded += ActivityDesigner_Unloaded;
             InitializeComponent();
         }
 
@@ -36,6 +37,11 @@ namespace CyvoLio.GeneralPlugin
             TextBlock1.Text = Variables.RM.GetString("Designer_Collaspe");
             TextBox1.Text = ((Declarer_Propriete)ModelItem.GetCurrentValue()).Param1;
             ((Declarer_Propriete)ModelItem.GetCurrentValue()).ActionChanged += ActionChanged;
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Declarer_Propriete)ModelItem.GetCurrentValue()).ActionChanged -= ActionChanged;
         }
     }
 }

@@ -10,6 +10,7 @@ namespace CyvoLio.GeneralPlugin
         public Remove_Date_MonthCalendar_Designer()
         {
             this.Loaded += ActivityDesigner_Loaded;
+            this.Unloaded += ActivityDesigner_Unloaded;
             InitializeComponent();
         }
 
@@ -48,6 +49,11 @@ namespace CyvoLio.GeneralPlugin
             ComboBox1.SelectedItem = ((Remove_Date_MonthCalendar)ModelItem.GetCurrentValue()).Param1;
 
             ((Remove_Date_MonthCalendar)ModelItem.GetCurrentValue()).ActionChanged += new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
+        }
+
+        private void ActivityDesigner_Unloaded(object sender, System.Windows.RoutedEventArgs e)
+        {
+            ((Remove_Date_MonthCalendar)ModelItem.GetCurrentValue()).ActionChanged -= new CyvoLio.Plugins4.Action.OnActionChangedEventHandler(ActionChanged);
         }
 
         /// <summary>
