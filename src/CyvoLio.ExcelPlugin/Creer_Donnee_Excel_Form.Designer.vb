@@ -72,7 +72,7 @@ Partial Class Creer_Donnee_Excel_Form
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Icon_Windows = Global.CyvoLio.ExcelPlugin.My.Resources.Resources.creer_donnee_excel
         Me.Name = "Creer_Donnee_Excel_Form"
-        Me.Title = "Obtenir la description du projet"
+        Me.Title = "Créer un classeur Excel"
         Me.Center_Panel.ResumeLayout(False)
         Me.Controls_Panel.ResumeLayout(False)
         Me.ResumeLayout(False)

@@ -82,7 +82,7 @@ Partial Class Définir_Feuille_Excel_Form
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Icon_Windows = My.Resources.Resources.feuille_excel
         Me.Name = "Définir_Feuille_Excel_Form"
-        Me.Title = "Obtenir la description du projet"
+        Me.Title = "Définir la feuille Excel courante"
         Me.Center_Panel.ResumeLayout(false)
         Me.Controls_Panel.ResumeLayout(false)
         Me.ResumeLayout(false)

@@ -101,7 +101,7 @@ Partial Class Definir_Cellule_Excel_Form
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Icon_Windows = My.Resources.Resources.cellule
         Me.Name = "Definir_Cellule_Excel_Form"
-        Me.Title = "Obtenir la description du projet"
+        Me.Title = "Définir la valeur d'une cellule Excel"
         Me.Center_Panel.ResumeLayout(False)
         Me.Controls_Panel.ResumeLayout(False)
         Me.ResumeLayout(False)

@@ -70,7 +70,7 @@ Partial Class Imprimer_Feuille_Excel_Form
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Icon_Windows = My.Resources.Resources.imprimer_feuille_excel
         Me.Name = "Imprimer_Feuille_Excel_Form"
-        Me.Title = "Obtenir la description du projet"
+        Me.Title = "Imprimer une feuille Excel"
         Me.Center_Panel.ResumeLayout(False)
         Me.Controls_Panel.ResumeLayout(False)
         Me.ResumeLayout(False)

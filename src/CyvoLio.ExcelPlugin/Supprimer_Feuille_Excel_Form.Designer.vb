@@ -82,7 +82,7 @@ Partial Class Supprimer_Feuille_Excel_Form
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Icon_Windows = Global.CyvoLio.ExcelPlugin.My.Resources.Resources.supprimer_feuille_excel
         Me.Name = "Supprimer_Feuille_Excel_Form"
-        Me.Title = "Obtenir la description du projet"
+        Me.Title = "Supprimer une feuille Excel"
         Me.Center_Panel.ResumeLayout(False)
         Me.Controls_Panel.ResumeLayout(False)
         Me.ResumeLayout(False)

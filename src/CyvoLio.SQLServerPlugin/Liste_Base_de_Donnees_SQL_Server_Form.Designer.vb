@@ -64,7 +64,7 @@ Partial Class Liste_Base_de_Donnees_SQL_Server_Form
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Icon_Windows = My.Resources.Resources.databases
         Me.Name = "Liste_Base_de_Donnees_SQL_Server_Form"
-        Me.Title = "Obtenir la description du projet"
+        Me.Title = "Lister les bases de données SQL Server"
         Me.Center_Panel.ResumeLayout(False)
         Me.Controls_Panel.ResumeLayout(False)
         Me.ResumeLayout(False)

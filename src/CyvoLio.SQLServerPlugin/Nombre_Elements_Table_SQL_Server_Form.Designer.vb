@@ -87,7 +87,7 @@ Partial Class Nombre_Elements_Table_SQL_Server_Form
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Icon_Windows = Global.CyvoLio.SQLServerPlugin.My.Resources.Resources.table_rows
         Me.Name = "Nombre_Elements_Table_SQL_Server_Form"
-        Me.Title = "Obtenir la description du projet"
+        Me.Title = "Obtenir le nombre d'éléments d'une table SQL Server"
         Me.Center_Panel.ResumeLayout(False)
         Me.Controls_Panel.ResumeLayout(False)
         Me.ResumeLayout(False)
