@@ -34,6 +34,11 @@ Public Class DataPluginsTests
         Return Actions.Take(If(firstOfEach, 10, Actions.Length))
     End Function
 
+    ''' <summary>The rows that leave the optional result variable empty.</summary>
+    Public Shared Function RowsWithoutResult() As IEnumerable(Of Object())
+        Return Actions.Skip(10)
+    End Function
+
     Private Shared Function Run(ByVal plugin As String, ByVal action As String, ByVal ParamArray more As String()) As String()
         Return {PluginPath(plugin), action}.Concat(more).ToArray()
     End Function
@@ -118,6 +123,13 @@ Public Class DataPluginsTests
         Dim variable As String = Regex.Match(code, "^\w+").Value
         Assert.Matches("ResolveError BC30311: False\nErrorExplain: [^\n]*« " & Regex.Escape(param1) & " »", output)
         Assert.Matches("ResolveError BC30451: True\nErrorExplain: [^\n]*« " & variable & " »[^\n]*\nErrorSolutionExplain: [^\n]*« " & variable & " »[^\n]*\nVariables: " & variable & "\n", output)
+    End Sub
+
+    ''' <summary>With no result variable, no name of the action's is missing: BC30451 is left unresolved.</summary>
+    <Theory, MemberData(NameOf(RowsWithoutResult))>
+    Public Sub DeclaresNoVariableWithoutAResultVariable(ByVal plugin As String, ByVal action As String, ByVal params As String, ByVal fields As String, ByVal code As String)
+        Dim output As String = Host(Run(plugin, action, ParamOptions(params).Concat({"--error", "BC30451"}).ToArray()))
+        Assert.Contains("ResolveError BC30451: False" & vbLf & "ErrorExplain: " & vbLf, output)
     End Sub
 
     <Fact>

@@ -56,6 +56,20 @@ Public Class ExcelActionsTests
         Assert.Contains("Main: True" & vbLf & "Code:" & vbLf & code.Replace("Classeur", "Autre") & vbLf & "References: CyvoLio.ExcelLib.dll" & vbLf, output)
     End Sub
 
+    ''' <summary>Code that prints every sheet, parsed back, checks the box that gives it.</summary>
+    <Fact>
+    Public Sub ParsedCodeThatPrintsEverySheetChecksTheBox()
+        Dim output As String = Answer(Function() Run("Imprimer_Feuille_Excel"), Fill("Boutons_ComboBox=Autre"),
+            Sub(dialog)
+                Dim form As CyvoLio.Plugins4.ActionForm = CType(dialog, CyvoLio.Plugins4.ActionForm)
+                form.CodeEditor_Shown = True
+                form.CodeEditor_Text = "Classeur.PrintAllWorksheets(1)"
+                Click(dialog, "ParseCode_Button")
+            End Sub,
+            ClickOK)
+        Assert.Contains("Code:" & vbLf & "Classeur.PrintAllWorksheets(1)" & vbLf, output)
+    End Sub
+
     ''' <summary>OK with a required field empty warns and keeps the dialog open until the field is filled.</summary>
     <Theory>
     <InlineData("Creer_Donnee_Excel", "CheckBox1=True", "Boutons_ComboBox=Classeur")>
@@ -120,5 +134,13 @@ Public Class ExcelActionsTests
                         "ErrorSolutionExplain: La variable « Livre » a été ajoutée aux variables du projet." & vbLf &
                         "Variables: Classeur, Autre, Valeur, Feuilles(), Livre" & vbLf, output)
         Assert.Contains("ResolveError BC30311: False" & vbLf & "ErrorExplain: La valeur donnée au classeur « Livre » n'est pas du type attendu", output)
+    End Sub
+
+    ''' <summary>BC30451 also declares the missing array that receives the sheet names.</summary>
+    <Fact>
+    Public Sub ResolvesAMissingArrayOfSheetNames()
+        Dim output As String = Run("Obtenir_Liste_Feuille_Excel", "--param", "1=Classeur", "--param", "3=Noms", "--error", "BC30451")
+        Assert.Contains("ResolveError BC30451: True" & vbLf, output)
+        Assert.Contains("Variables: Classeur, Autre, Valeur, Feuilles(), Noms()" & vbLf, output)
     End Sub
 End Class
