@@ -25,20 +25,18 @@ namespace CyvoLio.GeneralPlugin
             // because Variables.RM is shared and may have been replaced by another action.
             System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
             CyvoLio.GeneralPlugin.Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Ajouter_Controle_Onglet_Panel", typeof(Ajouter_Controle_Onglet_Panel).Assembly);
-            var act = this;
-            act.DisplayName = Variables.RM.GetString("DisplayName");
-            act.Description = Variables.RM.GetString("Description");
-            act.Category = Variables.RM.GetString("Category");
-            act.ToolBoxImage = My.Resources.Resources.ajouter_onglet_tabcontrol;
+            this.DisplayName = Variables.RM.GetString("DisplayName");
+            this.Description = Variables.RM.GetString("Description");
+            this.Category = Variables.RM.GetString("Category");
+            this.ToolBoxImage = My.Resources.Resources.ajouter_onglet_tabcontrol;
             // Usable only inside functions, not at class level; this matches GetVBCode, which
             // returns null when FromFunction is false.
-            act.CompatibleClass = false;
-            act.CompatibleFonctions = true;
-            act.FileHelp = Variables.RM.GetString("Help_File");
-            act.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
-            act.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
-            act.Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression1"));
-            act = null;
+            this.CompatibleClass = false;
+            this.CompatibleFonctions = true;
+            this.FileHelp = Variables.RM.GetString("Help_File");
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
+            this.Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression1"));
         }
 
         public override bool Main()

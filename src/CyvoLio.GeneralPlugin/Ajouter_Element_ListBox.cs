@@ -18,19 +18,17 @@ public class Ajouter_Element_ListBox : global::CyvoLio.Plugins4.Action
         // repeat this because Variables.RM is shared and may have been replaced by another action.
         global::System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
         Variables.RM = new global::System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Ajouter_Element_ListBox", typeof(CyvoLio.GeneralPlugin.Ajouter_Element_ListBox).Assembly);
-        Ajouter_Element_ListBox instance = this;
-        instance.DisplayName = Variables.RM.GetString("DisplayName");
-        instance.Description = Variables.RM.GetString("Description");
-        instance.Category = Variables.RM.GetString("Category");
-        instance.ToolBoxImage = global::CyvoLio.GeneralPlugin.My.Resources.Resources.ajouter_element_listbox;
-        instance.CompatibleClass = false;
-        instance.CompatibleFonctions = true;
-        instance.FileHelp = Variables.RM.GetString("Help_File");
-        instance.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
-        instance.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
-        instance.Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression1"));
-        instance.Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression2"));
-        instance = null;
+        this.DisplayName = Variables.RM.GetString("DisplayName");
+        this.Description = Variables.RM.GetString("Description");
+        this.Category = Variables.RM.GetString("Category");
+        this.ToolBoxImage = global::CyvoLio.GeneralPlugin.My.Resources.Resources.ajouter_element_listbox;
+        this.CompatibleClass = false;
+        this.CompatibleFonctions = true;
+        this.FileHelp = Variables.RM.GetString("Help_File");
+        this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
+        this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
+        this.Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression1"));
+        this.Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression2"));
     }
 
     /// <summary>

@@ -20,31 +20,29 @@ namespace CyvoLio.GeneralPlugin
 		/// </summary>
 		private void FonctionForm_Load(object sender, EventArgs e)
 		{
-			Arreter_Processus_Arriere_Plan_Form CurrentForm = this;
-			CurrentForm.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-			CurrentForm.Title = Variables.RM.GetString("DisplayName");
-			CurrentForm.Help_File = Variables.RM.GetString("Help_File");
-			CurrentForm.ParseCode_Button_Visible = true;
-			CurrentForm.ControlsComboBox1.Tools = CurrentForm.Tools;
-			CurrentForm.ControlsComboBox1.ControlsTypesToShow.Add("System.ComponentModel.BackgroundWorker");
-			CurrentForm.ControlsComboBox1.ReloadControlsList();
-			CurrentForm.ControlsComboBox1.SetSelectedControl(CurrentForm.Param1);
+			this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+			this.Title = Variables.RM.GetString("DisplayName");
+			this.Help_File = Variables.RM.GetString("Help_File");
+			this.ParseCode_Button_Visible = true;
+			this.ControlsComboBox1.Tools = this.Tools;
+			this.ControlsComboBox1.ControlsTypesToShow.Add("System.ComponentModel.BackgroundWorker");
+			this.ControlsComboBox1.ReloadControlsList();
+			this.ControlsComboBox1.SetSelectedControl(this.Param1);
 		}
 		
 		private void FonctionForm_OnOKButtonClicked(object sender, EventArgs e)
 		{
-			Arreter_Processus_Arriere_Plan_Form CurrentForm = this;
 			// A worker must be chosen before the dialog can close with OK. An empty selection
 			// shows the incomplete-form message and keeps the dialog open.
-			if (string.IsNullOrEmpty(CurrentForm.ControlsComboBox1.GetSelectedControl()))
+			if (string.IsNullOrEmpty(this.ControlsComboBox1.GetSelectedControl()))
 			{
 				Interaction.MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), Constants.vbExclamation);
 			}
 			else
 			{
-				CurrentForm.Param1 = CurrentForm.ControlsComboBox1.GetSelectedControl();
-				CurrentForm.DialogResult = DialogResult.OK;
-				CurrentForm.Close();
+				this.Param1 = this.ControlsComboBox1.GetSelectedControl();
+				this.DialogResult = DialogResult.OK;
+				this.Close();
 			}
 		}
 		
@@ -56,8 +54,7 @@ namespace CyvoLio.GeneralPlugin
 		
 		private void FonctionForm_OnRefreshCodeButtonClick(object sender, EventArgs e)
 		{
-			Arreter_Processus_Arriere_Plan_Form CurrentForm = this;
-			if (string.IsNullOrEmpty(CurrentForm.ControlsComboBox1.GetSelectedControl()))
+			if (string.IsNullOrEmpty(this.ControlsComboBox1.GetSelectedControl()))
 			{
 				Interaction.MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), Constants.vbExclamation);
 			}
@@ -68,20 +65,20 @@ namespace CyvoLio.GeneralPlugin
 				// Me.<name>.CancelAsync(). Any other name is reached through the Variables module.
 				// For example, "Me.Worker1" drops its first 3 characters and gives
 				// Me.Worker1.CancelAsync().
-				if (CurrentForm.ControlsComboBox1.GetSelectedControl().StartsWith("Me."))
+				if (this.ControlsComboBox1.GetSelectedControl().StartsWith("Me."))
 				{
-					Code = new CodeMethodInvokeExpression(new CodeMethodReferenceExpression(new CodeFieldReferenceExpression(new CodeThisReferenceExpression(), CurrentForm.ControlsComboBox1.GetSelectedControl().Substring(3)), "CancelAsync"));
+					Code = new CodeMethodInvokeExpression(new CodeMethodReferenceExpression(new CodeFieldReferenceExpression(new CodeThisReferenceExpression(), this.ControlsComboBox1.GetSelectedControl().Substring(3)), "CancelAsync"));
 				}
 				else
 				{
-					Code = new CodeMethodInvokeExpression(new CodeMethodReferenceExpression(new CodeTypeReferenceExpression("Variables." + CurrentForm.ControlsComboBox1.GetSelectedControl()), "CancelAsync"));
+					Code = new CodeMethodInvokeExpression(new CodeMethodReferenceExpression(new CodeTypeReferenceExpression("Variables." + this.ControlsComboBox1.GetSelectedControl()), "CancelAsync"));
 				}
 				// The expression is written out as Visual Basic text and placed in the code
 				// editor.
 				StringWriter sw = new StringWriter();
 				System.CodeDom.Compiler.CodeDomProvider.CreateProvider("VB").GenerateCodeFromExpression(Code, sw, new System.CodeDom.Compiler.CodeGeneratorOptions());
 				sw.Close();
-				CurrentForm.CodeEditor_Text = sw.ToString();
+				this.CodeEditor_Text = sw.ToString();
 			}
 		}
 		

@@ -23,18 +23,17 @@ namespace CyvoLio.GeneralPlugin
         {
             Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Attendre_Appui_Touche_Continuer_Console", typeof(Attendre_Appui_Touche_Continuer_Console).Assembly);
-            Attendre_Appui_Touche_Continuer_Console attendreAppuiToucheContinuerConsole = this;
-            attendreAppuiToucheContinuerConsole.DisplayName = Variables.RM.GetString("DisplayName");
-            attendreAppuiToucheContinuerConsole.Description = Variables.RM.GetString("Description");
-            attendreAppuiToucheContinuerConsole.Category = Variables.RM.GetString("Category");
-            attendreAppuiToucheContinuerConsole.ToolBoxImage = Resources.Pause_Console;
-            attendreAppuiToucheContinuerConsole.CompatibleClass = false;
-            attendreAppuiToucheContinuerConsole.CompatibleFonctions = true;
-            attendreAppuiToucheContinuerConsole.FileHelp = Variables.RM.GetString("Help_File");
-            attendreAppuiToucheContinuerConsole.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
-            attendreAppuiToucheContinuerConsole.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
-            attendreAppuiToucheContinuerConsole.Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression1"));
-            attendreAppuiToucheContinuerConsole.Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression2"));
+            this.DisplayName = Variables.RM.GetString("DisplayName");
+            this.Description = Variables.RM.GetString("Description");
+            this.Category = Variables.RM.GetString("Category");
+            this.ToolBoxImage = Resources.Pause_Console;
+            this.CompatibleClass = false;
+            this.CompatibleFonctions = true;
+            this.FileHelp = Variables.RM.GetString("Help_File");
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
+            this.Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression1"));
+            this.Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression2"));
         }
 
         public override bool Main()

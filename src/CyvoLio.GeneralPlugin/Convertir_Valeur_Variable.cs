@@ -23,19 +23,18 @@ namespace CyvoLio.GeneralPlugin
             // the voice words are read in the plugin's current language.
             Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Convertir_Valeur_Variable", typeof(Convertir_Valeur_Variable).Assembly);
-            var MyIniFonction = this;
-            MyIniFonction.DisplayName = Variables.RM.GetString("DisplayName");
-            MyIniFonction.Description = Variables.RM.GetString("Description");
-            MyIniFonction.Category = Variables.RM.GetString("Category");
-            MyIniFonction.ToolBoxImage = My.Resources.Resources.convertir_valeur;
-            MyIniFonction.CompatibleClass = false;
-            MyIniFonction.CompatibleFonctions = true;
-            MyIniFonction.FileHelp = Variables.RM.GetString("Help_File");
-            MyIniFonction.TargetCompatibility = CyvoLio.Plugins4.Action.Compatibility.All;
+            this.DisplayName = Variables.RM.GetString("DisplayName");
+            this.Description = Variables.RM.GetString("Description");
+            this.Category = Variables.RM.GetString("Category");
+            this.ToolBoxImage = My.Resources.Resources.convertir_valeur;
+            this.CompatibleClass = false;
+            this.CompatibleFonctions = true;
+            this.FileHelp = Variables.RM.GetString("Help_File");
+            this.TargetCompatibility = CyvoLio.Plugins4.Action.Compatibility.All;
             // Three resource strings are added as voice-recognition words for this action.
-            MyIniFonction.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
-            MyIniFonction.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
-            MyIniFonction.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary3"));
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary3"));
         }
 
         public override bool Main()

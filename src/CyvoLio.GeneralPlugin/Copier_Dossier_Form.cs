@@ -192,71 +192,67 @@ namespace CyvoLio.GeneralPlugin
 
         void FonctionForm_Load(object sender, System.EventArgs e)
         {
-            var tempCopier_Dossier_Form = this;
-            tempCopier_Dossier_Form.CancelButtonText = Variables.RM.GetString("CancelButtonText");  // Définit le texte de CancelButton
-            tempCopier_Dossier_Form.Title = Variables.RM.GetString("DisplayName");                  // Définit le titre
-            tempCopier_Dossier_Form.Help_File = Variables.RM.GetString("Help_File");                // Définit l'adresse de l'aide
+            this.CancelButtonText = Variables.RM.GetString("CancelButtonText");  // Définit le texte de CancelButton
+            this.Title = Variables.RM.GetString("DisplayName");                  // Définit le titre
+            this.Help_File = Variables.RM.GetString("Help_File");                // Définit l'adresse de l'aide
 
             // Déclare l'objet 'Tools' pour le ActionTextBox
-            tempCopier_Dossier_Form.Texte_Message_ActionTextBox.Tools = tempCopier_Dossier_Form.Tools;
+            this.Texte_Message_ActionTextBox.Tools = this.Tools;
             // Both path boxes need Tools, presumably to handle the %(...)% key variables; it is
             // assigned here because the designer code leaves it null.
-            tempCopier_Dossier_Form.ActionTextBox1.Tools = tempCopier_Dossier_Form.Tools;
+            this.ActionTextBox1.Tools = this.Tools;
 
             // Defaults are written first and overwritten just below when saved parameters exist,
             // so a new action starts with sample paths.
-            tempCopier_Dossier_Form.Texte_Message_ActionTextBox.Text = @"%(APPLICATION=APPLICATION_PATH)%\Un dossier\Dossier à copier";     // Texte par défaut
-            tempCopier_Dossier_Form.ActionTextBox1.Text = @"%(APPLICATION=APPLICATION_PATH)%\Dossier une fois collé";     // Texte par défaut
+            this.Texte_Message_ActionTextBox.Text = @"%(APPLICATION=APPLICATION_PATH)%\Un dossier\Dossier à copier";     // Texte par défaut
+            this.ActionTextBox1.Text = @"%(APPLICATION=APPLICATION_PATH)%\Dossier une fois collé";     // Texte par défaut
 
             // Only null counts as "not saved"; an empty saved path still replaces the default.
-            if (Operators.CompareString(tempCopier_Dossier_Form.Param1, null, false) != 0)
+            if (Operators.CompareString(this.Param1, null, false) != 0)
             {
-                tempCopier_Dossier_Form.Texte_Message_ActionTextBox.Text = tempCopier_Dossier_Form.Param1; // On retransforme le paramètre
+                this.Texte_Message_ActionTextBox.Text = this.Param1; // On retransforme le paramètre
             }
-            if (Operators.CompareString(tempCopier_Dossier_Form.Param2, null, false) != 0)
+            if (Operators.CompareString(this.Param2, null, false) != 0)
             {
-                tempCopier_Dossier_Form.ActionTextBox1.Text = tempCopier_Dossier_Form.Param2; // On retransforme le paramètre
+                this.ActionTextBox1.Text = this.Param2; // On retransforme le paramètre
             }
             // Without a saved Param3, RadioButton1 stays checked as set in the designer, so
             // overwrite defaults to true.
-            if (Operators.CompareString(tempCopier_Dossier_Form.Param3, null, false) != 0)
+            if (Operators.CompareString(this.Param3, null, false) != 0)
             {
-                if (Conversions.ToBoolean(tempCopier_Dossier_Form.Param3))
+                if (Conversions.ToBoolean(this.Param3))
                 {
-                    tempCopier_Dossier_Form.RadioButton1.Checked = true;
+                    this.RadioButton1.Checked = true;
                 }
                 else
                 {
-                    tempCopier_Dossier_Form.RadioButton2.Checked = true;
+                    this.RadioButton2.Checked = true;
                 }
             }
 
 
-            tempCopier_Dossier_Form = null;
         }
 
         void FonctionForm_OnOKButtonClicked(object sender, System.EventArgs e)
         {
-            var tempCopier_Dossier_Form = this;
 
             // Both paths are required; the dialog stays open and nothing is saved while either box
             // is empty.
-            if (Operators.CompareString(tempCopier_Dossier_Form.Texte_Message_ActionTextBox.Text, "", false) == 0 || Operators.CompareString(tempCopier_Dossier_Form.ActionTextBox1.Text, "", false) == 0)
+            if (Operators.CompareString(this.Texte_Message_ActionTextBox.Text, "", false) == 0 || Operators.CompareString(this.ActionTextBox1.Text, "", false) == 0)
             {
                 Interaction.MsgBox(Variables.RM.GetString("Aucun_Nom"), MsgBoxStyle.Exclamation);
             }
             else
             {
-                tempCopier_Dossier_Form.Param1 = tempCopier_Dossier_Form.Texte_Message_ActionTextBox.Text;
-                tempCopier_Dossier_Form.Param2 = tempCopier_Dossier_Form.ActionTextBox1.Text;
+                this.Param1 = this.Texte_Message_ActionTextBox.Text;
+                this.Param2 = this.ActionTextBox1.Text;
                 // Stored as "True" or "False" so the designer and this form can read it back with
                 // ToBoolean.
-                tempCopier_Dossier_Form.Param3 = Conversions.ToString(tempCopier_Dossier_Form.RadioButton1.Checked);
+                this.Param3 = Conversions.ToString(this.RadioButton1.Checked);
                 DialogResult = DialogResult.OK;
-                tempCopier_Dossier_Form.Close();
+                this.Close();
             }
 
-            tempCopier_Dossier_Form = null;
         }
 
         void FonctionForm_OnCancelButtonClicked(object sender, System.EventArgs e)

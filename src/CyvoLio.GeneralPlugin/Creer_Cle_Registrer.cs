@@ -21,26 +21,25 @@ namespace CyvoLio.GeneralPlugin
             // the same reason.
             System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
             Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Creer_Cle_Registrer", typeof(CyvoLio.GeneralPlugin.Creer_Cle_Registrer).Assembly);
-            Creer_Cle_Registrer e = this;
             {
 
-                e.DisplayName = Variables.RM.GetString("DisplayName");
+                this.DisplayName = Variables.RM.GetString("DisplayName");
 
-                e.Description = Variables.RM.GetString("Description");
+                this.Description = Variables.RM.GetString("Description");
 
-                e.Category = Variables.RM.GetString("Category");
+                this.Category = Variables.RM.GetString("Category");
 
-                e.ToolBoxImage = global::CyvoLio.GeneralPlugin.My.Resources.Resources.creer_cle_registre;
+                this.ToolBoxImage = global::CyvoLio.GeneralPlugin.My.Resources.Resources.creer_cle_registre;
 
-                e.CompatibleClass = false;
+                this.CompatibleClass = false;
 
-                e.CompatibleFonctions = true;
+                this.CompatibleFonctions = true;
 
-                e.FileHelp = Variables.RM.GetString("Help_File");
+                this.FileHelp = Variables.RM.GetString("Help_File");
 
-                e.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
+                this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
 
-                e.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
+                this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
             }
         }
 

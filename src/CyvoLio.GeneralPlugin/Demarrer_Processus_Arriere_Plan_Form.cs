@@ -15,44 +15,42 @@ public partial class Demarrer_Processus_Arriere_Plan_Form
 
     private void FonctionForm_Load(object sender, EventArgs e)
     {
-        var with_1 = this;
-        with_1.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-        with_1.Title = Variables.RM.GetString("DisplayName");
-        with_1.Help_File = Variables.RM.GetString("Help_File");
-        with_1.ParseCode_Button_Visible = true;
-        with_1.ValueEdit1.Tools = with_1.Tools;
-        with_1.ControlsComboBox1.Tools = with_1.Tools;
-        with_1.ControlsComboBox1.ControlsTypesToShow.Add("System.ComponentModel.BackgroundWorker");
-        with_1.ControlsComboBox1.ReloadControlsList();
+        this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+        this.Title = Variables.RM.GetString("DisplayName");
+        this.Help_File = Variables.RM.GetString("Help_File");
+        this.ParseCode_Button_Visible = true;
+        this.ValueEdit1.Tools = this.Tools;
+        this.ControlsComboBox1.Tools = this.Tools;
+        this.ControlsComboBox1.ControlsTypesToShow.Add("System.ComponentModel.BackgroundWorker");
+        this.ControlsComboBox1.ReloadControlsList();
         // Param1 holds the chosen worker's name, with a "Me." prefix when it is a member of the
         // current form.
-        with_1.ControlsComboBox1.SetSelectedControl(with_1.Param1);
+        this.ControlsComboBox1.SetSelectedControl(this.Param1);
         // Param3 holds the generated argument code and Param2 with Param4 the raw value and its
         // editor type; the raw value is applied last, so it wins when both are stored.
-        if (StringType.StrCmp(with_1.Param3, null, false) != 0)
-            with_1.ValueEdit1.SetGeneratedCode(with_1.Param3);
-        if (StringType.StrCmp(with_1.Param2, null, false) != 0)
-            with_1.ValueEdit1.SetStrictValue(with_1.Param2, (ValueEdit.ValueType)Conversions.ToInteger(with_1.Param4));
+        if (StringType.StrCmp(this.Param3, null, false) != 0)
+            this.ValueEdit1.SetGeneratedCode(this.Param3);
+        if (StringType.StrCmp(this.Param2, null, false) != 0)
+            this.ValueEdit1.SetStrictValue(this.Param2, (ValueEdit.ValueType)Conversions.ToInteger(this.Param4));
     }
 
     private void FonctionForm_OnOKButtonClicked(object sender, EventArgs e)
     {
-        var with_1 = this;
         // The worker is the only required input; the argument may stay empty.
-        if (StringType.StrCmp(with_1.ControlsComboBox1.GetSelectedControl(), "", false) == 0)
+        if (StringType.StrCmp(this.ControlsComboBox1.GetSelectedControl(), "", false) == 0)
         {
             Interaction.MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), MsgBoxStyle.Exclamation);
             return;
         }
 
-        with_1.Param1 = with_1.ControlsComboBox1.GetSelectedControl();
-        with_1.Param2 = with_1.ValueEdit1.GetStrictValue();
+        this.Param1 = this.ControlsComboBox1.GetSelectedControl();
+        this.Param2 = this.ValueEdit1.GetStrictValue();
         // The editor type is stored as its integer text so Load can cast it back with
         // Conversions.ToInteger.
-        with_1.Param4 = Conversions.ToString((int)with_1.ValueEdit1.Editor);
-        with_1.Param3 = with_1.ValueEdit1.GetGeneratedCode();
-        with_1.DialogResult = DialogResult.OK;
-        with_1.Close();
+        this.Param4 = Conversions.ToString((int)this.ValueEdit1.Editor);
+        this.Param3 = this.ValueEdit1.GetGeneratedCode();
+        this.DialogResult = DialogResult.OK;
+        this.Close();
     }
 
     private void FonctionForm_OnCancelButtonClicked(object sender, EventArgs e)

@@ -122,12 +122,11 @@ namespace CyvoLio.GeneralPlugin
 
         private void FonctionForm_Load(object sender, EventArgs e)
         {
-            var _with1 = this;
-            _with1.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-            _with1.Title = Variables.RM.GetString("DisplayName");
-            _with1.Help_File = Variables.RM.GetString("Help_File");
-            _with1.Boutons_ComboBox.Tools = _with1.Tools;
-            _with1.Boutons_ComboBox.SetSelectedVariableName(_with1.Param1);
+            this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+            this.Title = Variables.RM.GetString("DisplayName");
+            this.Help_File = Variables.RM.GetString("Help_File");
+            this.Boutons_ComboBox.Tools = this.Tools;
+            this.Boutons_ComboBox.SetSelectedVariableName(this.Param1);
         }
 
         private void FonctionForm_OnOKButtonClicked(object sender, EventArgs e)

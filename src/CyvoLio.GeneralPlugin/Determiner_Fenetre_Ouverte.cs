@@ -19,18 +19,17 @@ namespace CyvoLio.GeneralPlugin
         {
             System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Determiner_Fenetre_Ouverte", typeof(Determiner_Fenetre_Ouverte).Assembly);
-            Determiner_Fenetre_Ouverte with_0 = this;
-            with_0.DisplayName = Variables.RM.GetString("DisplayName");
-            with_0.Description = Variables.RM.GetString("Description");
-            with_0.Category = Variables.RM.GetString("Category");
-            with_0.ToolBoxImage = Resources.ouvrir_fenetre;
-            with_0.CompatibleClass = false;
-            with_0.CompatibleFonctions = true;
-            with_0.FileHelp = Variables.RM.GetString("Help_File");
+            this.DisplayName = Variables.RM.GetString("DisplayName");
+            this.Description = Variables.RM.GetString("Description");
+            this.Category = Variables.RM.GetString("Category");
+            this.ToolBoxImage = Resources.ouvrir_fenetre;
+            this.CompatibleClass = false;
+            this.CompatibleFonctions = true;
+            this.FileHelp = Variables.RM.GetString("Help_File");
 
-            with_0.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
-            with_0.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
-            with_0.Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression1"));
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
+            this.Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression1"));
             
         }
 

@@ -11,49 +11,45 @@ namespace CyvoLio.GeneralPlugin
     {
         private void FonctionForm_Load(object sender, EventArgs e)
         {
-            var gthis = this;
-            gthis.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-            gthis.Title = Variables.RM.GetString("DisplayName");
-            gthis.Help_File = Variables.RM.GetString("Help_File");
-            gthis.ParseCode_Button_Visible = true;
-            gthis.ActionTextBox1.Tools = gthis.Tools;
+            this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+            this.Title = Variables.RM.GetString("DisplayName");
+            this.Help_File = Variables.RM.GetString("Help_File");
+            this.ParseCode_Button_Visible = true;
+            this.ActionTextBox1.Tools = this.Tools;
             ActionTextBox1.Text = "";
-            gthis.ControlsComboBox1.Tools = gthis.Tools;
-            gthis.ControlsComboBox1.ControlsTypesToShow.Add("System.Windows.Forms.FlowLayoutPanel");
-            gthis.ControlsComboBox1.ReloadControlsList();
-            gthis.ControlsComboBox1.SetSelectedControl(gthis.Param1);
-            if (!(Operators.CompareString(gthis.Param2, null, false) == 0))
+            this.ControlsComboBox1.Tools = this.Tools;
+            this.ControlsComboBox1.ControlsTypesToShow.Add("System.Windows.Forms.FlowLayoutPanel");
+            this.ControlsComboBox1.ReloadControlsList();
+            this.ControlsComboBox1.SetSelectedControl(this.Param1);
+            if (!(Operators.CompareString(this.Param2, null, false) == 0))
             {
-                gthis.ActionTextBox1.Text = gthis.Param2;
+                this.ActionTextBox1.Text = this.Param2;
             }
-            gthis.ComboBox1.Tools = gthis.Tools;
-            gthis.ComboBox1.SetSelectedVariableName(gthis.Param3);
-            gthis = null;
+            this.ComboBox1.Tools = this.Tools;
+            this.ComboBox1.SetSelectedVariableName(this.Param3);
         }
 
         private void FonctionForm_OnOKButtonClicked(object sender, EventArgs e)
         {
-            var gthis = this;
-            if (!(Operators.CompareString(gthis.ControlsComboBox1.GetSelectedControl(), "", false) == 0 || Operators.CompareString(gthis.ActionTextBox1.Text, "", false) == 0 || Operators.CompareString(gthis.ComboBox1.GetSelectedVariableName(), "", false) == 0))
+            if (!(Operators.CompareString(this.ControlsComboBox1.GetSelectedControl(), "", false) == 0 || Operators.CompareString(this.ActionTextBox1.Text, "", false) == 0 || Operators.CompareString(this.ComboBox1.GetSelectedVariableName(), "", false) == 0))
             {
-                gthis.Param1 = gthis.ControlsComboBox1.GetSelectedControl();
+                this.Param1 = this.ControlsComboBox1.GetSelectedControl();
                 if (Operators.CompareString(ActionTextBox1.Text, "", false) == 0)
                 {
-                    gthis.Param2 = "";
+                    this.Param2 = "";
                 }
                 else
                 {
-                    gthis.Param2 = ActionTextBox1.Text;
+                    this.Param2 = ActionTextBox1.Text;
                 }
-                gthis.Param3 = gthis.ComboBox1.GetSelectedVariableName();
-                gthis.DialogResult = System.Windows.Forms.DialogResult.OK;
-                gthis.Close();
+                this.Param3 = this.ComboBox1.GetSelectedVariableName();
+                this.DialogResult = System.Windows.Forms.DialogResult.OK;
+                this.Close();
             }
             else
             {
                 Interaction.MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), Microsoft.VisualBasic.MsgBoxStyle.Exclamation);
             }
-            gthis = null;
         }
 
         private void FonctionForm_OnCancelButtonClicked(object sender, EventArgs e)

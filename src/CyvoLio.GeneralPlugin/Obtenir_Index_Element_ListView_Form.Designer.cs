@@ -26,38 +26,34 @@ namespace CyvoLio.GeneralPlugin
 
         private void FonctionForm_Load(object sender, System.EventArgs e)
         {
-            Obtenir_Index_Element_ListView_Form _Form = this;
-            _Form.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-            _Form.Title = Variables.RM.GetString("DisplayName");
-            _Form.Help_File = Variables.RM.GetString("Help_File");
-            _Form.ParseCode_Button_Visible = true;
-            _Form.ActionTextBox1.Tools = _Form.Tools;
-            _Form.ControlsComboBox1.Tools = _Form.Tools;
-            _Form.ControlsComboBox1.ControlsTypesToShow.Add("System.Windows.Forms.ListView");
-            _Form.ControlsComboBox1.ReloadControlsList();
-            _Form.ControlsComboBox1.SetSelectedControl(_Form.Param1);
-            if (!string.IsNullOrEmpty(_Form.Param2)) {
-                _Form.ActionTextBox1.Text = _Form.Param2;
+            this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+            this.Title = Variables.RM.GetString("DisplayName");
+            this.Help_File = Variables.RM.GetString("Help_File");
+            this.ParseCode_Button_Visible = true;
+            this.ActionTextBox1.Tools = this.Tools;
+            this.ControlsComboBox1.Tools = this.Tools;
+            this.ControlsComboBox1.ControlsTypesToShow.Add("System.Windows.Forms.ListView");
+            this.ControlsComboBox1.ReloadControlsList();
+            this.ControlsComboBox1.SetSelectedControl(this.Param1);
+            if (!string.IsNullOrEmpty(this.Param2)) {
+                this.ActionTextBox1.Text = this.Param2;
             }
-            _Form.ComboBox1.Tools = _Form.Tools;
-            _Form.ComboBox1.SetSelectedVariableName(_Form.Param3);
-            _Form = null;
+            this.ComboBox1.Tools = this.Tools;
+            this.ComboBox1.SetSelectedVariableName(this.Param3);
 
         }
         private void FonctionForm_OnOKButtonClicked(object sender, System.EventArgs e)
         {
-            Obtenir_Index_Element_ListView_Form _Form = this;
 
-            if (string.IsNullOrEmpty(_Form.ControlsComboBox1.GetSelectedControl()) || string.IsNullOrEmpty(_Form.ComboBox1.GetSelectedVariableName())) {
+            if (string.IsNullOrEmpty(this.ControlsComboBox1.GetSelectedControl()) || string.IsNullOrEmpty(this.ComboBox1.GetSelectedVariableName())) {
                 Interaction.MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), MsgBoxStyle.Exclamation);
                 return;
             }
-            _Form.Param1 = _Form.ControlsComboBox1.GetSelectedControl();
-            _Form.Param2 = ActionTextBox1.Text;
-            _Form.Param3 = _Form.ComboBox1.GetSelectedVariableName();
-            _Form.DialogResult = DialogResult.OK;
-            _Form.Close();
-            _Form = null;
+            this.Param1 = this.ControlsComboBox1.GetSelectedControl();
+            this.Param2 = ActionTextBox1.Text;
+            this.Param3 = this.ComboBox1.GetSelectedVariableName();
+            this.DialogResult = DialogResult.OK;
+            this.Close();
 
         }
 

@@ -281,13 +281,12 @@ namespace CyvoLio.GeneralPlugin
 		
 		private void FonctionForm_Load(object sender, System.EventArgs e)
 		{
-			Obtenir_Propriete_Donnee_Serialisable_Form form = this;
-			form.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-			form.Title = Variables.RM.GetString("DisplayName");
-			form.Help_File = Variables.RM.GetString("Help_File");
-			form.ParseCode_Button_Visible = true;
-			form.ComboBox1.Items.Clear();
-			form.ComboBox3.Items.Clear();
+			this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+			this.Title = Variables.RM.GetString("DisplayName");
+			this.Help_File = Variables.RM.GetString("Help_File");
+			this.ParseCode_Button_Visible = true;
+			this.ComboBox1.Items.Clear();
+			this.ComboBox3.Items.Clear();
 			
 			ProjPath = Tools.GetCurrentProjectPath();
 			
@@ -307,7 +306,7 @@ namespace CyvoLio.GeneralPlugin
 								codeV.VisitCompilationUnit(parser.CompilationUnit, null);
 								if (codeV.codeCompileUnit.Namespaces[0].Name == "CyvoLio_GeneralPlugin_Types")
 								{
-									form.ComboBox1.Items.Add(codeV.codeCompileUnit.Namespaces[0].Types[0].Name + " (" + fileLongPath + ")");
+									this.ComboBox1.Items.Add(codeV.codeCompileUnit.Namespaces[0].Types[0].Name + " (" + fileLongPath + ")");
 								}
 							}
 						}
@@ -315,32 +314,31 @@ namespace CyvoLio.GeneralPlugin
 				}
 			}
 			
-			form.ComboBox2.Tools = form.Tools;
-			form.ComboBox2.SetSelectedVariableName(form.Param1);
-			if (Operators.CompareString(form.Param2, null, false) != 0 && form.ComboBox1.FindString(form.Param2) != -1)
+			this.ComboBox2.Tools = this.Tools;
+			this.ComboBox2.SetSelectedVariableName(this.Param1);
+			if (Operators.CompareString(this.Param2, null, false) != 0 && this.ComboBox1.FindString(this.Param2) != -1)
 			{
-				form.ComboBox1.Text = Conversions.ToString(form.ComboBox1.Items[form.ComboBox1.FindString(form.Param2)]);
+				this.ComboBox1.Text = Conversions.ToString(this.ComboBox1.Items[this.ComboBox1.FindString(this.Param2)]);
 			}
-			if (Operators.CompareString(form.Param3, null, false) != 0 && form.ComboBox3.FindStringExact(form.Param3) != -1)
+			if (Operators.CompareString(this.Param3, null, false) != 0 && this.ComboBox3.FindStringExact(this.Param3) != -1)
 			{
-				form.ComboBox3.Text = Conversions.ToString(form.ComboBox3.Items[form.ComboBox3.FindStringExact(form.Param3)]);
+				this.ComboBox3.Text = Conversions.ToString(this.ComboBox3.Items[this.ComboBox3.FindStringExact(this.Param3)]);
 			}
-			form.ComboBox4.Tools = form.Tools;
-			form.ComboBox4.SetSelectedVariableName(form.Param4);
+			this.ComboBox4.Tools = this.Tools;
+			this.ComboBox4.SetSelectedVariableName(this.Param4);
 		}
 		
 		private void FonctionForm_OnOKButtonClicked(object sender, System.EventArgs e)
 		{
-			Obtenir_Propriete_Donnee_Serialisable_Form form = this;
-			if (Operators.CompareString(form.ComboBox2.GetSelectedVariableName(), "", false) != 0 && Operators.CompareString(form.ComboBox1.Text, "", false) != 0 && Operators.CompareString(form.ComboBox3.Text, "", false) != 0 && Operators.CompareString(form.ComboBox4.GetSelectedVariableName(), "", false) != 0)
+			if (Operators.CompareString(this.ComboBox2.GetSelectedVariableName(), "", false) != 0 && Operators.CompareString(this.ComboBox1.Text, "", false) != 0 && Operators.CompareString(this.ComboBox3.Text, "", false) != 0 && Operators.CompareString(this.ComboBox4.GetSelectedVariableName(), "", false) != 0)
 			{
 				
-				form.Param1 = form.ComboBox2.GetSelectedVariableName();
-				form.Param2 = form.ComboBox1.Text;
-				form.Param3 = form.ComboBox3.Text;
-				form.Param4 = form.ComboBox4.GetSelectedVariableName();
-				form.DialogResult = DialogResult.OK;
-				form.Close();
+				this.Param1 = this.ComboBox2.GetSelectedVariableName();
+				this.Param2 = this.ComboBox1.Text;
+				this.Param3 = this.ComboBox3.Text;
+				this.Param4 = this.ComboBox4.GetSelectedVariableName();
+				this.DialogResult = DialogResult.OK;
+				this.Close();
 			}
 			else
 			{

@@ -18,17 +18,16 @@ namespace CyvoLio.GeneralPlugin
 			// Set after the UI culture so GetString returns strings for the current culture.
 			Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Obtenir_Propriete_Parametre_Fonction", typeof(Obtenir_Propriete_Parametre_Fonction).Assembly);
 			// All are required settings 
-			var _with1 = this;
-			_with1.DisplayName = Variables.RM.GetString("DisplayName");
-			_with1.Description = Variables.RM.GetString("Description");
-			_with1.Category = Variables.RM.GetString("Category");
-			_with1.ToolBoxImage = My.Resources.Resources.obtenir_propriete_parametre_fonction;
-			_with1.CompatibleClass = false;
-			_with1.CompatibleFonctions = true;
-			_with1.FileHelp = Variables.RM.GetString("Help_File");
-			_with1.TargetCompatibility = CyvoLio.Plugins4.Action.Compatibility.SevenVista;
-			_with1.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
-			_with1.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
+			this.DisplayName = Variables.RM.GetString("DisplayName");
+			this.Description = Variables.RM.GetString("Description");
+			this.Category = Variables.RM.GetString("Category");
+			this.ToolBoxImage = My.Resources.Resources.obtenir_propriete_parametre_fonction;
+			this.CompatibleClass = false;
+			this.CompatibleFonctions = true;
+			this.FileHelp = Variables.RM.GetString("Help_File");
+			this.TargetCompatibility = CyvoLio.Plugins4.Action.Compatibility.SevenVista;
+			this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
+			this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
 		}
 		public override bool Main()
 		{

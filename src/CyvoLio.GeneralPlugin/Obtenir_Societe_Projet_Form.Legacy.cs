@@ -17,15 +17,14 @@ namespace CyvoLio.GeneralPlugin
         /// </summary>
         private void FonctionForm_Load(object sender, EventArgs e)
         {
-            Obtenir_Societe_Projet_Form F = this;
             // initialisation de la classe resource
-            F.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-            F.Title = Variables.RM.GetString("DisplayName");
-            F.Help_File = Variables.RM.GetString("Help_File");
-            F.Boutons_ComboBox.Tools = F.Tools;
+            this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+            this.Title = Variables.RM.GetString("DisplayName");
+            this.Help_File = Variables.RM.GetString("Help_File");
+            this.Boutons_ComboBox.Tools = this.Tools;
             // Tools must be set before the variable is selected, so the combo box can look up the
             // project's variables.
-            F.Boutons_ComboBox.SetSelectedVariableName(F.Param1);
+            this.Boutons_ComboBox.SetSelectedVariableName(this.Param1);
         }
 
         /// <summary>
@@ -34,9 +33,8 @@ namespace CyvoLio.GeneralPlugin
 
         private void FonctionForm_OnOKButtonClicked(object sender, EventArgs e)
         {
-            Obtenir_Societe_Projet_Form F = this;
             // vérification que le formulaire est complet
-            if (Operators.CompareString(F.Boutons_ComboBox.GetSelectedVariableName(), "", false) == 0)
+            if (Operators.CompareString(this.Boutons_ComboBox.GetSelectedVariableName(), "", false) == 0)
             {
                 // An empty selection stops the dialog from closing, so Param1 is never set to an
                 // empty name.
@@ -44,11 +42,11 @@ namespace CyvoLio.GeneralPlugin
                 return;
             }
             // finalisation
-            F.Param1 = F.Boutons_ComboBox.GetSelectedVariableName();
+            this.Param1 = this.Boutons_ComboBox.GetSelectedVariableName();
             // DialogResult OK is what makes the caller copy Param1 and the code editor content
             // back into the action.
-            F.DialogResult = DialogResult.OK;
-            F.Close();
+            this.DialogResult = DialogResult.OK;
+            this.Close();
         }
 
         private void FonctionForm_OnCancelButtonClicked(object sender, EventArgs e)

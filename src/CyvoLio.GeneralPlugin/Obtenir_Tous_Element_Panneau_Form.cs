@@ -34,30 +34,29 @@ namespace CyvoLio.GeneralPlugin
 
         private void FonctionForm_Load(object sender, EventArgs e)
         {
-            CyvoLio.GeneralPlugin.Obtenir_Tous_Element_Panneau_Form tempForm = this;
 
             //Ajuste les paramètres de base de l'action
             //======================================================================
-            tempForm.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-            tempForm.Title = Variables.RM.GetString("DisplayName");
-            tempForm.Help_File = Variables.RM.GetString("Help_File");
+            this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+            this.Title = Variables.RM.GetString("DisplayName");
+            this.Help_File = Variables.RM.GetString("Help_File");
             // Turning on the Parse button lets the user's code be read back into the combo boxes
             // by FonctionForm_OnParseCodeButtonClick.
-            tempForm.ParseCode_Button_Visible = true;
+            this.ParseCode_Button_Visible = true;
 
             //Prépare les ComboBox
             //======================================================================
-            tempForm.ControlsComboBox1.Tools = tempForm.Tools;
+            this.ControlsComboBox1.Tools = this.Tools;
             // These type names must match the filter in the designer card, or the two places would
             // offer different panels.
-            tempForm.ControlsComboBox1.ControlsTypesToShow.Add("System.Windows.Forms.Panel");
-            tempForm.ControlsComboBox1.ControlsTypesToShow.Add("ComponentFactory.Krypton.Toolkit.KryptonPanel");
+            this.ControlsComboBox1.ControlsTypesToShow.Add("System.Windows.Forms.Panel");
+            this.ControlsComboBox1.ControlsTypesToShow.Add("ComponentFactory.Krypton.Toolkit.KryptonPanel");
             // The list is reloaded after the type filter is set, and before SetSelectedControl so
             // Param1 can be found.
-            tempForm.ControlsComboBox1.ReloadControlsList();
-            tempForm.ControlsComboBox1.SetSelectedControl(tempForm.Param1);
-            tempForm.ComboBox1.Tools = tempForm.Tools;
-            tempForm.ComboBox1.SetSelectedVariableName(tempForm.Param2);
+            this.ControlsComboBox1.ReloadControlsList();
+            this.ControlsComboBox1.SetSelectedControl(this.Param1);
+            this.ComboBox1.Tools = this.Tools;
+            this.ComboBox1.SetSelectedVariableName(this.Param2);
         }
 
         #endregion
@@ -70,24 +69,21 @@ namespace CyvoLio.GeneralPlugin
         {
             // An empty panel or variable blocks closing with a message. Param1 and Param2 are
             // written only when both are chosen.
-            CyvoLio.GeneralPlugin.Obtenir_Tous_Element_Panneau_Form tempForm = this;
             //Vérifie si la formension est correct
-            if (Operators.CompareString(tempForm.ControlsComboBox1.GetSelectedControl(), "", false) == 0 || Operators.CompareString(tempForm.ComboBox1.GetSelectedVariableName(), "", false) == 0)
+            if (Operators.CompareString(this.ControlsComboBox1.GetSelectedControl(), "", false) == 0 || Operators.CompareString(this.ComboBox1.GetSelectedVariableName(), "", false) == 0)
             {
                 Interaction.MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), MsgBoxStyle.Exclamation, null);
-                tempForm = null;
                 return;
             }
 
             //Enregistre les paramètres
-            tempForm.Param1 = tempForm.ControlsComboBox1.GetSelectedControl();
-            tempForm.Param2 = tempForm.ComboBox1.GetSelectedVariableName();
+            this.Param1 = this.ControlsComboBox1.GetSelectedControl();
+            this.Param2 = this.ComboBox1.GetSelectedVariableName();
 
             //Ferme le formulaire à la validation
-            tempForm.DialogResult = System.Windows.Forms.DialogResult.OK;
+            this.DialogResult = System.Windows.Forms.DialogResult.OK;
             // DialogResult is set before Close, so ShowDialog in Main and Modify returns OK.
-            tempForm.Close();
-            tempForm = null;
+            this.Close();
         }
 
         #endregion

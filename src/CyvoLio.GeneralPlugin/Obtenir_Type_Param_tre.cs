@@ -24,16 +24,15 @@ namespace CyvoLio.GeneralPlugin
 			Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Obtenir_Type_Paramètre", typeof (Obtenir_Type_Paramètre).Assembly);
 			
 			{
-				Obtenir_Type_Paramètre withBlock = this;
-				withBlock.DisplayName = Variables.RM.GetString("DisplayName");
-				withBlock.Description = Variables.RM.GetString("Description");
-				withBlock.Category = Variables.RM.GetString("Category");
-				withBlock.ToolBoxImage = GeneralPlugin.My.Resources.Resources.obtenir_type_variable;
-				withBlock.CompatibleClass = false;
-				withBlock.CompatibleFonctions = true;
-				withBlock.FileHelp = Variables.RM.GetString("Help_File");
-				withBlock.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
-				withBlock.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
+				this.DisplayName = Variables.RM.GetString("DisplayName");
+				this.Description = Variables.RM.GetString("Description");
+				this.Category = Variables.RM.GetString("Category");
+				this.ToolBoxImage = GeneralPlugin.My.Resources.Resources.obtenir_type_variable;
+				this.CompatibleClass = false;
+				this.CompatibleFonctions = true;
+				this.FileHelp = Variables.RM.GetString("Help_File");
+				this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
+				this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
 			}
 		}
 		

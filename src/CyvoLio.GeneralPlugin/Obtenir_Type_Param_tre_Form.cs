@@ -170,36 +170,34 @@ namespace CyvoLio.GeneralPlugin
 
         private void FonctionForm_Load(object sender, global::System.EventArgs e)
         {
-            var form = this;
-            form.CancelButtonText = global::CyvoLio.GeneralPlugin.Variables.RM.GetString("CancelButtonText");
-            form.Title = global::CyvoLio.GeneralPlugin.Variables.RM.GetString("DisplayName");
-            form.Help_File = global::CyvoLio.GeneralPlugin.Variables.RM.GetString("Help_File");
-            form.ParseCode_Button_Visible = true;
+            this.CancelButtonText = global::CyvoLio.GeneralPlugin.Variables.RM.GetString("CancelButtonText");
+            this.Title = global::CyvoLio.GeneralPlugin.Variables.RM.GetString("DisplayName");
+            this.Help_File = global::CyvoLio.GeneralPlugin.Variables.RM.GetString("Help_File");
+            this.ParseCode_Button_Visible = true;
 
             // Tools must be assigned before the saved names are selected, because the combo boxes
             // take their lists of settings and variables from it.
-            form.Var1_ComboBox.Tools = form.Tools;
-            form.Var1_ComboBox.SetSelectedSettingName(form.Param1);
-            form.Var2_ComboBox.Tools = form.Tools;
-            form.Var2_ComboBox.SetSelectedVariableName(form.Param2);
+            this.Var1_ComboBox.Tools = this.Tools;
+            this.Var1_ComboBox.SetSelectedSettingName(this.Param1);
+            this.Var2_ComboBox.Tools = this.Tools;
+            this.Var2_ComboBox.SetSelectedVariableName(this.Param2);
         }
 
         private void FonctionForm_OnOKButtonClicked(object sender, global::System.EventArgs e)
         {
-            var form = this;
             // Both a setting and a variable are required; a null selection counts as empty, and
             // the dialog stays open with a warning.
-            if ((form.Var1_ComboBox.GetSelectedSettingName() ?? "") == "" || (form.Var2_ComboBox.GetSelectedVariableName() ?? "") == "")
+            if ((this.Var1_ComboBox.GetSelectedSettingName() ?? "") == "" || (this.Var2_ComboBox.GetSelectedVariableName() ?? "") == "")
             {
                 global::Microsoft.VisualBasic.Interaction.MsgBox(global::CyvoLio.GeneralPlugin.Variables.RM.GetString("Formulaire_Incomplet"), global::Microsoft.VisualBasic.MsgBoxStyle.Exclamation);
                 return;
             }
 
-            form.Param1 = form.Var1_ComboBox.GetSelectedSettingName();
-            form.Param2 = form.Var2_ComboBox.GetSelectedVariableName();
+            this.Param1 = this.Var1_ComboBox.GetSelectedSettingName();
+            this.Param2 = this.Var2_ComboBox.GetSelectedVariableName();
 
-            form.DialogResult = global::System.Windows.Forms.DialogResult.OK;
-            form.Close();
+            this.DialogResult = global::System.Windows.Forms.DialogResult.OK;
+            this.Close();
         }
 
         private void FonctionForm_OnCancelButtonClicked(object sender, global::System.EventArgs e)

@@ -27,53 +27,51 @@ namespace CyvoLio.GeneralPlugin
 
         private void FonctionForm_Load(object sender, EventArgs e)
         {
-            var form = this;
-            form.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-            form.Title = Variables.RM.GetString("DisplayName");
-            form.Help_File = Variables.RM.GetString("Help_File");
+            this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+            this.Title = Variables.RM.GetString("DisplayName");
+            this.Help_File = Variables.RM.GetString("Help_File");
 
-            form.ParseCode_Button_Visible = true;
-            form.ActionTextBox1.Tools = form.Tools;
+            this.ParseCode_Button_Visible = true;
+            this.ActionTextBox1.Tools = this.Tools;
             // An empty or unset index defaults to "0", so a new action reads the first element of
             // the array setting.
             ActionTextBox1.Text = "0";
-            if (Operators.CompareString(form.Param2, null, false) != 0)
-                ActionTextBox1.Text = form.Param2;
+            if (Operators.CompareString(this.Param2, null, false) != 0)
+                ActionTextBox1.Text = this.Param2;
 
-            form.Boutons_ComboBox.Tools = form.Tools;
+            this.Boutons_ComboBox.Tools = this.Tools;
             // Param1 is the array setting's name, Param2 the index text and Param3 the target
             // variable; the combo boxes need Tools before a name can be selected.
-            form.Boutons_ComboBox.SetSelectedSettingName(form.Param1);
-            form.ComboBox1.Tools = form.Tools;
-            form.ComboBox1.SetSelectedVariableName(form.Param3);
+            this.Boutons_ComboBox.SetSelectedSettingName(this.Param1);
+            this.ComboBox1.Tools = this.Tools;
+            this.ComboBox1.SetSelectedVariableName(this.Param3);
         }
 
         private void FonctionForm_OnOKButtonClicked(object sender, System.EventArgs e)
         {
-            var form = this;
             // Both the setting and the target variable are required; only the index may be left
             // blank.
-            if (Operators.CompareString(form.Boutons_ComboBox.GetSelectedSettingName(), "", false) == 0 || Operators.CompareString(form.ComboBox1.GetSelectedVariableName(), "", false) == 0)
+            if (Operators.CompareString(this.Boutons_ComboBox.GetSelectedSettingName(), "", false) == 0 || Operators.CompareString(this.ComboBox1.GetSelectedVariableName(), "", false) == 0)
             {
                 Interaction.MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), Microsoft.VisualBasic.MsgBoxStyle.Exclamation);
                 return;
             }
 
-            form.Param1 = form.Boutons_ComboBox.GetSelectedSettingName();
+            this.Param1 = this.Boutons_ComboBox.GetSelectedSettingName();
             // A blank index is stored as "0" so the generated code always has an argument between
             // the parentheses.
             if (Operators.CompareString(ActionTextBox1.Text, "", false) == 0)
             {
-                form.Param2 = "0";
+                this.Param2 = "0";
             }
             else
             {
-                form.Param2 = ActionTextBox1.Text;
+                this.Param2 = ActionTextBox1.Text;
             }
 
-            form.Param3 = form.ComboBox1.GetSelectedVariableName();
-            form.DialogResult = System.Windows.Forms.DialogResult.OK;
-            form.Close();
+            this.Param3 = this.ComboBox1.GetSelectedVariableName();
+            this.DialogResult = System.Windows.Forms.DialogResult.OK;
+            this.Close();
         }
 
         private void FonctionForm_OnCancelButtonClicked(object sender, System.EventArgs e)

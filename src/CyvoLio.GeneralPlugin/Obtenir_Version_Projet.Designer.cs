@@ -12,18 +12,17 @@ namespace CyvoLio.GeneralPlugin
             System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
             Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Obtenir_Version_Projet", typeof(Obtenir_Version_Projet).Assembly);
             {
-                var withBlock = this;
-                withBlock.DisplayName = Variables.RM.GetString("DisplayName");
-                withBlock.Description = Variables.RM.GetString("Description");
-                withBlock.Category = Variables.RM.GetString("Category");
-                withBlock.ToolBoxImage = CyvoLio.GeneralPlugin.My.Resources.Resources.version_application;
-                withBlock.CompatibleClass = false;
-                withBlock.CompatibleFonctions = true;
-                withBlock.FileHelp = Variables.RM.GetString("Help_File");
-                withBlock.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
-                withBlock.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
-                withBlock.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary3"));
-                withBlock.Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression1"));
+                this.DisplayName = Variables.RM.GetString("DisplayName");
+                this.Description = Variables.RM.GetString("Description");
+                this.Category = Variables.RM.GetString("Category");
+                this.ToolBoxImage = CyvoLio.GeneralPlugin.My.Resources.Resources.version_application;
+                this.CompatibleClass = false;
+                this.CompatibleFonctions = true;
+                this.FileHelp = Variables.RM.GetString("Help_File");
+                this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
+                this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
+                this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary3"));
+                this.Voice_Recognition_Expressions_Dictionary.Add(Variables.RM.GetString("DictionaryExpression1"));
             }
         }
     }

@@ -18,20 +18,18 @@ namespace CyvoLio.GeneralPlugin
         /// </summary>
         private void FonctionForm_Load(object sender, EventArgs e)
         {
-            Ouvrir_OpenFileDialog_Form with_1 = this;
-            with_1.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-            with_1.Title = Variables.RM.GetString("DisplayName");
-            with_1.Help_File = Variables.RM.GetString("Help_File");
-            with_1.ParseCode_Button_Visible = true;
-            with_1.ControlsComboBox1.Tools = with_1.Tools;
+            this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+            this.Title = Variables.RM.GetString("DisplayName");
+            this.Help_File = Variables.RM.GetString("Help_File");
+            this.ParseCode_Button_Visible = true;
+            this.ControlsComboBox1.Tools = this.Tools;
             // Only OpenFileDialog fields are listed. The type is appended to the collection loaded
             // from resources, so it is added again each time the form loads.
-            with_1.ControlsComboBox1.ControlsTypesToShow.Add("System.Windows.Forms.OpenFileDialog");
-            with_1.ControlsComboBox1.ReloadControlsList();
-            with_1.ControlsComboBox1.SetSelectedControl(with_1.Param1);
-            with_1.ComboBox1.Tools = with_1.Tools;
-            with_1.ComboBox1.SetSelectedVariableName(with_1.Param2);
-            with_1 = null;
+            this.ControlsComboBox1.ControlsTypesToShow.Add("System.Windows.Forms.OpenFileDialog");
+            this.ControlsComboBox1.ReloadControlsList();
+            this.ControlsComboBox1.SetSelectedControl(this.Param1);
+            this.ComboBox1.Tools = this.Tools;
+            this.ComboBox1.SetSelectedVariableName(this.Param2);
         }
 
         /// <summary>
@@ -40,19 +38,17 @@ namespace CyvoLio.GeneralPlugin
         /// </summary>
         private void FonctionForm_OnOKButtonClicked(object sender, EventArgs e)
         {
-            Ouvrir_OpenFileDialog_Form with_1 = this;
-            if (with_1.ControlsComboBox1.GetSelectedControl() == "")
+            if (this.ControlsComboBox1.GetSelectedControl() == "")
             {
                 Interaction.MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), MsgBoxStyle.Exclamation);
                 return;
             }
             // Param1 holds the dialog name as the combo returns it, for example
             // "Me.OpenFileDialog1". Param2 may be empty.
-            with_1.Param1 = with_1.ControlsComboBox1.GetSelectedControl();
-            with_1.Param2 = with_1.ComboBox1.GetSelectedVariableName();
-            with_1.DialogResult = System.Windows.Forms.DialogResult.OK;
-            with_1.Close();
-            with_1 = null;
+            this.Param1 = this.ControlsComboBox1.GetSelectedControl();
+            this.Param2 = this.ComboBox1.GetSelectedVariableName();
+            this.DialogResult = System.Windows.Forms.DialogResult.OK;
+            this.Close();
         }
 
         private void FonctionForm_OnCancelButtonClicked(object sender, EventArgs e)

@@ -151,53 +151,49 @@ namespace CyvoLio.GeneralPlugin
 
 		private void FonctionForm_Load(object sender, EventArgs e)
 		{
-			var _Progression_Processus_Arriere_Plan_Form = this;
-			_Progression_Processus_Arriere_Plan_Form.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-			_Progression_Processus_Arriere_Plan_Form.Title = Variables.RM.GetString("DisplayName");
-			_Progression_Processus_Arriere_Plan_Form.Help_File = Variables.RM.GetString("Help_File");
-			_Progression_Processus_Arriere_Plan_Form.ParseCode_Button_Visible = true;
-			_Progression_Processus_Arriere_Plan_Form.ActionTextBox1.Tools = _Progression_Processus_Arriere_Plan_Form.Tools;
-			_Progression_Processus_Arriere_Plan_Form.ValueEdit1.Tools = _Progression_Processus_Arriere_Plan_Form.Tools;
-			_Progression_Processus_Arriere_Plan_Form.ActionTextBox1.Text = "0";
-			_Progression_Processus_Arriere_Plan_Form.ControlsComboBox1.Tools = _Progression_Processus_Arriere_Plan_Form.Tools;
-			_Progression_Processus_Arriere_Plan_Form.ControlsComboBox1.ControlsTypesToShow.Add("System.ComponentModel.BackgroundWorker");
-			_Progression_Processus_Arriere_Plan_Form.ControlsComboBox1.ReloadControlsList();
-			_Progression_Processus_Arriere_Plan_Form.ControlsComboBox1.SetSelectedControl(_Progression_Processus_Arriere_Plan_Form.Param1);
-			if (Operators.CompareString(_Progression_Processus_Arriere_Plan_Form.Param3, null, false) != 0)
+			this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+			this.Title = Variables.RM.GetString("DisplayName");
+			this.Help_File = Variables.RM.GetString("Help_File");
+			this.ParseCode_Button_Visible = true;
+			this.ActionTextBox1.Tools = this.Tools;
+			this.ValueEdit1.Tools = this.Tools;
+			this.ActionTextBox1.Text = "0";
+			this.ControlsComboBox1.Tools = this.Tools;
+			this.ControlsComboBox1.ControlsTypesToShow.Add("System.ComponentModel.BackgroundWorker");
+			this.ControlsComboBox1.ReloadControlsList();
+			this.ControlsComboBox1.SetSelectedControl(this.Param1);
+			if (Operators.CompareString(this.Param3, null, false) != 0)
 			{
-				_Progression_Processus_Arriere_Plan_Form.ValueEdit1.SetGeneratedCode(_Progression_Processus_Arriere_Plan_Form.Param3);
+				this.ValueEdit1.SetGeneratedCode(this.Param3);
 			}
 
-			if (Operators.CompareString(_Progression_Processus_Arriere_Plan_Form.Param2, null, false) != 0)
+			if (Operators.CompareString(this.Param2, null, false) != 0)
 			{
-				_Progression_Processus_Arriere_Plan_Form.ValueEdit1.SetStrictValue(_Progression_Processus_Arriere_Plan_Form.Param2, (ValueEdit.ValueType) Conversions.ToInteger(_Progression_Processus_Arriere_Plan_Form.Param4));
+				this.ValueEdit1.SetStrictValue(this.Param2, (ValueEdit.ValueType) Conversions.ToInteger(this.Param4));
 			}
 
-			if (Operators.CompareString(_Progression_Processus_Arriere_Plan_Form.Param5, null, false) != 0)
+			if (Operators.CompareString(this.Param5, null, false) != 0)
 			{
-				ActionTextBox1.Text = _Progression_Processus_Arriere_Plan_Form.Param5;
+				ActionTextBox1.Text = this.Param5;
 			}
 
-			_Progression_Processus_Arriere_Plan_Form = null;
 		}
 
 		private void FonctionForm_OnOKButtonClicked(object sender, EventArgs e)
 		{
-			var _Progression_Processus_Arriere_Plan_Form = this;
-			if (Operators.CompareString(_Progression_Processus_Arriere_Plan_Form.ControlsComboBox1.GetSelectedControl(), "", false) == 0 || Operators.CompareString(_Progression_Processus_Arriere_Plan_Form.ActionTextBox1.Text, "", false) == 0)
+			if (Operators.CompareString(this.ControlsComboBox1.GetSelectedControl(), "", false) == 0 || Operators.CompareString(this.ActionTextBox1.Text, "", false) == 0)
 			{
 				Interaction.MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), MsgBoxStyle.Exclamation);
 				return;
 			}
 
-			_Progression_Processus_Arriere_Plan_Form.Param1 = _Progression_Processus_Arriere_Plan_Form.ControlsComboBox1.GetSelectedControl();
-			_Progression_Processus_Arriere_Plan_Form.Param2 = _Progression_Processus_Arriere_Plan_Form.ValueEdit1.GetStrictValue();
-			_Progression_Processus_Arriere_Plan_Form.Param4 = Conversions.ToString((int) _Progression_Processus_Arriere_Plan_Form.ValueEdit1.Editor);
-			_Progression_Processus_Arriere_Plan_Form.Param3 = _Progression_Processus_Arriere_Plan_Form.ValueEdit1.GetGeneratedCode();
-			_Progression_Processus_Arriere_Plan_Form.Param5 = _Progression_Processus_Arriere_Plan_Form.ActionTextBox1.Text;
-			_Progression_Processus_Arriere_Plan_Form.DialogResult = DialogResult.OK;
-			_Progression_Processus_Arriere_Plan_Form.Close();
-			_Progression_Processus_Arriere_Plan_Form = null;
+			this.Param1 = this.ControlsComboBox1.GetSelectedControl();
+			this.Param2 = this.ValueEdit1.GetStrictValue();
+			this.Param4 = Conversions.ToString((int) this.ValueEdit1.Editor);
+			this.Param3 = this.ValueEdit1.GetGeneratedCode();
+			this.Param5 = this.ActionTextBox1.Text;
+			this.DialogResult = DialogResult.OK;
+			this.Close();
 		}
 
 		private void FonctionForm_OnCancelButtonClicked(object sender, EventArgs e)

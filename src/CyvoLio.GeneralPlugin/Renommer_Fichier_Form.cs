@@ -19,27 +19,26 @@ namespace CyvoLio.GeneralPlugin
         /// </summary>
         private void FonctionForm_Load(object sender, EventArgs e)
         {
-            Renommer_Fichier_Form f_form = this;
 
-            f_form.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-            f_form.Title = Variables.RM.GetString("DisplayName");
-            f_form.Help_File = Variables.RM.GetString("Help_File");
+            this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+            this.Title = Variables.RM.GetString("DisplayName");
+            this.Help_File = Variables.RM.GetString("Help_File");
 
             // Both boxes need the form's Tools before any text is set, since they share the
             // project context used by the rest of the dialog.
-            f_form.Texte_Message_ActionTextBox.Tools = f_form.Tools;
-            f_form.ActionTextBox1.Tools = f_form.Tools;
+            this.Texte_Message_ActionTextBox.Tools = this.Tools;
+            this.ActionTextBox1.Tools = this.Tools;
 
-            f_form.Texte_Message_ActionTextBox.Text = @"%(APPLICATION=APPLICATION_PATH)%\Un dossier\Fichier à renommer";
-            f_form.ActionTextBox1.Text = "Nouveau nom";
+            this.Texte_Message_ActionTextBox.Text = @"%(APPLICATION=APPLICATION_PATH)%\Un dossier\Fichier à renommer";
+            this.ActionTextBox1.Text = "Nouveau nom";
 
-            if (!string.IsNullOrEmpty(f_form.Param1))
+            if (!string.IsNullOrEmpty(this.Param1))
             {
-                f_form.Texte_Message_ActionTextBox.Text = f_form.Param1;
+                this.Texte_Message_ActionTextBox.Text = this.Param1;
             }
-            if (!string.IsNullOrEmpty(f_form.Param2))
+            if (!string.IsNullOrEmpty(this.Param2))
             {
-                f_form.ActionTextBox1.Text = f_form.Param2;
+                this.ActionTextBox1.Text = this.Param2;
             }
         }
 
@@ -49,19 +48,18 @@ namespace CyvoLio.GeneralPlugin
         /// </summary>
         private void FonctionForm_OnOKButtonClicked(object sender, EventArgs e)
         {
-            Renommer_Fichier_Form f_form = this;
 
-            if (string.IsNullOrEmpty(f_form.Texte_Message_ActionTextBox.Text) || string.IsNullOrEmpty(f_form.ActionTextBox1.Text))
+            if (string.IsNullOrEmpty(this.Texte_Message_ActionTextBox.Text) || string.IsNullOrEmpty(this.ActionTextBox1.Text))
             {
                 Interaction.MsgBox(Variables.RM.GetString("Aucun_Nom"), MsgBoxStyle.Exclamation);
                 return;
             }
 
-            f_form.Param1 = f_form.Texte_Message_ActionTextBox.Text;
-            f_form.Param2 = f_form.ActionTextBox1.Text;
+            this.Param1 = this.Texte_Message_ActionTextBox.Text;
+            this.Param2 = this.ActionTextBox1.Text;
 
-            f_form.DialogResult = System.Windows.Forms.DialogResult.OK;
-            f_form.Close();
+            this.DialogResult = System.Windows.Forms.DialogResult.OK;
+            this.Close();
         }
 
         private void FonctionForm_OnCancelButtonClicked(object sender, EventArgs e)

@@ -12,24 +12,23 @@ namespace CyvoLio.GeneralPlugin
     {
         private void FonctionForm_Load(object sender, EventArgs e)
         {
-            Si_Alors_Sinon_MainForm mySelf = this;
-            mySelf.CancelButtonText = Variables.RM.GetString(("CancelButtonText"));
-            mySelf.Title = Variables.RM.GetString(("DisplayName"));
-            mySelf.Help_File = Variables.RM.GetString(("Help_File"));
-            mySelf.ParseCode_Button_Visible = false;
+            this.CancelButtonText = Variables.RM.GetString(("CancelButtonText"));
+            this.Title = Variables.RM.GetString(("DisplayName"));
+            this.Help_File = Variables.RM.GetString(("Help_File"));
+            this.ParseCode_Button_Visible = false;
             // Param1 stores the joiner. Only the exact string " OrElse ", spaces included, selects
             // the second option. Any other value, including null, leaves the designer default of
             // AndAlso.
-            if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(mySelf.Param1, " OrElse ", false) == 0)
+            if (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(this.Param1, " OrElse ", false) == 0)
             {
-                mySelf.RadioButton2.Checked = true;
+                this.RadioButton2.Checked = true;
             }
             // Param2 holds the XML of the stored conditions. Deserialising runs only when it is
             // neither empty nor null, so a new block opens with an empty list.
-            if ((global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(mySelf.Param2, "", false) != 0) & (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(mySelf.Param2, null, false) != 0))
+            if ((global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(this.Param2, "", false) != 0) & (global::Microsoft.VisualBasic.CompilerServices.Operators.CompareString(this.Param2, null, false) != 0))
             {
                 var mySerializer = new System.Xml.Serialization.XmlSerializer(typeof(System.Collections.ObjectModel.Collection<Si_Alors_Sinon_Object>));
-                var myStringReader = new System.IO.StringReader(mySelf.Param2);
+                var myStringReader = new System.IO.StringReader(this.Param2);
                 System.Collections.ObjectModel.Collection<Si_Alors_Sinon_Object>
                 myData = (System.Collections.ObjectModel.Collection<Si_Alors_Sinon_Object>)mySerializer.Deserialize(myStringReader);
                 foreach (Si_Alors_Sinon_Object myItem in myData)
@@ -96,41 +95,39 @@ namespace CyvoLio.GeneralPlugin
             }
             // This runs the selection handler directly so the move, edit and delete buttons start
             // disabled before any row is selected.
-            mySelf.ListView1_Click(null, null);
+            this.ListView1_Click(null, null);
             // The explorer theme is applied to the list view's native handle, which needs the form
             // to be loaded.
             User32.SetWindowTheme(ListView1.Handle, "explorer", null);
             // This raw message to the list view handle must come after the handle exists. Reading
             // Handle during Load creates it if needed.
             User32.SendMessage(ListView1.Handle, 0x1036, 0x10000, 0x10000);
-            mySelf = null;
         }
 
         private void FonctionForm_OnOKButtonClicked(object sender, EventArgs e)
         {
-            Si_Alors_Sinon_MainForm mySelf = this;
             // An empty list is refused. Param1 and Param2 are left unchanged, and the dialog stays
             // open.
-            if ((mySelf.ListView1.Items.Count == 0))
+            if ((this.ListView1.Items.Count == 0))
             {
                 Interaction.MsgBox(Variables.RM.GetString(("Formulaire_Incomplet")), MsgBoxStyle.Exclamation);
                 return;
             }
             // The joiner is written with spaces on both sides so it can be concatenated between
             // conditions as it is. Load compares against the same " OrElse " string.
-            if (mySelf.RadioButton1.Checked == true)
+            if (this.RadioButton1.Checked == true)
             {
                 // The first radio button means AndAlso, matching its designer default of Checked.
-                mySelf.Param1 = " AndAlso ";
+                this.Param1 = " AndAlso ";
             }
             else
             {
-                mySelf.Param1 = " OrElse ";
+                this.Param1 = " OrElse ";
             }
             var myData = new System.Collections.ObjectModel.Collection<Si_Alors_Sinon_Object>();
             // This serialises the Tags in their current list order, which is the order they reload
             // in and the order the generated condition uses.
-            foreach (ListViewItem myLVI in mySelf.ListView1.Items)
+            foreach (ListViewItem myLVI in this.ListView1.Items)
             {
                 myData.Add((Si_Alors_Sinon_Object)myLVI.Tag);
             }
@@ -139,16 +136,15 @@ namespace CyvoLio.GeneralPlugin
             mySerializer.Serialize(myStringWriter, myData);
             // Param2 is overwritten with the whole collection as XML, in the same format that Load
             // reads with the same serializer type.
-            mySelf.Param2 = myStringWriter.ToString();
+            this.Param2 = myStringWriter.ToString();
             mySerializer = null;
             myStringWriter.Dispose();
             myData.Clear();
             myData = null;
             // DialogResult is set before Close so the caller sees OK. The cancel handler does the
             // same with Cancel.
-            mySelf.DialogResult = System.Windows.Forms.DialogResult.OK;
-            mySelf.Close();
-            mySelf = null;
+            this.DialogResult = System.Windows.Forms.DialogResult.OK;
+            this.Close();
         }
         private void FonctionForm_OnCancelButtonClicked(object sender, EventArgs e)
         {

@@ -128,35 +128,31 @@ namespace CyvoLio.GeneralPlugin
 
         private void FonctionForm_Load(object sender, System.EventArgs e)
         {
-            var form = this;
-            form.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-            form.Title = Variables.RM.GetString("DisplayName");
-            form.Help_File = Variables.RM.GetString("Help_File");
-            form.ParseCode_Button_Visible = true;
+            this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+            this.Title = Variables.RM.GetString("DisplayName");
+            this.Help_File = Variables.RM.GetString("Help_File");
+            this.ParseCode_Button_Visible = true;
 
-            form.ControlsComboBox1.Tools = form.Tools;
+            this.ControlsComboBox1.Tools = this.Tools;
             // Restricts the picker to WebBrowser controls; the selection is restored from Param1
             // only after the list is reloaded, so the saved name can be found in it.
-            form.ControlsComboBox1.ControlsTypesToShow.Add("System.Windows.Forms.WebBrowser");
-            form.ControlsComboBox1.ReloadControlsList();
-            form.ControlsComboBox1.SetSelectedControl(form.Param1);
-            form = null;
+            this.ControlsComboBox1.ControlsTypesToShow.Add("System.Windows.Forms.WebBrowser");
+            this.ControlsComboBox1.ReloadControlsList();
+            this.ControlsComboBox1.SetSelectedControl(this.Param1);
         }
 
         private void FonctionForm_OnOKButtonClicked(object sender, System.EventArgs e)
         {
-            var form = this;
             // An empty or null selection keeps the dialog open, so Param1 is never set to an empty
             // name on OK.
-            if ((form.ControlsComboBox1.GetSelectedControl() ?? "") == "")
+            if ((this.ControlsComboBox1.GetSelectedControl() ?? "") == "")
             {
                 Microsoft.VisualBasic.Interaction.MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), Microsoft.VisualBasic.MsgBoxStyle.Exclamation);
                 return;
             }
-            form.Param1 = form.ControlsComboBox1.GetSelectedControl();
-            form.DialogResult = System.Windows.Forms.DialogResult.OK;
-            form.Close();
-            form = null;
+            this.Param1 = this.ControlsComboBox1.GetSelectedControl();
+            this.DialogResult = System.Windows.Forms.DialogResult.OK;
+            this.Close();
         }
 
         private void FonctionForm_OnCancelButtonClicked(object sender, System.EventArgs e)

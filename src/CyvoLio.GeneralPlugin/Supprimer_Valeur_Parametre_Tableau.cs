@@ -20,17 +20,16 @@ namespace CyvoLio.GeneralPlugin
             System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
             Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Supprimer_Valeur_Parametre_Tableau", typeof(Supprimer_Valeur_Parametre_Tableau).Assembly);
 
-            var action = this;
-            action.DisplayName = Variables.RM.GetString("DisplayName");
-            action.Description = Variables.RM.GetString("Description");
-            action.Category = Variables.RM.GetString("Category");
-            action.ToolBoxImage = CyvoLio.GeneralPlugin.My.Resources.Resources.vider_variable_tableau;
-            action.CompatibleClass = false;
-            action.CompatibleFonctions = true;
-            action.FileHelp = Variables.RM.GetString("Help_File");
-            action.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
-            action.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
-            action.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary3"));
+            this.DisplayName = Variables.RM.GetString("DisplayName");
+            this.Description = Variables.RM.GetString("Description");
+            this.Category = Variables.RM.GetString("Category");
+            this.ToolBoxImage = CyvoLio.GeneralPlugin.My.Resources.Resources.vider_variable_tableau;
+            this.CompatibleClass = false;
+            this.CompatibleFonctions = true;
+            this.FileHelp = Variables.RM.GetString("Help_File");
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary1"));
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary2"));
+            this.Voice_Recognition_Dictionary.Add(Variables.RM.GetString("Dictionary3"));
         }
 
         public override bool Main()

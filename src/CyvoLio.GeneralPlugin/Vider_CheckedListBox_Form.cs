@@ -32,39 +32,37 @@ namespace CyvoLio.GeneralPlugin
         /// </summary>
         private void FonctionForm_Load(object sender, EventArgs e)
         {
-            Vider_CheckedListBox_Form f = this;
-            f.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-            f.Title = Variables.RM.GetString("DisplayName");
-            f.Help_File = Variables.RM.GetString("Help_File");
-            f.ParseCode_Button_Visible = true;
+            this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+            this.Title = Variables.RM.GetString("DisplayName");
+            this.Help_File = Variables.RM.GetString("Help_File");
+            this.ParseCode_Button_Visible = true;
 
-            f.ControlsComboBox1.Tools = f.Tools;
-            f.ControlsComboBox1.ControlsTypesToShow.Add("System.Windows.Forms.CheckedListBox");
-            f.ControlsComboBox1.ControlsTypesToShow.Add("ComponentFactory.Krypton.Toolkit.KryptonCheckedListBox");
+            this.ControlsComboBox1.Tools = this.Tools;
+            this.ControlsComboBox1.ControlsTypesToShow.Add("System.Windows.Forms.CheckedListBox");
+            this.ControlsComboBox1.ControlsTypesToShow.Add("ComponentFactory.Krypton.Toolkit.KryptonCheckedListBox");
             
-            f.ControlsComboBox1.ReloadControlsList();
+            this.ControlsComboBox1.ReloadControlsList();
 
             // Restores the previous choice when the form is opened from Modify; Param1 is empty on
             // a new action.
-            f.ControlsComboBox1.SetSelectedControl(f.Param1);
+            this.ControlsComboBox1.SetSelectedControl(this.Param1);
 
         }
 
         private void FonctionForm_OnOKButtonClicked(object sender, EventArgs e)
         {
-            Vider_CheckedListBox_Form f = this;
 
             // An empty selection blocks OK with a warning and leaves the dialog open.
-            if (string.Compare(f.ControlsComboBox1.GetSelectedControl(),"") == 0)
+            if (string.Compare(this.ControlsComboBox1.GetSelectedControl(),"") == 0)
             {
                 Interaction.MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), MsgBoxStyle.Exclamation);
             }
             else
             {
-                f.Param1 = f.ControlsComboBox1.GetSelectedControl();
+                this.Param1 = this.ControlsComboBox1.GetSelectedControl();
 
-                f.DialogResult = DialogResult.OK;
-                f.Close();
+                this.DialogResult = DialogResult.OK;
+                this.Close();
             }
         }
 

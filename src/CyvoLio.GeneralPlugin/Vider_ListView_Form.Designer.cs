@@ -70,32 +70,28 @@ public class Vider_ListView_Form : global::CyvoLio.Plugins4.ActionForm
 
     private void FonctionForm_Load(object sender, global::System.EventArgs e)
     {
-        Vider_ListView_Form instance = this;
-        instance.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-        instance.Title = Variables.RM.GetString("DisplayName");
-        instance.Help_File = Variables.RM.GetString("Help_File");
-        instance.ParseCode_Button_Visible = true;
-        instance.ControlsComboBox1.Tools = instance.Tools;
-        instance.ControlsComboBox1.ControlsTypesToShow.Add(Conversions.ToString("System.Windows.Forms.ListView"));
-        instance.ControlsComboBox1.ReloadControlsList();
-        instance.ControlsComboBox1.SetSelectedControl(instance.Param1);
-        instance = null;
+        this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+        this.Title = Variables.RM.GetString("DisplayName");
+        this.Help_File = Variables.RM.GetString("Help_File");
+        this.ParseCode_Button_Visible = true;
+        this.ControlsComboBox1.Tools = this.Tools;
+        this.ControlsComboBox1.ControlsTypesToShow.Add(Conversions.ToString("System.Windows.Forms.ListView"));
+        this.ControlsComboBox1.ReloadControlsList();
+        this.ControlsComboBox1.SetSelectedControl(this.Param1);
     }
 
     private void FonctionForm_OnOKButtonClicked(object sender, global::System.EventArgs e)
     {
-        Vider_ListView_Form instance = this;
-        if (Operators.CompareString(instance.ControlsComboBox1.GetSelectedControl(), "", false) == 0)
+        if (Operators.CompareString(this.ControlsComboBox1.GetSelectedControl(), "", false) == 0)
         {
             global::Microsoft.VisualBasic.Interaction.MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), global::Microsoft.VisualBasic.MsgBoxStyle.Exclamation, null);
         }
         else
         {
-            instance.Param1 = instance.ControlsComboBox1.GetSelectedControl();
-            instance.DialogResult = global::System.Windows.Forms.DialogResult.OK;
-            instance.Close();
+            this.Param1 = this.ControlsComboBox1.GetSelectedControl();
+            this.DialogResult = global::System.Windows.Forms.DialogResult.OK;
+            this.Close();
         }
-        instance = null;
     }
 
     private void FonctionForm_OnCancelButtonClicked(object sender, global::System.EventArgs e)

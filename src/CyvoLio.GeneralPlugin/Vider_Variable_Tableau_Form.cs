@@ -13,20 +13,18 @@ namespace CyvoLio.GeneralPlugin
     {
         private void FonctionForm_Load(object sender, EventArgs e)
         {
-            Vider_Variable_Tableau_Form MyFunctionForm = this;
-            MyFunctionForm.CancelButtonText = Variables.RM.GetString("CancelButtonText");
-            MyFunctionForm.Title = Variables.RM.GetString("DisplayName");
-            MyFunctionForm.Help_File = Variables.RM.GetString("Help_File");
-            MyFunctionForm.Boutons_ComboBox.Tools = MyFunctionForm.Tools;
-            MyFunctionForm.Boutons_ComboBox.SetSelectedVariableName(MyFunctionForm.Param1);
+            this.CancelButtonText = Variables.RM.GetString("CancelButtonText");
+            this.Title = Variables.RM.GetString("DisplayName");
+            this.Help_File = Variables.RM.GetString("Help_File");
+            this.Boutons_ComboBox.Tools = this.Tools;
+            this.Boutons_ComboBox.SetSelectedVariableName(this.Param1);
         }
 
         private void FonctionForm_OnOKButtonClicked(object sender, System.EventArgs e)
         {
-            Vider_Variable_Tableau_Form MyFonctionForm = this;
             // An empty selection shows the incomplete-form message and keeps the dialog open;
             // Param1 is left unchanged.
-            if (Operators.CompareString(MyFonctionForm.Boutons_ComboBox.GetSelectedVariableName(), "", false) == 0)
+            if (Operators.CompareString(this.Boutons_ComboBox.GetSelectedVariableName(), "", false) == 0)
             {
                 Interaction.MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), MsgBoxStyle.Exclamation, null);
                 return;
@@ -34,9 +32,9 @@ namespace CyvoLio.GeneralPlugin
 
             // Param1 is written only after the check passes, so cancelling or a rejected OK keeps
             // the previous value.
-            MyFonctionForm.Param1 = MyFonctionForm.Boutons_ComboBox.GetSelectedVariableName();
-            MyFonctionForm.DialogResult = DialogResult.OK;
-            MyFonctionForm.Close();
+            this.Param1 = this.Boutons_ComboBox.GetSelectedVariableName();
+            this.DialogResult = DialogResult.OK;
+            this.Close();
 
         }
 
