@@ -39,7 +39,6 @@ public class Ajouter_Element_ListBox : global::CyvoLio.Plugins4.Action
     {
         global::System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
         Variables.RM = new global::System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Ajouter_Element_ListBox", typeof(CyvoLio.GeneralPlugin.Ajouter_Element_ListBox).Assembly);
-        bool flag;
         using (CyvoLio.GeneralPlugin.Ajouter_Element_ListBox_Form dialog = new CyvoLio.GeneralPlugin.Ajouter_Element_ListBox_Form())
         {
             dialog.Tools = this.Tools;
@@ -55,9 +54,8 @@ public class Ajouter_Element_ListBox : global::CyvoLio.Plugins4.Action
                 this.Param4 = dialog.Param4;
                 return true;
             }
-            flag = false;
         }
-        return flag;
+        return false;
     }
 
     /// <summary>
@@ -68,7 +66,6 @@ public class Ajouter_Element_ListBox : global::CyvoLio.Plugins4.Action
     {
         global::System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
         Variables.RM = new global::System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Ajouter_Element_ListBox", typeof(CyvoLio.GeneralPlugin.Ajouter_Element_ListBox).Assembly);
-        bool flag;
         using (CyvoLio.GeneralPlugin.Ajouter_Element_ListBox_Form dialog = new CyvoLio.GeneralPlugin.Ajouter_Element_ListBox_Form())
         {
             dialog.Tools = this.Tools;
@@ -97,9 +94,8 @@ public class Ajouter_Element_ListBox : global::CyvoLio.Plugins4.Action
                 this.Param4 = dialog.Param4;
                 return true;
             }
-            flag = false;
         }
-        return flag;
+        return false;
     }
 
     /// <summary>

@@ -41,7 +41,6 @@ namespace CyvoLio.GeneralPlugin
             
             Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Attendre_Appui_Touche_Continuer_Console", typeof(Attendre_Appui_Touche_Continuer_Console).Assembly);
-            bool flag;
             using (var attendreAppuiToucheContinuerConsoleForm = new Attendre_Appui_Touche_Continuer_Console_Form())
             {
                 attendreAppuiToucheContinuerConsoleForm.Tools = Tools;
@@ -51,12 +50,10 @@ namespace CyvoLio.GeneralPlugin
                     UseCustomVBCode = attendreAppuiToucheContinuerConsoleForm.CodeEditor_Used;
                     CustomVBCode = new CodeSnippetStatement(attendreAppuiToucheContinuerConsoleForm.CodeEditor_Text);
                     Param1 = attendreAppuiToucheContinuerConsoleForm.Param1;
-                    flag = true;
-                    return flag;
+                    return true;
                 }
             }
-            flag = false;
-            return flag;
+            return false;
         }
 
         public override bool Modify()
@@ -64,7 +61,6 @@ namespace CyvoLio.GeneralPlugin
             
             Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Attendre_Appui_Touche_Continuer_Console", typeof(Attendre_Appui_Touche_Continuer_Console).Assembly);
-            bool flag;
             using (var attendreAppuiToucheContinuerConsoleForm = new Attendre_Appui_Touche_Continuer_Console_Form())
             {
                 attendreAppuiToucheContinuerConsoleForm.Param1 = Param1;
@@ -83,12 +79,10 @@ namespace CyvoLio.GeneralPlugin
                     UseCustomVBCode = attendreAppuiToucheContinuerConsoleForm.CodeEditor_Used;
                     CustomVBCode = new CodeSnippetStatement(attendreAppuiToucheContinuerConsoleForm.CodeEditor_Text);
                     Param1 = attendreAppuiToucheContinuerConsoleForm.Param1;
-                    flag = true;
-                    return flag;
+                    return true;
                 }
             }
-            flag = false;
-            return flag;
+            return false;
         }
 
         public override CodeObject GetVBCode(bool fromFunction)
@@ -116,7 +110,6 @@ namespace CyvoLio.GeneralPlugin
         {
             Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Attendre_Appui_Touche_Continuer_Console", typeof(Attendre_Appui_Touche_Continuer_Console).Assembly);
-            bool flag;
             if (errorToResole.Type == Erreur.ErrorType.Compilation)
             {
                 if (Operators.CompareString(errorToResole.ErrorNumber, "BC30518", false) == 0)
@@ -127,8 +120,7 @@ namespace CyvoLio.GeneralPlugin
                     }
                     errorToResole.ErrorExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30518"));
                     errorToResole.ErrorSolutionExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30518"));
-                    flag = true;
-                    return flag;
+                    return true;
                 }
                 if (Operators.CompareString(errorToResole.ErrorNumber, "BC30452", false) == 0)
                 {
@@ -145,8 +137,7 @@ namespace CyvoLio.GeneralPlugin
                     }
                     errorToResole.ErrorExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30452"));
                     errorToResole.ErrorSolutionExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30452"));
-                    flag = true;
-                    return flag;
+                    return true;
                 }
                 if (Operators.CompareString(errorToResole.ErrorNumber, "BC32017", false) == 0)
                 {
@@ -155,8 +146,7 @@ namespace CyvoLio.GeneralPlugin
                     return false;
                 }
             }
-            flag = false;
-            return flag;
+            return false;
         }
     }
 }

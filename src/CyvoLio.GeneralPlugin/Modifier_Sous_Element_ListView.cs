@@ -41,7 +41,6 @@ namespace CyvoLio.GeneralPlugin
             Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Modifier_Sous_Element_ListView", typeof(Modifier_Sous_Element_ListView).Assembly);
             Modifier_Sous_Element_ListView_Form form = new Modifier_Sous_Element_ListView_Form();
-            bool flag;
             try
             {
                 form.Tools = base.Tools;
@@ -56,13 +55,12 @@ namespace CyvoLio.GeneralPlugin
                     // disposed on both paths.
                     return true;
                 }
-                flag = false;
             }
             finally
             {
                 form.Dispose();
             }
-            return flag;
+            return false;
         }
 
         public override bool Modify()
@@ -70,7 +68,6 @@ namespace CyvoLio.GeneralPlugin
             Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new ResourceManager("CyvoLio.GeneralPlugin.Modifier_Sous_Element_ListView", typeof(Modifier_Sous_Element_ListView).Assembly);
             Modifier_Sous_Element_ListView_Form form = new Modifier_Sous_Element_ListView_Form();
-            bool flag;
             try
             {
                 form.Tools = base.Tools;
@@ -101,13 +98,12 @@ namespace CyvoLio.GeneralPlugin
                     this.Param3 = form.Param3;
                     return true;
                 }
-                flag = false;
             }
             finally
             {
                 form.Dispose();
             }
-            return flag;
+            return false;
         }
 
         public override CodeObject GetVBCode(bool fromFunction)
