@@ -137,13 +137,12 @@ namespace CyvoLio.GeneralPlugin
                 if (errorToResole.ErrorNumber == "BC30451")
                 {
                     {
-                        var withBlock = errorToResole;
                         string UndeclaredVarName;
                         // The compiler text quotes the name in single quotes, so element 1 is the
                         // text between the first pair; a message with no quote would throw
                         // IndexOutOfRangeException here.
                         UndeclaredVarName = errorToResole.ErrorText.Split('\'')[1];
-                        withBlock.ErrorExplain = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30451"), UndeclaredVarName);
+                        errorToResole.ErrorExplain = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30451"), UndeclaredVarName);
                         bool alreadyExist = false;
                         bool createdVariable = false;
                         // Only names written as %(VARIABLE=name)% in the key path are declared
@@ -171,7 +170,7 @@ namespace CyvoLio.GeneralPlugin
                         // sees the error as solved only once the project has changed.
                         if (createdVariable)
                         {
-                            withBlock.ErrorSolutionExplain = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30451"), UndeclaredVarName);
+                            errorToResole.ErrorSolutionExplain = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30451"), UndeclaredVarName);
                             return true;
                         }
                         else return false;

@@ -86,15 +86,14 @@ namespace CyvoLio.GeneralPlugin
             {
                 var MD = new VDialog();
                 {
-                    var withBlock = MD;
                     // The warning is given no owner window.
-                    withBlock.Owner = null;
-                    withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                    withBlock.MainIcon = VDialogIcon.Warning;
-                    withBlock.Content = Variables.RM.GetString("Content14");
-                    withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                    withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                    withBlock.Show();
+                    MD.Owner = null;
+                    MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                    MD.MainIcon = VDialogIcon.Warning;
+                    MD.Content = Variables.RM.GetString("Content14");
+                    MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                    MD.WindowTitle = My.MyProject.Application.Info.Title;
+                    MD.Show();
                 }
             }
         }
@@ -257,16 +256,15 @@ namespace CyvoLio.GeneralPlugin
                                                                                                                                                                 {
                                                                                                                                                                     var MD4 = new VDialog();
                                                                                                                                                                     {
-                                                                                                                                                                        var withBlock = MD4;
-                                                                                                                                                                        withBlock.Owner = null;
-                                                                                                                                                                        withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                                                                                        withBlock.MainIcon = VDialogIcon.Error;
+                                                                                                                                                                        MD4.Owner = null;
+                                                                                                                                                                        MD4.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                                                                                        MD4.MainIcon = VDialogIcon.Error;
                                                                                                                                                                         // Content9 gets the rejected label as its format
                                                                                                                                                                         // argument.
-                                                                                                                                                                        withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content9"), e.Label);
-                                                                                                                                                                        withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                                                                                        withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                                                                                        withBlock.Show();
+                                                                                                                                                                        MD4.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content9"), e.Label);
+                                                                                                                                                                        MD4.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                                                                                        MD4.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                                                                                        MD4.Show();
                                                                                                                                                                     }
 
                                                                                                                                                                     // Stops at the first clash, so only one duplicate
@@ -280,16 +278,15 @@ namespace CyvoLio.GeneralPlugin
                                                                                                                                                         {
                                                                                                                                                             var MD = new VDialog();
                                                                                                                                                             {
-                                                                                                                                                                var withBlock = MD;
-                                                                                                                                                                withBlock.Owner = null;
-                                                                                                                                                                withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                                                                                withBlock.MainIcon = VDialogIcon.Error;
+                                                                                                                                                                MD.Owner = null;
+                                                                                                                                                                MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                                                                                MD.MainIcon = VDialogIcon.Error;
                                                                                                                                                                 // Content8 is formatted without arguments, so its
                                                                                                                                                                 // text is shown as stored.
-                                                                                                                                                                withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                                                                                withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                                                                                withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                                                                                withBlock.Show();
+                                                                                                                                                                MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                                                                                MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                                                                                MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                                                                                MD.Show();
                                                                                                                                                             }
 
                                                                                                                                                             e.CancelEdit = true;
@@ -299,14 +296,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                                                                                     {
                                                                                                                                                         var MD = new VDialog();
                                                                                                                                                         {
-                                                                                                                                                            var withBlock = MD;
-                                                                                                                                                            withBlock.Owner = null;
-                                                                                                                                                            withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                                                                            withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                                                                            withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                                                                            withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                                                                            withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                                                                            withBlock.Show();
+                                                                                                                                                            MD.Owner = null;
+                                                                                                                                                            MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                                                                            MD.MainIcon = VDialogIcon.Error;
+                                                                                                                                                            MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                                                                            MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                                                                            MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                                                                            MD.Show();
                                                                                                                                                         }
 
                                                                                                                                                         e.CancelEdit = true;
@@ -316,14 +312,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                                                                                 {
                                                                                                                                                     var MD = new VDialog();
                                                                                                                                                     {
-                                                                                                                                                        var withBlock = MD;
-                                                                                                                                                        withBlock.Owner = null;
-                                                                                                                                                        withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                                                                        withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                                                                        withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                                                                        withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                                                                        withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                                                                        withBlock.Show();
+                                                                                                                                                        MD.Owner = null;
+                                                                                                                                                        MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                                                                        MD.MainIcon = VDialogIcon.Error;
+                                                                                                                                                        MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                                                                        MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                                                                        MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                                                                        MD.Show();
                                                                                                                                                     }
 
                                                                                                                                                     e.CancelEdit = true;
@@ -333,14 +328,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                                                                             {
                                                                                                                                                 var MD = new VDialog();
                                                                                                                                                 {
-                                                                                                                                                    var withBlock = MD;
-                                                                                                                                                    withBlock.Owner = null;
-                                                                                                                                                    withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                                                                    withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                                                                    withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                                                                    withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                                                                    withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                                                                    withBlock.Show();
+                                                                                                                                                    MD.Owner = null;
+                                                                                                                                                    MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                                                                    MD.MainIcon = VDialogIcon.Error;
+                                                                                                                                                    MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                                                                    MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                                                                    MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                                                                    MD.Show();
                                                                                                                                                 }
 
                                                                                                                                                 e.CancelEdit = true;
@@ -350,14 +344,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                                                                         {
                                                                                                                                             var MD = new VDialog();
                                                                                                                                             {
-                                                                                                                                                var withBlock = MD;
-                                                                                                                                                withBlock.Owner = null;
-                                                                                                                                                withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                                                                withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                                                                withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                                                                withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                                                                withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                                                                withBlock.Show();
+                                                                                                                                                MD.Owner = null;
+                                                                                                                                                MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                                                                MD.MainIcon = VDialogIcon.Error;
+                                                                                                                                                MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                                                                MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                                                                MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                                                                MD.Show();
                                                                                                                                             }
 
                                                                                                                                             e.CancelEdit = true;
@@ -367,14 +360,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                                                                     {
                                                                                                                                         var MD = new VDialog();
                                                                                                                                         {
-                                                                                                                                            var withBlock = MD;
-                                                                                                                                            withBlock.Owner = null;
-                                                                                                                                            withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                                                            withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                                                            withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                                                            withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                                                            withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                                                            withBlock.Show();
+                                                                                                                                            MD.Owner = null;
+                                                                                                                                            MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                                                            MD.MainIcon = VDialogIcon.Error;
+                                                                                                                                            MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                                                            MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                                                            MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                                                            MD.Show();
                                                                                                                                         }
 
                                                                                                                                         e.CancelEdit = true;
@@ -384,14 +376,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                                                                 {
                                                                                                                                     var MD = new VDialog();
                                                                                                                                     {
-                                                                                                                                        var withBlock = MD;
-                                                                                                                                        withBlock.Owner = null;
-                                                                                                                                        withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                                                        withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                                                        withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                                                        withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                                                        withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                                                        withBlock.Show();
+                                                                                                                                        MD.Owner = null;
+                                                                                                                                        MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                                                        MD.MainIcon = VDialogIcon.Error;
+                                                                                                                                        MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                                                        MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                                                        MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                                                        MD.Show();
                                                                                                                                     }
 
                                                                                                                                     e.CancelEdit = true;
@@ -401,14 +392,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                                                             {
                                                                                                                                 var MD = new VDialog();
                                                                                                                                 {
-                                                                                                                                    var withBlock = MD;
-                                                                                                                                    withBlock.Owner = null;
-                                                                                                                                    withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                                                    withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                                                    withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                                                    withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                                                    withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                                                    withBlock.Show();
+                                                                                                                                    MD.Owner = null;
+                                                                                                                                    MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                                                    MD.MainIcon = VDialogIcon.Error;
+                                                                                                                                    MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                                                    MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                                                    MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                                                    MD.Show();
                                                                                                                                 }
 
                                                                                                                                 e.CancelEdit = true;
@@ -418,14 +408,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                                                         {
                                                                                                                             var MD = new VDialog();
                                                                                                                             {
-                                                                                                                                var withBlock = MD;
-                                                                                                                                withBlock.Owner = null;
-                                                                                                                                withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                                                withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                                                withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                                                withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                                                withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                                                withBlock.Show();
+                                                                                                                                MD.Owner = null;
+                                                                                                                                MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                                                MD.MainIcon = VDialogIcon.Error;
+                                                                                                                                MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                                                MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                                                MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                                                MD.Show();
                                                                                                                             }
 
                                                                                                                             e.CancelEdit = true;
@@ -435,14 +424,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                                                     {
                                                                                                                         var MD = new VDialog();
                                                                                                                         {
-                                                                                                                            var withBlock = MD;
-                                                                                                                            withBlock.Owner = null;
-                                                                                                                            withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                                            withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                                            withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                                            withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                                            withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                                            withBlock.Show();
+                                                                                                                            MD.Owner = null;
+                                                                                                                            MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                                            MD.MainIcon = VDialogIcon.Error;
+                                                                                                                            MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                                            MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                                            MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                                            MD.Show();
                                                                                                                         }
 
                                                                                                                         e.CancelEdit = true;
@@ -452,14 +440,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                                                 {
                                                                                                                     var MD = new VDialog();
                                                                                                                     {
-                                                                                                                        var withBlock = MD;
-                                                                                                                        withBlock.Owner = null;
-                                                                                                                        withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                                        withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                                        withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                                        withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                                        withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                                        withBlock.Show();
+                                                                                                                        MD.Owner = null;
+                                                                                                                        MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                                        MD.MainIcon = VDialogIcon.Error;
+                                                                                                                        MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                                        MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                                        MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                                        MD.Show();
                                                                                                                     }
 
                                                                                                                     e.CancelEdit = true;
@@ -469,14 +456,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                                             {
                                                                                                                 var MD = new VDialog();
                                                                                                                 {
-                                                                                                                    var withBlock = MD;
-                                                                                                                    withBlock.Owner = null;
-                                                                                                                    withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                                    withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                                    withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                                    withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                                    withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                                    withBlock.Show();
+                                                                                                                    MD.Owner = null;
+                                                                                                                    MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                                    MD.MainIcon = VDialogIcon.Error;
+                                                                                                                    MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                                    MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                                    MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                                    MD.Show();
                                                                                                                 }
 
                                                                                                                 e.CancelEdit = true;
@@ -486,14 +472,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                                         {
                                                                                                             var MD = new VDialog();
                                                                                                             {
-                                                                                                                var withBlock = MD;
-                                                                                                                withBlock.Owner = null;
-                                                                                                                withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                                withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                                withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                                withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                                withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                                withBlock.Show();
+                                                                                                                MD.Owner = null;
+                                                                                                                MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                                MD.MainIcon = VDialogIcon.Error;
+                                                                                                                MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                                MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                                MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                                MD.Show();
                                                                                                             }
 
                                                                                                             e.CancelEdit = true;
@@ -503,14 +488,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                                     {
                                                                                                         var MD = new VDialog();
                                                                                                         {
-                                                                                                            var withBlock = MD;
-                                                                                                            withBlock.Owner = null;
-                                                                                                            withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                            withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                            withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                            withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                            withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                            withBlock.Show();
+                                                                                                            MD.Owner = null;
+                                                                                                            MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                            MD.MainIcon = VDialogIcon.Error;
+                                                                                                            MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                            MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                            MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                            MD.Show();
                                                                                                         }
 
                                                                                                         e.CancelEdit = true;
@@ -520,14 +504,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                                 {
                                                                                                     var MD = new VDialog();
                                                                                                     {
-                                                                                                        var withBlock = MD;
-                                                                                                        withBlock.Owner = null;
-                                                                                                        withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                        withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                        withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                        withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                        withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                        withBlock.Show();
+                                                                                                        MD.Owner = null;
+                                                                                                        MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                        MD.MainIcon = VDialogIcon.Error;
+                                                                                                        MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                        MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                        MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                        MD.Show();
                                                                                                     }
 
                                                                                                     e.CancelEdit = true;
@@ -537,14 +520,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                             {
                                                                                                 var MD = new VDialog();
                                                                                                 {
-                                                                                                    var withBlock = MD;
-                                                                                                    withBlock.Owner = null;
-                                                                                                    withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                    withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                    withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                    withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                    withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                    withBlock.Show();
+                                                                                                    MD.Owner = null;
+                                                                                                    MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                    MD.MainIcon = VDialogIcon.Error;
+                                                                                                    MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                    MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                    MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                    MD.Show();
                                                                                                 }
 
                                                                                                 e.CancelEdit = true;
@@ -554,14 +536,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                         {
                                                                                             var MD = new VDialog();
                                                                                             {
-                                                                                                var withBlock = MD;
-                                                                                                withBlock.Owner = null;
-                                                                                                withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                                withBlock.MainIcon = VDialogIcon.Error;
-                                                                                                withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                                withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                                withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                                withBlock.Show();
+                                                                                                MD.Owner = null;
+                                                                                                MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                                MD.MainIcon = VDialogIcon.Error;
+                                                                                                MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                                MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                                MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                                MD.Show();
                                                                                             }
 
                                                                                             e.CancelEdit = true;
@@ -571,14 +552,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                     {
                                                                                         var MD = new VDialog();
                                                                                         {
-                                                                                            var withBlock = MD;
-                                                                                            withBlock.Owner = null;
-                                                                                            withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                            withBlock.MainIcon = VDialogIcon.Error;
-                                                                                            withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                            withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                            withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                            withBlock.Show();
+                                                                                            MD.Owner = null;
+                                                                                            MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                            MD.MainIcon = VDialogIcon.Error;
+                                                                                            MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                            MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                            MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                            MD.Show();
                                                                                         }
 
                                                                                         e.CancelEdit = true;
@@ -588,14 +568,13 @@ namespace CyvoLio.GeneralPlugin
                                                                                 {
                                                                                     var MD = new VDialog();
                                                                                     {
-                                                                                        var withBlock = MD;
-                                                                                        withBlock.Owner = null;
-                                                                                        withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                        withBlock.MainIcon = VDialogIcon.Error;
-                                                                                        withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                        withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                        withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                        withBlock.Show();
+                                                                                        MD.Owner = null;
+                                                                                        MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                        MD.MainIcon = VDialogIcon.Error;
+                                                                                        MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                        MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                        MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                        MD.Show();
                                                                                     }
 
                                                                                     e.CancelEdit = true;
@@ -605,14 +584,13 @@ namespace CyvoLio.GeneralPlugin
                                                                             {
                                                                                 var MD = new VDialog();
                                                                                 {
-                                                                                    var withBlock = MD;
-                                                                                    withBlock.Owner = null;
-                                                                                    withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                    withBlock.MainIcon = VDialogIcon.Error;
-                                                                                    withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                    withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                    withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                    withBlock.Show();
+                                                                                    MD.Owner = null;
+                                                                                    MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                    MD.MainIcon = VDialogIcon.Error;
+                                                                                    MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                    MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                    MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                    MD.Show();
                                                                                 }
 
                                                                                 e.CancelEdit = true;
@@ -622,14 +600,13 @@ namespace CyvoLio.GeneralPlugin
                                                                         {
                                                                             var MD = new VDialog();
                                                                             {
-                                                                                var withBlock = MD;
-                                                                                withBlock.Owner = null;
-                                                                                withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                                withBlock.MainIcon = VDialogIcon.Error;
-                                                                                withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                                withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                                withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                                withBlock.Show();
+                                                                                MD.Owner = null;
+                                                                                MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                                MD.MainIcon = VDialogIcon.Error;
+                                                                                MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                                MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                                MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                                MD.Show();
                                                                             }
 
                                                                             e.CancelEdit = true;
@@ -639,14 +616,13 @@ namespace CyvoLio.GeneralPlugin
                                                                     {
                                                                         var MD = new VDialog();
                                                                         {
-                                                                            var withBlock = MD;
-                                                                            withBlock.Owner = null;
-                                                                            withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                            withBlock.MainIcon = VDialogIcon.Error;
-                                                                            withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                            withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                            withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                            withBlock.Show();
+                                                                            MD.Owner = null;
+                                                                            MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                            MD.MainIcon = VDialogIcon.Error;
+                                                                            MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                            MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                            MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                            MD.Show();
                                                                         }
 
                                                                         e.CancelEdit = true;
@@ -656,14 +632,13 @@ namespace CyvoLio.GeneralPlugin
                                                                 {
                                                                     var MD = new VDialog();
                                                                     {
-                                                                        var withBlock = MD;
-                                                                        withBlock.Owner = null;
-                                                                        withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                        withBlock.MainIcon = VDialogIcon.Error;
-                                                                        withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                        withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                        withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                        withBlock.Show();
+                                                                        MD.Owner = null;
+                                                                        MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                        MD.MainIcon = VDialogIcon.Error;
+                                                                        MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                        MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                        MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                        MD.Show();
                                                                     }
 
                                                                     e.CancelEdit = true;
@@ -673,14 +648,13 @@ namespace CyvoLio.GeneralPlugin
                                                             {
                                                                 var MD = new VDialog();
                                                                 {
-                                                                    var withBlock = MD;
-                                                                    withBlock.Owner = null;
-                                                                    withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                    withBlock.MainIcon = VDialogIcon.Error;
-                                                                    withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                    withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                    withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                    withBlock.Show();
+                                                                    MD.Owner = null;
+                                                                    MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                    MD.MainIcon = VDialogIcon.Error;
+                                                                    MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                    MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                    MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                    MD.Show();
                                                                 }
 
                                                                 e.CancelEdit = true;
@@ -690,14 +664,13 @@ namespace CyvoLio.GeneralPlugin
                                                         {
                                                             var MD = new VDialog();
                                                             {
-                                                                var withBlock = MD;
-                                                                withBlock.Owner = null;
-                                                                withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                                withBlock.MainIcon = VDialogIcon.Error;
-                                                                withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                                withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                                withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                                withBlock.Show();
+                                                                MD.Owner = null;
+                                                                MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                                MD.MainIcon = VDialogIcon.Error;
+                                                                MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                                MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                                MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                                MD.Show();
                                                             }
 
                                                             e.CancelEdit = true;
@@ -707,14 +680,13 @@ namespace CyvoLio.GeneralPlugin
                                                     {
                                                         var MD = new VDialog();
                                                         {
-                                                            var withBlock = MD;
-                                                            withBlock.Owner = null;
-                                                            withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                            withBlock.MainIcon = VDialogIcon.Error;
-                                                            withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                            withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                            withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                            withBlock.Show();
+                                                            MD.Owner = null;
+                                                            MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                            MD.MainIcon = VDialogIcon.Error;
+                                                            MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                            MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                            MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                            MD.Show();
                                                         }
 
                                                         e.CancelEdit = true;
@@ -724,14 +696,13 @@ namespace CyvoLio.GeneralPlugin
                                                 {
                                                     var MD = new VDialog();
                                                     {
-                                                        var withBlock = MD;
-                                                        withBlock.Owner = null;
-                                                        withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                        withBlock.MainIcon = VDialogIcon.Error;
-                                                        withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                        withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                        withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                        withBlock.Show();
+                                                        MD.Owner = null;
+                                                        MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                        MD.MainIcon = VDialogIcon.Error;
+                                                        MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                        MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                        MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                        MD.Show();
                                                     }
 
                                                     e.CancelEdit = true;
@@ -741,14 +712,13 @@ namespace CyvoLio.GeneralPlugin
                                             {
                                                 var MD = new VDialog();
                                                 {
-                                                    var withBlock = MD;
-                                                    withBlock.Owner = null;
-                                                    withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                    withBlock.MainIcon = VDialogIcon.Error;
-                                                    withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                    withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                    withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                    withBlock.Show();
+                                                    MD.Owner = null;
+                                                    MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                    MD.MainIcon = VDialogIcon.Error;
+                                                    MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                    MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                    MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                    MD.Show();
                                                 }
 
                                                 e.CancelEdit = true;
@@ -758,14 +728,13 @@ namespace CyvoLio.GeneralPlugin
                                         {
                                             var MD = new VDialog();
                                             {
-                                                var withBlock = MD;
-                                                withBlock.Owner = null;
-                                                withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                                withBlock.MainIcon = VDialogIcon.Error;
-                                                withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                                withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                                withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                                withBlock.Show();
+                                                MD.Owner = null;
+                                                MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                                MD.MainIcon = VDialogIcon.Error;
+                                                MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                                MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                                MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                                MD.Show();
                                             }
 
                                             e.CancelEdit = true;
@@ -775,14 +744,13 @@ namespace CyvoLio.GeneralPlugin
                                     {
                                         var MD = new VDialog();
                                         {
-                                            var withBlock = MD;
-                                            withBlock.Owner = null;
-                                            withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                            withBlock.MainIcon = VDialogIcon.Error;
-                                            withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                            withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                            withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                            withBlock.Show();
+                                            MD.Owner = null;
+                                            MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                            MD.MainIcon = VDialogIcon.Error;
+                                            MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                            MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                            MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                            MD.Show();
                                         }
 
                                         e.CancelEdit = true;
@@ -792,14 +760,13 @@ namespace CyvoLio.GeneralPlugin
                                 {
                                     var MD = new VDialog();
                                     {
-                                        var withBlock = MD;
-                                        withBlock.Owner = null;
-                                        withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                        withBlock.MainIcon = VDialogIcon.Error;
-                                        withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                        withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                        withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                        withBlock.Show();
+                                        MD.Owner = null;
+                                        MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                        MD.MainIcon = VDialogIcon.Error;
+                                        MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                        MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                        MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                        MD.Show();
                                     }
 
                                     e.CancelEdit = true;
@@ -809,14 +776,13 @@ namespace CyvoLio.GeneralPlugin
                             {
                                 var MD = new VDialog();
                                 {
-                                    var withBlock = MD;
-                                    withBlock.Owner = null;
-                                    withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                    withBlock.MainIcon = VDialogIcon.Error;
-                                    withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                    withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                    withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                    withBlock.Show();
+                                    MD.Owner = null;
+                                    MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                    MD.MainIcon = VDialogIcon.Error;
+                                    MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                    MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                    MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                    MD.Show();
                                 }
 
                                 e.CancelEdit = true;
@@ -826,14 +792,13 @@ namespace CyvoLio.GeneralPlugin
                         {
                             var MD = new VDialog();
                             {
-                                var withBlock = MD;
-                                withBlock.Owner = null;
-                                withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                                withBlock.MainIcon = VDialogIcon.Error;
-                                withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                                withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                                withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                                withBlock.Show();
+                                MD.Owner = null;
+                                MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                                MD.MainIcon = VDialogIcon.Error;
+                                MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                                MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                                MD.WindowTitle = My.MyProject.Application.Info.Title;
+                                MD.Show();
                             }
 
                             e.CancelEdit = true;
@@ -843,14 +808,13 @@ namespace CyvoLio.GeneralPlugin
                     {
                         var MD = new VDialog();
                         {
-                            var withBlock = MD;
-                            withBlock.Owner = null;
-                            withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                            withBlock.MainIcon = VDialogIcon.Error;
-                            withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                            withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                            withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                            withBlock.Show();
+                            MD.Owner = null;
+                            MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                            MD.MainIcon = VDialogIcon.Error;
+                            MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                            MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                            MD.WindowTitle = My.MyProject.Application.Info.Title;
+                            MD.Show();
                         }
 
                         e.CancelEdit = true;
@@ -860,14 +824,13 @@ namespace CyvoLio.GeneralPlugin
                 {
                     var MD = new VDialog();
                     {
-                        var withBlock = MD;
-                        withBlock.Owner = null;
-                        withBlock.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
-                        withBlock.MainIcon = VDialogIcon.Error;
-                        withBlock.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
-                        withBlock.MainInstruction = Variables.RM.GetString("MainInstruction11");
-                        withBlock.WindowTitle = My.MyProject.Application.Info.Title;
-                        withBlock.Show();
+                        MD.Owner = null;
+                        MD.Buttons = new VDialogButton[] { new VDialogButton(VDialogResult.Close) };
+                        MD.MainIcon = VDialogIcon.Error;
+                        MD.Content = string.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Content8"));
+                        MD.MainInstruction = Variables.RM.GetString("MainInstruction11");
+                        MD.WindowTitle = My.MyProject.Application.Info.Title;
+                        MD.Show();
                     }
 
                     e.CancelEdit = true;

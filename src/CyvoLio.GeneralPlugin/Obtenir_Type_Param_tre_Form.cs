@@ -65,18 +65,14 @@ namespace CyvoLio.GeneralPlugin
             Var2_ComboBox.AllowResizeDropDown = true;
             Var2_ComboBox.CanSelectNoVariable = false;
             {
-                var withBlock = Var2_ComboBox;
-                System.Drawing.Size tempSize3 = new System.Drawing.Size(501, 144);
-                withBlock.ControlSize = tempSize3;
-                withBlock = Var2_ComboBox;
-                System.Drawing.Size tempSize4 = new System.Drawing.Size(121, 150);
-                withBlock.DropSize = tempSize4;
+                Var2_ComboBox.ControlSize = new System.Drawing.Size(501, 144);
+                Var2_ComboBox.DropSize = new System.Drawing.Size(121, 150);
             }
 
             resources.ApplyResources(Var2_ComboBox, "Var2_ComboBox");
             Var2_ComboBox.FormattingEnabled = true;
             Var2_ComboBox.Name = "Var2_ComboBox";
-            Var2_ComboBox.Tools = (global::CyvoLio.Plugins4.Tools)null;
+            Var2_ComboBox.Tools = null;
             Var2_ComboBox.VariablesToShow = global::CyvoLio.Plugins4.VariablesComboBox.VariableType.Variables;
             resources.ApplyResources(Label5, "Label5");
             Label5.Name = "Label5";
@@ -85,19 +81,15 @@ namespace CyvoLio.GeneralPlugin
             Var1_ComboBox.AllowResizeDropDown = true;
             Var1_ComboBox.CanSelectNoSetting = false;
             {
-                var withBlock1 = Var1_ComboBox;
-                System.Drawing.Size tempSize = new System.Drawing.Size(501, 144);
-                withBlock1.ControlSize = tempSize;
-                withBlock1 = Var1_ComboBox;
-                System.Drawing.Size tempSize2 = new System.Drawing.Size(121, 150);
-                withBlock1.DropSize = tempSize2;
+                Var1_ComboBox.ControlSize = new System.Drawing.Size(501, 144);
+                Var1_ComboBox.DropSize = new System.Drawing.Size(121, 150);
             }
 
             resources.ApplyResources(Var1_ComboBox, "Var1_ComboBox");
             Var1_ComboBox.FormattingEnabled = true;
             Var1_ComboBox.Name = "Var1_ComboBox";
             Var1_ComboBox.SettingsToShow = global::CyvoLio.Plugins4.SettingsComboBox.SettingType.STRING;
-            Var1_ComboBox.Tools = (global::CyvoLio.Plugins4.Tools)null;
+            Var1_ComboBox.Tools = null;
             resources.ApplyResources(this, "$this");
             AutoScaleMode = global::System.Windows.Forms.AutoScaleMode.Font;
             Icon_Windows = CyvoLio.GeneralPlugin.My.Resources.Resources.obtenir_type_variable;

@@ -274,10 +274,9 @@ namespace CyvoLio.GeneralPlugin
         {
             ListView _listview = lv;
             {
-                var withBlock = _listview;
                 // The caller must ensure exactly one row is selected. With none, SelectedItems[0]
                 // throws.
-                int sourceIndex = withBlock.SelectedItems[0].Index;
+                int sourceIndex = _listview.SelectedItems[0].Index;
                 if (moveUp)
                 {
                     // The first row cannot move up. The method returns without touching the
@@ -289,7 +288,7 @@ namespace CyvoLio.GeneralPlugin
 
                     // The selection is cleared before the swap and set on the neighbour
                     // afterwards, so it follows the moved content to its new index.
-                    withBlock.Items[sourceIndex].Selected = false;
+                    _listview.Items[sourceIndex].Selected = false;
                     // Change Content
                     string lvs = "";
                     object o = null;
@@ -297,50 +296,50 @@ namespace CyvoLio.GeneralPlugin
                     // The loop bound comes from the source row. The neighbour is assumed to have
                     // at least as many subitems, which holds here because only one column is ever
                     // filled.
-                    var loopTo = withBlock.Items[sourceIndex].SubItems.Count - 1;
+                    var loopTo = _listview.Items[sourceIndex].SubItems.Count - 1;
                     for (SubItemIndex = 0; SubItemIndex <= loopTo; SubItemIndex++)
                     {
-                        lvs = withBlock.Items[sourceIndex - 1].SubItems[SubItemIndex].Text;
-                        o = withBlock.Items[sourceIndex - 1].SubItems[SubItemIndex].Tag;
-                        withBlock.Items[sourceIndex - 1].SubItems[SubItemIndex].Text = withBlock.Items[sourceIndex].SubItems[SubItemIndex].Text;
-                        withBlock.Items[sourceIndex - 1].SubItems[SubItemIndex].Tag = withBlock.Items[sourceIndex].SubItems[SubItemIndex].Tag;
-                        withBlock.Items[sourceIndex].SubItems[SubItemIndex].Text = lvs;
-                        withBlock.Items[sourceIndex].SubItems[SubItemIndex].Tag = o;
+                        lvs = _listview.Items[sourceIndex - 1].SubItems[SubItemIndex].Text;
+                        o = _listview.Items[sourceIndex - 1].SubItems[SubItemIndex].Tag;
+                        _listview.Items[sourceIndex - 1].SubItems[SubItemIndex].Text = _listview.Items[sourceIndex].SubItems[SubItemIndex].Text;
+                        _listview.Items[sourceIndex - 1].SubItems[SubItemIndex].Tag = _listview.Items[sourceIndex].SubItems[SubItemIndex].Tag;
+                        _listview.Items[sourceIndex].SubItems[SubItemIndex].Text = lvs;
+                        _listview.Items[sourceIndex].SubItems[SubItemIndex].Tag = o;
                     }
 
-                    withBlock.Items[sourceIndex - 1].Selected = true;
-                    withBlock.Refresh();
+                    _listview.Items[sourceIndex - 1].Selected = true;
+                    _listview.Refresh();
                     // Focus goes back to the list so the moved row stays visibly selected, since
                     // HideSelection is off only while the list view is shown.
-                    withBlock.Focus();
+                    _listview.Focus();
                 }
                 else
                 {
                     // The last row cannot move down, the mirror of the check above.
-                    if (sourceIndex == withBlock.Items.Count - 1)
+                    if (sourceIndex == _listview.Items.Count - 1)
                     {
                         return;
                     }
 
-                    withBlock.Items[sourceIndex].Selected = false;
+                    _listview.Items[sourceIndex].Selected = false;
                     // Change Content
                     string lvs = "";
                     object o = null;
                     int SubItemIndex = 0;
-                    var loopTo1 = withBlock.Items[sourceIndex].SubItems.Count - 1;
+                    var loopTo1 = _listview.Items[sourceIndex].SubItems.Count - 1;
                     for (SubItemIndex = 0; SubItemIndex <= loopTo1; SubItemIndex++)
                     {
-                        lvs = withBlock.Items[sourceIndex + 1].SubItems[SubItemIndex].Text;
-                        o = withBlock.Items[sourceIndex + 1].SubItems[SubItemIndex].Tag;
-                        withBlock.Items[sourceIndex + 1].SubItems[SubItemIndex].Text = withBlock.Items[sourceIndex].SubItems[SubItemIndex].Text;
-                        withBlock.Items[sourceIndex + 1].SubItems[SubItemIndex].Tag = withBlock.Items[sourceIndex].SubItems[SubItemIndex].Tag;
-                        withBlock.Items[sourceIndex].SubItems[SubItemIndex].Text = lvs;
-                        withBlock.Items[sourceIndex].SubItems[SubItemIndex].Tag = o;
+                        lvs = _listview.Items[sourceIndex + 1].SubItems[SubItemIndex].Text;
+                        o = _listview.Items[sourceIndex + 1].SubItems[SubItemIndex].Tag;
+                        _listview.Items[sourceIndex + 1].SubItems[SubItemIndex].Text = _listview.Items[sourceIndex].SubItems[SubItemIndex].Text;
+                        _listview.Items[sourceIndex + 1].SubItems[SubItemIndex].Tag = _listview.Items[sourceIndex].SubItems[SubItemIndex].Tag;
+                        _listview.Items[sourceIndex].SubItems[SubItemIndex].Text = lvs;
+                        _listview.Items[sourceIndex].SubItems[SubItemIndex].Tag = o;
                     }
 
-                    withBlock.Items[sourceIndex + 1].Selected = true;
-                    withBlock.Refresh();
-                    withBlock.Focus();
+                    _listview.Items[sourceIndex + 1].Selected = true;
+                    _listview.Refresh();
+                    _listview.Focus();
                 }
 
             }
