@@ -105,7 +105,7 @@ public class Definir_Titre_Console : CyvoLio.Plugins4.Action
         if (errorToResole.ErrorNumber == "BC30518")                              // L'expression n'a pas de valeur
             {
             // Si la variable est nulle on entre ' ' pour que sa fonctionne.
-            if (Operators.CompareString(Param1, (string)null, false) == 0)
+            if (Operators.CompareString(Param1, null, false) == 0)
                 Param1 = " ";
             errorToResole.ErrorExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30518"));
             errorToResole.ErrorSolutionExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30518"));
@@ -115,12 +115,12 @@ public class Definir_Titre_Console : CyvoLio.Plugins4.Action
             {
             foreach (CyvoLio.SZVB.Projet.Variable Variable in Tools.GetCurrentProjectVariableList())
                 {
-                if (Variable.Array == true && Operators.CompareString(Param1, (string)null, false) != 0)
-                    Param1 = Param1.Replace("%(VARIABLE=" + Variable.Name + ")%", (string)null);
+                if (Variable.Array == true && Operators.CompareString(Param1, null, false) != 0)
+                    Param1 = Param1.Replace("%(VARIABLE=" + Variable.Name + ")%", null);
                 }
 
             // Si la variable est nulle on entre ' ' pour que sa fonctionne.
-            if (Operators.CompareString(Param1, (string)null, false) == 0)
+            if (Operators.CompareString(Param1, null, false) == 0)
                 Param1 = " ";
 
             errorToResole.ErrorExplain = string.Format(CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30452"));
