@@ -46,19 +46,19 @@ namespace CyvoLio.GeneralPlugin
             Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new ResourceManager(typeof(Ajouter_Colonne_ListView).FullName, typeof(Ajouter_Colonne_ListView).Assembly);
 
-            using(var with_1 = new Ajouter_Colonne_ListView_Form() )
+            using(var form = new Ajouter_Colonne_ListView_Form() )
             {
-                with_1.Tools = this.Tools;
-                if(with_1.ShowDialog() == System.Windows.Forms.DialogResult.OK)
+                form.Tools = this.Tools;
+                if(form.ShowDialog() == System.Windows.Forms.DialogResult.OK)
                 {
-                    this.UseCustomVBCode = with_1.CodeEditor_Used;
+                    this.UseCustomVBCode = form.CodeEditor_Used;
                     // The editor text is wrapped as a raw snippet even when custom code is off, so
                     // a later Modify can show it again.
-                    this.CustomVBCode = new System.CodeDom.CodeSnippetStatement(with_1.CodeEditor_Text);
-                    this.Param1 = with_1.Param1;
-                    this.Param2 = with_1.Param2;
-                    this.Param3 = with_1.Param3;
-                    this.Param4 = with_1.Param4;
+                    this.CustomVBCode = new System.CodeDom.CodeSnippetStatement(form.CodeEditor_Text);
+                    this.Param1 = form.Param1;
+                    this.Param2 = form.Param2;
+                    this.Param3 = form.Param3;
+                    this.Param4 = form.Param4;
                     return true;
                 }
                 else
@@ -73,15 +73,15 @@ namespace CyvoLio.GeneralPlugin
             Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture;
             Variables.RM = new ResourceManager(typeof(Ajouter_Colonne_ListView).FullName, typeof(Ajouter_Colonne_ListView).Assembly);
 
-           using( var with_1 = new Ajouter_Colonne_ListView_Form() )
+           using( var form = new Ajouter_Colonne_ListView_Form() )
             {
-               with_1.Tools = this.Tools;
-               with_1.Param1 = this.Param1;
-               with_1.Param2 = this.Param2;
-               with_1.Param3 = this.Param3;
-               with_1.Param4 = this.Param4;
-                with_1.CodeEditor_Shown = this.UseCustomVBCode;
-                with_1.CodeEditor_Used = this.UseCustomVBCode;
+               form.Tools = this.Tools;
+               form.Param1 = this.Param1;
+               form.Param2 = this.Param2;
+               form.Param3 = this.Param3;
+               form.Param4 = this.Param4;
+                form.CodeEditor_Shown = this.UseCustomVBCode;
+                form.CodeEditor_Used = this.UseCustomVBCode;
                 // The stored snippet is turned back into VB text for the editor; when no custom
                 // code exists the writer stays empty and the editor opens blank.
                 System.IO.StringWriter writer = new System.IO.StringWriter();
@@ -90,15 +90,15 @@ namespace CyvoLio.GeneralPlugin
                     System.CodeDom.Compiler.CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement((System.CodeDom.CodeStatement)this.CustomVBCode, writer, new System.CodeDom.Compiler.CodeGeneratorOptions());
                 }
                 writer.Close();
-                with_1.CodeEditor_Text = writer.ToString();
-                if(with_1.ShowDialog() == System.Windows.Forms.DialogResult.OK)
+                form.CodeEditor_Text = writer.ToString();
+                if(form.ShowDialog() == System.Windows.Forms.DialogResult.OK)
                 {
-                    this.UseCustomVBCode = with_1.CodeEditor_Used;
-                    this.CustomVBCode = new System.CodeDom.CodeSnippetStatement(with_1.CodeEditor_Text);
-                    this.Param1 = with_1.Param1;
-                    this.Param2 = with_1.Param2;
-                    this.Param3 = with_1.Param3;
-                    this.Param4 = with_1.Param4;
+                    this.UseCustomVBCode = form.CodeEditor_Used;
+                    this.CustomVBCode = new System.CodeDom.CodeSnippetStatement(form.CodeEditor_Text);
+                    this.Param1 = form.Param1;
+                    this.Param2 = form.Param2;
+                    this.Param3 = form.Param3;
+                    this.Param4 = form.Param4;
                     return true;
                 }
                 else

@@ -43,15 +43,15 @@ namespace CyvoLio.GeneralPlugin
 			Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
 			Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Obtenir_Type_Paramètre", typeof (Obtenir_Type_Paramètre).Assembly);
 			
-			using (Obtenir_Type_Paramètre_Form withBlock = new Obtenir_Type_Paramètre_Form())
+			using (Obtenir_Type_Paramètre_Form form = new Obtenir_Type_Paramètre_Form())
 			{
-				withBlock.Tools = this.Tools;
-				if (withBlock.ShowDialog() == DialogResult.OK)
+				form.Tools = this.Tools;
+				if (form.ShowDialog() == DialogResult.OK)
 				{
-					this.UseCustomVBCode = withBlock.CodeEditor_Used;
-					this.CustomVBCode = new CodeSnippetStatement(withBlock.CodeEditor_Text);
-					this.Param1 = withBlock.Param1;
-					this.Param2 = withBlock.Param2;
+					this.UseCustomVBCode = form.CodeEditor_Used;
+					this.CustomVBCode = new CodeSnippetStatement(form.CodeEditor_Text);
+					this.Param1 = form.Param1;
+					this.Param2 = form.Param2;
 					return true;
 				}
 				else
@@ -66,13 +66,13 @@ namespace CyvoLio.GeneralPlugin
 			Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture;
 			Variables.RM = new System.Resources.ResourceManager("CyvoLio.GeneralPlugin.Obtenir_Type_Paramètre", typeof (Obtenir_Type_Paramètre).Assembly);
 			
-			using (Obtenir_Type_Paramètre_Form withBlock = new Obtenir_Type_Paramètre_Form())
+			using (Obtenir_Type_Paramètre_Form form = new Obtenir_Type_Paramètre_Form())
 			{
-				withBlock.Tools = this.Tools;
-				withBlock.Param1 = this.Param1;
-				withBlock.Param2 = this.Param2;
-				withBlock.CodeEditor_Shown = this.UseCustomVBCode;
-				withBlock.CodeEditor_Used = this.UseCustomVBCode;
+				form.Tools = this.Tools;
+				form.Param1 = this.Param1;
+				form.Param2 = this.Param2;
+				form.CodeEditor_Shown = this.UseCustomVBCode;
+				form.CodeEditor_Used = this.UseCustomVBCode;
 				StringWriter WriterD = new StringWriter();
 				if (this.CustomVBCode != null)
 				{
@@ -81,16 +81,16 @@ namespace CyvoLio.GeneralPlugin
 					CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement((CodeStatement)CustomVBCode, WriterD, new CodeGeneratorOptions());
 				}
 				WriterD.Close();
-				withBlock.CodeEditor_Text = WriterD.ToString();
+				form.CodeEditor_Text = WriterD.ToString();
 				
-				if (withBlock.ShowDialog() == DialogResult.OK)
+				if (form.ShowDialog() == DialogResult.OK)
 				{
-					this.UseCustomVBCode = withBlock.CodeEditor_Used;
+					this.UseCustomVBCode = form.CodeEditor_Used;
 					// The snippet is saved even when the editor is not used, so switching back to
 					// custom code keeps the earlier text.
-					this.CustomVBCode = new CodeSnippetStatement(withBlock.CodeEditor_Text);
-					this.Param1 = withBlock.Param1;
-					this.Param2 = withBlock.Param2;
+					this.CustomVBCode = new CodeSnippetStatement(form.CodeEditor_Text);
+					this.Param1 = form.Param1;
+					this.Param2 = form.Param2;
 					return true;
 				}
 				else
