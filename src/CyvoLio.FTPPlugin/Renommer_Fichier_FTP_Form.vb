@@ -12,11 +12,6 @@ Public Class Renommer_Fichier_FTP_Form
             .Hote_ActionTextBox1.Tools = .Tools
             .ActionTextBox1.Tools = .Tools
 
-            ' The fields start empty, so the emptiness check on OK and on refresh catches a field
-            ' the user left untouched.
-            .Hote_ActionTextBox1.Text = ""
-            .ActionTextBox1.Text = ""
-
             ' Initialisation des BoutonsVars
             .Boutons_ComboBox.Tools = .Tools
             ' Param3 holds the name of the variable that receives the call's result. It is written
