@@ -1,6 +1,7 @@
 Option Explicit On
 Imports System.Data.OleDb
 Imports System.IO
+Imports System.Runtime.Serialization
 Imports System.Runtime.Serialization.Formatters.Binary
 Imports System.Windows.Forms
 Partial Module AccessDatabaseTool
@@ -123,6 +124,7 @@ Partial Module AccessDatabaseTool
                     OpenConnection(databasePath, databasePassword)
                     Dim importStream As Stream = File.OpenRead(importFile)
                     Dim serializer As BinaryFormatter = New BinaryFormatter
+                    serializer.Binder = New ExportedTableBinder
                     Dim result As Int32 = UpdateTable(CType(serializer.Deserialize(importStream), DataTable), tableName)
                     Console.WriteLine(result)
                     importStream.Close()
@@ -572,4 +574,18 @@ Partial Module AccessDatabaseTool
             Return -1
         End Try
     End Function
+
+    ''' <summary>
+    ''' Lets an import file hold only what the export writes: a DataTable, with the Version of its
+    ''' format. Any other type stops the import.
+    ''' </summary>
+    Private Class ExportedTableBinder
+        Inherits SerializationBinder
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            For Each allowed As Type In {GetType(DataTable), GetType(Version)}
+                If typeName = allowed.FullName Then Return allowed
+            Next
+            Throw New SerializationException(typeName)
+        End Function
+    End Class
 End Module
