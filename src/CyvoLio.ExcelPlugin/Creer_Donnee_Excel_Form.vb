@@ -93,9 +93,12 @@ Public Class Creer_Donnee_Excel_Form
                 ' statements are skipped, and when several match, the last one wins.
                 If TypeOf s Is CodeAssignStatement AndAlso TypeOf CType(s, CodeAssignStatement).Right Is CodeObjectCreateExpression AndAlso TypeOf CType(s, CodeAssignStatement).Left Is CodeVariableReferenceExpression Then
                     Boutons_ComboBox.SetSelectedVariableName(CType(CType(s, CodeAssignStatement).Left, CodeVariableReferenceExpression).VariableName)
-                    ' The first constructor argument must be a literal value. A missing or
-                    ' non-literal argument makes this conversion throw.
-                    CheckBox1.Checked = CType(CType(CType(s, CodeAssignStatement).Right, CodeObjectCreateExpression).Parameters(0), CodePrimitiveExpression).Value
+                    ' Only a literal first argument sets the box; a missing or non-literal one
+                    ' leaves it as it was.
+                    Dim arguments As CodeExpressionCollection = CType(CType(s, CodeAssignStatement).Right, CodeObjectCreateExpression).Parameters
+                    If arguments.Count > 0 AndAlso TypeOf arguments(0) Is CodePrimitiveExpression Then
+                        CheckBox1.Checked = CType(arguments(0), CodePrimitiveExpression).Value
+                    End If
                 End If
             Next
 

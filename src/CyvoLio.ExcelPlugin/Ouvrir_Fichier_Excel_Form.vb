@@ -65,13 +65,18 @@ Public Class Ouvrir_Fichier_Excel_Form
     Private Sub FonctionForm_OnParseCodeButtonClick(ByVal sender As System.CodeDom.CodeCompileUnit, ByVal e As System.EventArgs) Handles Me.OnParseCodeButtonClick
         If Not sender Is Nothing AndAlso sender.Namespaces.Count > 0 Then
             ' Only the first member of the first type is read. If several statements match, the
-            ' last one fills the controls. The first two constructor arguments must be literal
-            ' values.
+            ' last one fills the controls. Only literal constructor arguments are read back; a
+            ' path built from keys or variables leaves its text box as it was.
             For Each statement As CodeStatement In (CType(sender.Namespaces(0).Types(0).Members(0), CodeDom.CodeMemberMethod).Statements)
                 If TypeOf statement Is CodeAssignStatement AndAlso TypeOf CType(statement, CodeAssignStatement).Right Is CodeObjectCreateExpression AndAlso TypeOf CType(statement, CodeAssignStatement).Left Is CodeVariableReferenceExpression Then
                     Me.Boutons_ComboBox.SetSelectedVariableName(CType(CType(statement, CodeAssignStatement).Left, CodeVariableReferenceExpression).VariableName)
-                    Me.Hote_ActionTextBox1.Text = CType(CType(CType(statement, CodeAssignStatement).Right, CodeObjectCreateExpression).Parameters.Item(0), CodePrimitiveExpression).Value
-                    Me.CheckBox1.Checked = CType(CType(CType(statement, CodeAssignStatement).Right, CodeObjectCreateExpression).Parameters.Item(1), CodePrimitiveExpression).Value
+                    Dim arguments As CodeExpressionCollection = CType(CType(statement, CodeAssignStatement).Right, CodeObjectCreateExpression).Parameters
+                    If arguments.Count > 0 AndAlso TypeOf arguments.Item(0) Is CodePrimitiveExpression Then
+                        Me.Hote_ActionTextBox1.Text = CType(arguments.Item(0), CodePrimitiveExpression).Value
+                    End If
+                    If arguments.Count > 1 AndAlso TypeOf arguments.Item(1) Is CodePrimitiveExpression Then
+                        Me.CheckBox1.Checked = CType(arguments.Item(1), CodePrimitiveExpression).Value
+                    End If
                 End If
             Next
         End If

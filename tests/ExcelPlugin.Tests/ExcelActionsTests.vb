@@ -56,18 +56,24 @@ Public Class ExcelActionsTests
         Assert.Contains("Main: True" & vbLf & "Code:" & vbLf & code.Replace("Classeur", "Autre") & vbLf & "References: CyvoLio.ExcelLib.dll" & vbLf, output)
     End Sub
 
-    ''' <summary>Code that prints every sheet, parsed back, checks the box that gives it.</summary>
-    <Fact>
-    Public Sub ParsedCodeThatPrintsEverySheetChecksTheBox()
-        Dim output As String = Answer(Function() Run("Imprimer_Feuille_Excel"), Fill("Boutons_ComboBox=Autre"),
+    ''' <summary>
+    ''' Edited code parsed back sets what it says: code that prints every sheet checks the box that
+    ''' gives it, and Wrapper arguments that are no literals leave their fields as they were.
+    ''' </summary>
+    <Theory>
+    <InlineData("Imprimer_Feuille_Excel", "Boutons_ComboBox=Autre", "Classeur.PrintAllWorksheets(1)", "Classeur.PrintAllWorksheets(1)")>
+    <InlineData("Creer_Donnee_Excel", "Boutons_ComboBox=Classeur|CheckBox1=True", "Autre = New CyvoLio.ExcelLib.Wrapper(Valeur)", "Autre = New CyvoLio.ExcelLib.Wrapper(True)")>
+    <InlineData("Ouvrir_Fichier_Excel", "Boutons_ComboBox=Classeur", "Autre = New CyvoLio.ExcelLib.Wrapper(My.Application.Info.DirectoryPath & ""\File.xlsx"", True)", "Autre = New CyvoLio.ExcelLib.Wrapper(My.Application.Info.DirectoryPath & ""\File.xlsx"", True)")>
+    Public Sub ParsedCodeSetsTheFieldsItNames(ByVal action As String, ByVal fields As String, ByVal code As String, ByVal printed As String)
+        Dim output As String = Answer(Function() Run(action), Fill(fields),
             Sub(dialog)
                 Dim form As CyvoLio.Plugins4.ActionForm = CType(dialog, CyvoLio.Plugins4.ActionForm)
                 form.CodeEditor_Shown = True
-                form.CodeEditor_Text = "Classeur.PrintAllWorksheets(1)"
+                form.CodeEditor_Text = code
                 Click(dialog, "ParseCode_Button")
             End Sub,
             ClickOK)
-        Assert.Contains("Code:" & vbLf & "Classeur.PrintAllWorksheets(1)" & vbLf, output)
+        Assert.Contains("Main: True" & vbLf & "Code:" & vbLf & printed & vbLf, output)
     End Sub
 
     ''' <summary>OK with a required field empty warns and keeps the dialog open until the field is filled.</summary>
