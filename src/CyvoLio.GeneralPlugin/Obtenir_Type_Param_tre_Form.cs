@@ -246,8 +246,12 @@ namespace CyvoLio.GeneralPlugin
                             Var2_ComboBox.SetSelectedVariableName(((global::System.CodeDom.CodeVariableReferenceExpression)assignExpr.Left).VariableName);
                             // The target is expected as a type reference whose base name still
                             // holds "My.Settings.X.GetType"; removing both pieces leaves the
-                            // setting name X. Another shape makes the cast throw.
-                            Var1_ComboBox.SetSelectedSettingName(((global::System.CodeDom.CodeTypeReferenceExpression)((global::System.CodeDom.CodePropertyReferenceExpression)assignExpr.Right).TargetObject).Type.BaseType.Replace("My.Settings.", "").Replace(".GetType", ""));
+                            // setting name X. Another shape, such as GetType() written with its
+                            // parentheses, leaves the setting as it was.
+                            if (((global::System.CodeDom.CodePropertyReferenceExpression)assignExpr.Right).TargetObject is global::System.CodeDom.CodeTypeReferenceExpression target)
+                            {
+                                Var1_ComboBox.SetSelectedSettingName(target.Type.BaseType.Replace("My.Settings.", "").Replace(".GetType", ""));
+                            }
                         }
                     }
                 }

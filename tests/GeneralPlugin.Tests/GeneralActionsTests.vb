@@ -107,6 +107,7 @@ Public Class GeneralActionsTests
     <InlineData("Ajouter_Colonne_ListView", "Me.ListView1.Columns.Add(""Prenom"")", "Texte_Message_ActionTextBox=Prenom")>
     <InlineData("Obtenir_Element_ListView", "Autre = Me.ListView1.Items()", "ComboBox1=Autre")>
     <InlineData("Obtenir_Propriete_Donnee_Serialisable", "Autre = Donnee", "ComboBox4=Autre")>
+    <InlineData("Obtenir_Type_Paramètre", "Autre = My.Settings.Port.GetType().FullName", "Var2_ComboBox=Autre")>
     <InlineData("Supprimer_Controle_FlowLayoutPanel", "Me.Controls.RemoveByKey(""Image"")", "Annee_ActionTextBox1=Image")>
     Public Sub EditedCodeOfAnotherShapeIsReadBack(ByVal action As String, ByVal edited As String, ByVal parsed As String)
         Answer(Function() Run(action),
